@@ -1,0 +1,15 @@
+Option Explicit On 
+Option Strict On
+
+Public Interface Extended
+
+    ReadOnly Property Sprocket() As Client.Sprocket
+
+End Interface
+
+<Serializable()> _
+Public Enum ProtocolType As Integer
+    Null = 0
+    HTTP = 1
+    HTTPS = 2
+End Enum

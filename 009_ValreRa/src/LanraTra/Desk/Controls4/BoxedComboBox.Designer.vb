@@ -1,0 +1,67 @@
+Namespace LanraTra.Desk.Controls4
+	Partial Class BoxedComboBox
+
+#Region " Windows Form Designer generated code "
+
+		'UserControl overrides dispose to clean up the component list.
+		Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+			If disposing Then
+				If Not (components Is Nothing) Then
+					components.Dispose()
+				End If
+			End If
+			MyBase.Dispose(disposing)
+		End Sub
+
+		'Required by the Windows Form Designer
+		Private components As System.ComponentModel.IContainer
+
+		'NOTE: The following procedure is required by the Windows Form Designer
+		'It can be modified using the Windows Form Designer.  
+		'Do not modify it using the code editor.
+		Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+		Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+		Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+		<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+			Me.components = New System.ComponentModel.Container
+			Me.GroupBox1 = New System.Windows.Forms.GroupBox
+			Me.ComboBox1 = New System.Windows.Forms.ComboBox
+			Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+			Me.GroupBox1.SuspendLayout()
+			Me.SuspendLayout()
+			'
+			'GroupBox1
+			'
+			Me.GroupBox1.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)
+			Me.GroupBox1.Controls.Add(Me.ComboBox1)
+			Me.GroupBox1.Location = New System.Drawing.Point(0, 0)
+			Me.GroupBox1.Name = "GroupBox1"
+			Me.GroupBox1.Size = New System.Drawing.Size(128, 48)
+			Me.GroupBox1.TabIndex = 0
+			Me.GroupBox1.TabStop = False
+			Me.GroupBox1.Text = "Caption"
+			'
+			'ComboBox1
+			'
+			Me.ComboBox1.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)
+			Me.ComboBox1.Location = New System.Drawing.Point(8, 18)
+			Me.ComboBox1.Name = "ComboBox1"
+			Me.ComboBox1.Size = New System.Drawing.Size(114, 24)
+			Me.ComboBox1.TabIndex = 0
+			Me.ComboBox1.Text = "Select an item"
+			'
+			'BoxedComboBox
+			'
+			Me.Controls.Add(Me.GroupBox1)
+			Me.Name = "BoxedComboBox"
+			Me.Size = New System.Drawing.Size(128, 48)
+			Me.GroupBox1.ResumeLayout(False)
+			Me.ResumeLayout(False)
+
+		End Sub
+
+#End Region
+
+	End Class
+
+End Namespace

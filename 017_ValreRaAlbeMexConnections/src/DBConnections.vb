@@ -1,0 +1,19 @@
+Imports System
+Imports ValreRa.NetzFrame.Data.HardDrive
+Imports ValreRa.NetzFrame.Data.Memory
+Imports ValreRa.NetzFrame.Assembly
+
+''' <summary>
+''' None is the zero value, so a default DBConnectConfigReturn reports no error.
+''' </summary>
+<Serializable()> Public Enum ErrorType
+    None
+    NoWWDKeyFound
+    NoWWDFileFound
+    WWDHostNotAvailable
+End Enum
+
+<Serializable()> Public Structure DBConnectConfigReturn
+    Public WWDKeyError As ErrorType
+    Public DBConnectConfig As DBConnectConfig
+End Structure

@@ -1,0 +1,5 @@
+<Serializable()> Public Structure Info
+    Public Status As Status
+    Public TrialDaysLeft As Short
+
+End Structure

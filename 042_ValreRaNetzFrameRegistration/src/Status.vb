@@ -1,0 +1,7 @@
+<Serializable()> Public Enum Status
+    Null
+    Trial
+    Registered
+    Expired
+    RegFileCorrupt
+End Enum

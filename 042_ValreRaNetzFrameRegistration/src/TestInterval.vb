@@ -1,0 +1,6 @@
+<Serializable()> Public Enum TestInterval
+    Null
+    Second
+    TenSeconds
+    OneMinute
+End Enum

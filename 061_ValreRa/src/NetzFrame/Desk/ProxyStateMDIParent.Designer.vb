@@ -1,0 +1,21 @@
+Namespace ValreRa.NetzFrame.Desk
+
+Partial Class ProxyStateMDIParent
+    Inherits ValreRa.NetzFrame.Desk.StateMDIParent
+
+    Private components As System.ComponentModel.IContainer
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+        Me.Text = "ProxyStateMDIParent"
+    End Sub
+End Class
+
+End Namespace
