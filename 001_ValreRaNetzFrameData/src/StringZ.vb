@@ -550,6 +550,23 @@ Public Class StringZ
 
   End Function
 
+  ''' <summary>
+  ''' Joins the values into one text with the delimiter between each two, e.g. "a;b;c".
+  ''' </summary>
+  Public Shared Sub Delimit(ByRef Delimited As String, ByRef Values As String(), ByVal Delimiter As Char)
+
+    Try
+
+      Delimited = String.Join(Delimiter.ToString, Values)
+
+    Catch ex As Exception
+
+      Syztem.Xception.Handler(ex)
+
+    End Try
+
+  End Sub
+
 #End Region
 
 #Region " Methods Friend "

@@ -28,6 +28,12 @@ Public Enum SortType
     None = 0
     Ascending = 1
     Decending = 2
+    ''' <summary>
+    ''' The names that callers give to the ascending order of keys.
+    ''' </summary>
+    SortedByKey = Ascending
+    Forward = Ascending
+    Type = Ascending
 End Enum
 #End Region
 
@@ -437,8 +443,7 @@ End Function
 
 Public Function NextSelected() As NeuronSelect
     Try
-        ' The scan starts from the top on each call.
-        Me.GoTop()
+        ' The scan starts at the cursor, so each call goes on from the last entry returned.
         While MyBase.EOC = False
             If Me.Item(MyBase.KeyList(Me.mintIndex)).Selected Then
                 ' Uses the marrKeyList cached by the KeyList read just above, at the same
@@ -461,9 +466,8 @@ End Function
 Public Overloads ReadOnly Property EOC() As Boolean
     Get
         Try
-            Me.GoTop()
-            ' Probing moves the cursor. When a selected entry is found, the cursor steps back
-            ' by one so it sits on that entry.
+            ' Probing moves the cursor from where it stands. When a selected entry is found, the
+            ' cursor steps back by one so it sits on that entry.
             If CBool(MyBase.EOC) = False Then
                 If Me.NextSelected() Is Nothing Then
                     EOC = True

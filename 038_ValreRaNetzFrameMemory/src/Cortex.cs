@@ -7,6 +7,8 @@ namespace ValreRa.NetzFrame.Memory
     [Serializable]
     public sealed class Cortex<T> : ObjectZ<T>
     {
+        private readonly Dictionary<string, Neuron<T>> mdictStem;
+
         public Cortex(T type)
             : base(type)
         {

@@ -9,8 +9,8 @@ Public Class Local
             Dim outVal As String
             Try
                 Dim path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-                ' CodeBase is a URI; stripping "file:\" leaves a plain folder path.
-                outVal = path.Replace("file:\", "") & "\"
+                ' CodeBase is a URI; stripping "file:\" (file: on Mono) leaves a plain folder path.
+                outVal = path.Replace("file:\", "").Replace("file:", "") & "\"
 
             Catch ex As Exception
 

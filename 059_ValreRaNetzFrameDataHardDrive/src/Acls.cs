@@ -11,7 +11,10 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
         /// attributes, execute and delete, but not change permissions or take ownership.
         /// </summary>
         public static void AddEveryOneModify(string folder) {
-            var dirInfo = Directory.GetAccessControl(folder);
+            DirectorySecurity dirInfo;
+            // A file system without Windows ACLs (Mono on Unix) keeps the folder's own permissions.
+            try { dirInfo = Directory.GetAccessControl(folder); }
+            catch (PlatformNotSupportedException) { return; }
             var everyone = new SecurityIdentifier(WellKnownSidType.WorldSid, null);
             // ContainerInherit plus ObjectInherit with PropagationFlags.None makes the rule apply
             // to the folder, its subfolders and its files.

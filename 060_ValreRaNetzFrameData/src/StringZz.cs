@@ -50,6 +50,9 @@ namespace ValreRa.NetzFrame.Data {
         public enum SplitMode {
             First,
             Last,
+            // The names that callers give to the first and the last substring.
+            Left = First,
+            Right = Last,
         }
 
         /// <summary>

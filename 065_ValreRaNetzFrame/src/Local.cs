@@ -10,10 +10,10 @@ namespace ValreRa.NetzFrame
 
         public static string AssemblyLocation
         {
-            // CodeBase is a file URI, and GetDirectoryName turns it into a "file:\" prefixed path,
-            // so stripping that prefix leaves a local directory path. The trailing backslash lets
-            // callers append file names directly.
-            get { return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).Replace(@"file:\", "") + @"\"; }
+            // CodeBase is a file URI, and GetDirectoryName turns it into a "file:\" (on Mono "file:")
+            // prefixed path, so stripping that prefix leaves a local directory path. The trailing
+            // backslash lets callers append file names directly.
+            get { return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).Replace(@"file:\", "").Replace("file:", "") + @"\"; }
         }
 
         public static string AppDataLocation

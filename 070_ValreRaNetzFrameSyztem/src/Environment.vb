@@ -46,6 +46,23 @@ Namespace ValreRa.NetzFrame.Syztem
     ''' </summary>
     WXP
 
+    ''' <summary>
+    ''' The editions that the server managers tell apart; the names of a detected type stand for it.
+    ''' </summary>
+    Windows2000Advanced
+    Windows2000Professional
+    Windows2000Server
+    Windows2003Advanced
+    WindowsUnknown
+    Win200Server
+    WinVista
+    Windows2003Server = W2003
+    Win2003Server = W2003
+    WindowsXP = WXP
+    Win98 = W98
+    WinNT4 = NT4
+    Win2000 = W2000
+
   End Enum
 
 #End Region
@@ -87,9 +104,9 @@ Namespace ValreRa.NetzFrame.Syztem
           Select Case WhatSyztemLocation
             Case SyztemLocation.ExecutingAssembly
               Dim mstArr As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-              ' Strips the file:\ prefix left over from the CodeBase URI, and ends the path with a
+              ' Strips the file:\ prefix (file: on Mono) left over from the CodeBase URI, and ends the path with a
               ' backslash so a file name can be appended directly.
-              Return mstArr.Replace("file:\", "") & "\"
+              Return mstArr.Replace("file:\", "").Replace("file:", "") & "\"
             Case SyztemLocation.GACRoot
               Return FindGACRoot()
             Case Else
@@ -179,7 +196,7 @@ Namespace ValreRa.NetzFrame.Syztem
     Public Shared ReadOnly Property UserName(Optional ByVal WithDomain As Boolean = False) As String
       Get
         Try
-          Dim UserNameWithDomain As String = Security.Principal.WindowsIdentity.GetCurrent.Name
+          Dim UserNameWithDomain As String = System.Security.Principal.WindowsIdentity.GetCurrent.Name
           If WithDomain Then
             Return UserNameWithDomain
           Else
@@ -194,7 +211,7 @@ Namespace ValreRa.NetzFrame.Syztem
     Public Shared ReadOnly Property UserDomain() As String
       Get
         Try
-          Dim TempString As String = Security.Principal.WindowsIdentity.GetCurrent.Name
+          Dim TempString As String = System.Security.Principal.WindowsIdentity.GetCurrent.Name
           Return TempString.Substring(0, TempString.IndexOf("\") + 1).TrimEnd("\")
         Catch Ex As Exception
           RaiseException(Ex)

@@ -319,6 +319,36 @@ Namespace ValreRa.NetzFrame.Syztem
     ''' </summary>
     License
 
+    ''' <summary>
+    ''' The kinds that the other parts of the framework report under their own names.
+    ''' </summary>
+    Normal
+    Warning
+    Server
+    Configuration
+    Critical
+    Information
+    Info
+    ServerDataBase
+    ServerCertificate
+    AlertOnly
+    WebService
+    None
+    General
+    Fatal
+    [Error]
+    ReviewRequired
+    ValidationError
+    UserMessage
+    Unspecified
+    NullReference
+    Notice
+    Local
+    Expected
+    Exception
+    EndUserException
+    Deplorable
+
   End Enum
 
 #End Region

@@ -32,6 +32,12 @@ Namespace ValreRa.NetzFrame.Syztem
         Private Shared sstrPathFileName As String = _
             Environment.FindGACRoot() & "ValreRa.NetzFrame.Syztem.Error.nzex"
 
+        ''' <summary>
+        ''' True while the report is being opened. A Process that fails reports through Handler,
+        ''' which then goes to the event log instead of opening another Process.
+        ''' </summary>
+        <ThreadStatic()> Private Shared sbooOpening As Boolean
+
 #End Region
 
 #Region " Public Shared Subs "
@@ -53,15 +59,13 @@ Namespace ValreRa.NetzFrame.Syztem
                     "Exception type : " & _
                     ExceptionType.ToString & _
                     " |Exception message : " & Message
+                If sbooOpening Then Throw New System.Exception("Report not opened: " & strTextOut)
                 'WRITE ERROR FILE...
                 WriteAllFileText( _
                     sstrPathFileName, _
                     StrungOutDeveloper(aDeveloperInfo, strTextOut))
                 'OPEN ERROR FILE...
-                Dim objProcess As New Process()
-                ' Process defaults to cmd.exe, so the path is sent as a command line and cmd opens
-                ' the file with the program associated with its extension.
-                objProcess.Run(sstrPathFileName)
+                OpenErrorFile()
             Catch Ex As System.Exception
                 ' The trailing number in the source name tells which overload failed.
                 EventLog.WriteEntry("ValreRa.NetzFrame.Syztem.Xception 1", Ex.Message, EventLogEntryType.Error)
@@ -76,21 +80,50 @@ Namespace ValreRa.NetzFrame.Syztem
                 'ERROR MESSAGE...
                 Dim strTextOut As String = _
                     ErrorMessage(Ex)
+                If sbooOpening Then Throw New System.Exception("Report not opened: " & strTextOut)
                 'WRITE ERROR FILE...
                 WriteAllFileText( _
                     sstrPathFileName, _
                     StrungOutDeveloper(aDeveloperInfo, strTextOut))
                 'OPEN ERROR FILE...
-                Dim objProcess As New Process()
-                objProcess.Run(sstrPathFileName)
+                OpenErrorFile()
             Catch Ex2 As System.Exception
                 EventLog.WriteEntry("ValreRa.NetzFrame.Syztem.Xception 2", Ex2.Message, EventLogEntryType.Error)
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Shows the error text in the ErrorReportForm window, from which it can be saved or sent.
+        ''' </summary>
+        Public Shared Sub ShowErrorReport(ByVal Ex As System.Exception)
+            Try
+                Dim objForm As New ErrorReportForm(ErrorMessage(Ex))
+                objForm.ShowDialog()
+            Catch Ex2 As System.Exception
+                EventLog.WriteEntry("ValreRa.NetzFrame.Syztem.Xception", Ex2.Message, EventLogEntryType.Error)
+            End Try
+        End Sub
+        Public Shared Sub ShowErrorBox(ByVal Message As String)
+            MsgBox(Message, MsgBoxStyle.Critical)
+        End Sub
+
 #End Region
 
 #Region " Shared Private Functions "
+
+        ''' <summary>
+        ''' Process defaults to cmd.exe, so the path is sent as a command line and cmd opens the file
+        ''' with the program associated with its extension.
+        ''' </summary>
+        Private Shared Sub OpenErrorFile()
+            sbooOpening = True
+            Try
+                Dim objProcess As New Process()
+                objProcess.Run(sstrPathFileName)
+            Finally
+                sbooOpening = False
+            End Try
+        End Sub
 
         ''' <summary>
         ''' Fields are compared with Nothing using VB string equality, which is also true for an
