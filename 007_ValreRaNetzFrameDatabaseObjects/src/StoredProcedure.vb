@@ -245,32 +245,32 @@ End Class
     ''' Each Item lookup casts to its engine's subclass, so looking up a name that was added
     ''' through another engine's Add fails the cast.
     ''' </summary>
-    Private ReadOnly Property SQLServerValue(ByVal ParameterName As String) As SQLServer_SprocParam Implements SQLServerParams.Item
+    Private ReadOnly Property SQLServerValue(ByVal ParameterName As String) As SQLServer_SprocParam Implements SQLServerParams.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get
     End Property
-    Private ReadOnly Property OracleValue(ByVal ParameterName As String) As ORACLE_SprocParam Implements OracleParams.Item
+    Private ReadOnly Property OracleValue(ByVal ParameterName As String) As ORACLE_SprocParam Implements OracleParams.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get
     End Property
-    Private ReadOnly Property DB2Value(ByVal ParameterName As String) As DB2_SprocParam Implements DB2Params.Item
+    Private ReadOnly Property DB2Value(ByVal ParameterName As String) As DB2_SprocParam Implements DB2Params.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get
     End Property
-    Private ReadOnly Property MySQLValue(ByVal ParameterName As String) As MySQL_SprocParam Implements MySQLParams.Item
+    Private ReadOnly Property MySQLValue(ByVal ParameterName As String) As MySQL_SprocParam Implements MySQLParams.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get
     End Property
-    Private ReadOnly Property FoxProValue(ByVal ParameterName As String) As FoxPro_SprocParam Implements FoxProParams.Item
+    Private ReadOnly Property FoxProValue(ByVal ParameterName As String) As FoxPro_SprocParam Implements FoxProParams.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get
     End Property
-    Private ReadOnly Property AccessValue(ByVal ParameterName As String) As Access_SprocParam Implements AccessParams.Item
+    Private ReadOnly Property AccessValue(ByVal ParameterName As String) As Access_SprocParam Implements AccessParams.Value
         Get
             Return MyBase.Value(ParameterName, True)
         End Get

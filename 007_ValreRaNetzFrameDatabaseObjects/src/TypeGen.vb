@@ -79,12 +79,8 @@ Imports ValreRa.NetzFrame.Syztem
 #Region " Exception "
     Protected Shared Sub RaiseException(ByVal Ex As Exception)
         Try
-            ' The handler's result is ignored. Only an exception thrown by the handler itself
-            ' reaches the event log below.
-            Select Case Xception.Handler(Ex)
-                Case Else
-
-            End Select
+            ' Only an exception thrown by the handler itself reaches the event log below.
+            Xception.Handler(Ex)
         Catch Except As Exception
             System.Diagnostics.EventLog.WriteEntry("ValreRa.NetzFrame.Data.base.Objects.TypeGen", Except.Message, System.Diagnostics.EventLogEntryType.Error)
         End Try

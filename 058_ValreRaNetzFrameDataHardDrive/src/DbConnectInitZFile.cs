@@ -11,7 +11,7 @@ namespace  ValreRa.NetzFrame.Data.HardDrive
 	/// interface.
 	/// </summary>
 	[Serializable]
-	public class DbConnectInitZFile : InitZFile, IDbConnectConfig
+	public class DbConnectInitZFile : InitZFile, IDbConnectConfig, DBConnectConfig
 	{
 		/// <summary>
 		/// True while the stored password holds plain text in memory. It guards both in-memory
@@ -312,6 +312,29 @@ namespace  ValreRa.NetzFrame.Data.HardDrive
 			}
 		}
 		
+#endregion
+
+#region   "Interface DBConnectConfig"
+
+		// The VB contract of the same settings, which the VB desks, connections and server use.
+		// Its Password is the stored text as it stands in memory (see DeCryptPasswordInMemory).
+		private IDbConnectConfig Cc => this;
+		void DBConnectConfig.Open(FileOpenMode aFileOpenMode) => Cc.Open(aFileOpenMode);
+		string DBConnectConfig.FileOrPathFileName { get => Cc.FileOrPathFileName; set => Cc.FileOrPathFileName = value; }
+		string DBConnectConfig.Server { get => Cc.Server; set => Cc.Server = value; }
+		string DBConnectConfig.Database { get => Cc.Database; set => Cc.Database = value; }
+		string DBConnectConfig.UserName { get => Cc.UserName; set => Cc.UserName = value; }
+		string DBConnectConfig.Password { get => Cc[false]; set => Cc[false] = value; }
+		bool DBConnectConfig.Enabled { get => Cc.Enabled; set => Cc.Enabled = value; }
+		ValreRa.NetzFrame.Data.@base.Objects.DatabaseProductType DBConnectConfig.DatabaseProduct_Type { get => Cc.DatabaseProductType; set => Cc.DatabaseProductType = value; }
+		ValreRa.NetzFrame.Data.@base.Objects.DataProviderType DBConnectConfig.DataProvider_Type { get => Cc.DataProviderType; set => Cc.DataProviderType = value; }
+		string DBConnectConfig.DatabaseProduct_Description { get => Cc.DatabaseProductDescription; set => Cc.DatabaseProductDescription = value; }
+		void DBConnectConfig.DeCryptPasswordInMemory() => Cc.DeCryptPasswordInMemory();
+		void DBConnectConfig.EnCryptPasswordInMemory() => Cc.EnCryptPasswordInMemory();
+		bool DBConnectConfig.WriteToDisk() => Cc.WriteToDisk();
+		bool DBConnectConfig.WriteToDisk(string pathFileName) => Cc.WriteToDisk(pathFileName);
+		bool DBConnectConfig.DataNotBlank() => Cc.DataNotBlank();
+
 #endregion
 		
 	}

@@ -13,6 +13,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         Default ReadOnly Property ElementList(ByVal Section As String) As String()
         Sub Delete(ByVal Section As String)
         Sub Delete(ByVal Section As String, ByVal Element As String)
+        Property StrFile(ByVal Section As String, ByVal Element As String) As String
 
         ''' <summary>
         ''' Unlike WebzDeskConfig.WriteToDisk, these return nothing, so success cannot be read from

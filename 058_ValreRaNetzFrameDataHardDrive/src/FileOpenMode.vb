@@ -8,6 +8,15 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         Open = 0
         'Open or Create Specified file if ther not already is one
         OpenOrCreateAndOpen = 1
+        'The modes that callers name: OpenOrCreate and Append make a missing file as
+        'OpenOrCreateAndOpen does; the others open an existing file.
+        Read = 2
+        Append = 3
+        ReadWrite = 4
+        OpenOrCreate = 5
+        OpenRandomAccess = 6
+        Null = 7
+        OpenExisting = 8
     End Enum
 
 End Namespace

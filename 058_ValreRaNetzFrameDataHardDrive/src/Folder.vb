@@ -21,7 +21,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Try
                     ' Environment.CurrentDirectory is shared by the whole process, so relative
                     ' paths given to the methods below resolve against it.
-                    Return Environment.CurrentDirectory
+                    Return System.Environment.CurrentDirectory
                 Catch ex As Exception
                     ' If RaiseException returns normally, the getter ends without a Return and
                     ' yields Nothing.

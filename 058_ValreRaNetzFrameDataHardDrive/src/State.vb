@@ -221,7 +221,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' Only clears the flag. Values already set in memory stay and will still be written by a
         ''' later WriteToDisk.
         ''' </summary>
-        Private Sub Extended_Reset() Implements Extended.Reset
+        Public Sub Reset() Implements Extended.Reset
             mbooChanged = False
         End Sub
 
@@ -231,7 +231,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' </summary>
         ''' <remarks></remarks>
         ''' --------------------------------------------------------------------
-        Private Sub Extended_WriteToDisk() Implements Extended.WriteToDisk
+        Public Sub WriteToDisk() Implements Extended.WriteToDisk
             Try
                 mobjIni.WriteToDisk()
                 ' The flag is cleared only after the write returns, so a failed write leaves the
@@ -248,7 +248,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' </summary>
         ''' <remarks></remarks>
         ''' --------------------------------------------------------------------
-        Private Sub Extended_WriteToDisk(ByVal Location As String) Implements Extended.WriteToDisk
+        Public Sub WriteToDisk(ByVal Location As String) Implements Extended.WriteToDisk
             Try
                 mobjIni.WriteToDisk(Location)
                 ' The flag is cleared here as well, even though this write goes to Location
@@ -270,7 +270,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' </summary>
         ''' <remarks></remarks>
         ''' --------------------------------------------------------------------
-        Private Property StrFile(ByVal Section As String, ByVal Element As String) As String Implements Extended.StrFile
+        Public Property StrFile(ByVal Section As String, ByVal Element As String) As String Implements Extended.StrFile
             Get
                 Return mobjIni.StrFile(Section, Element)
             End Get
@@ -286,7 +286,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
 
 #Region "Required Methods:"
 
-        Private ReadOnly Property Item(ByVal Section As String) As String() Implements Extended.Item
+        Default Public ReadOnly Property ElementList(ByVal Section As String) As String() Implements Extended.ElementList
             Get
                 Return mobjIni.ElementList(Section)
             End Get
@@ -298,7 +298,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' </summary>
         ''' <remarks></remarks>
         ''' --------------------------------------------------------------------
-        Private ReadOnly Property SectionList() As String() Implements Extended.SectionList
+        Public ReadOnly Property SectionList() As String() Implements Extended.SectionList
             Get
                 Return mobjIni.SectionList
             End Get
@@ -307,23 +307,23 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         ''' <summary>
         ''' None of these pass-through members change the Changed flag.
         ''' </summary>
-        Private Sub Delete(ByVal Section As String) Implements Extended.Delete
+        Public Sub Delete(ByVal Section As String) Implements Extended.Delete
             mobjIni.Delete(Section)
         End Sub
 
-        Private Sub Delete(ByVal Section As String, ByVal Element As String) Implements Extended.Delete
+        Public Sub Delete(ByVal Section As String, ByVal Element As String) Implements Extended.Delete
             mobjIni.Delete(Section, Element)
         End Sub
 
-        Private Function SectionCortex(ByVal Section As String, ByVal SortType As Cortex.SortType) As Cortex Implements Extended.SectionCortex
+        Public Function SectionCortex(ByVal Section As String, ByVal SortType As Cortex.SortType) As Cortex Implements Extended.SectionCortex
             Return mobjIni.SectionCortex(Section, SortType)
         End Function
 
-        Private Function SectionArray(ByVal Section As String, ByVal Sort As Boolean) As String() Implements Extended.SectionArray
+        Public Function SectionArray(ByVal Section As String, ByVal Sort As Boolean) As String() Implements Extended.SectionArray
             Return mobjIni.SectionArray(Section, Sort)
         End Function
 
-        Private Sub Add(ByVal Section As String, ByVal Element As String, ByVal Value As String) Implements Extended.Add
+        Public Sub Add(ByVal Section As String, ByVal Element As String, ByVal Value As String) Implements Extended.Add
             mobjIni.Add(Section, Element, Value)
         End Sub
 

@@ -2,7 +2,7 @@
 
 Imports System.Management
 
-Namespace ValreRa.LanraTra.Data.HardDrive
+Namespace ValreRa.NetzFrame.Data.HardDrive
 
     <Serializable()> _
     Public Class WebzDeskInitZFile : Inherits InitZFile : Implements WebzDeskConfig
@@ -46,6 +46,12 @@ Namespace ValreRa.LanraTra.Data.HardDrive
                 ' the caller gets False.
                 RaiseException(ex)
             End Try
+        End Function
+        ''' <summary>
+        ''' True when the file names the assembly's type, host and name.
+        ''' </summary>
+        Private Function WebzDeskConfig_DataNotBlank() As Boolean Implements WebzDeskConfig.DataNotBlank
+            Return Type <> "-1" AndAlso DomainHost <> "-1" AndAlso Name <> "-1"
         End Function
         Private Property Type() As String Implements WebzDeskConfig.Type
             Get
