@@ -15,6 +15,7 @@ Public Interface AccessParams
 End Interface
 
 Public Interface AccessStoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As AccessParams
     ReadOnly Property NextParameter() As Access_SprocParam
 End Interface

@@ -16,6 +16,7 @@ End Interface
 
 
 Public Interface DB2StoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As DB2Params
     ReadOnly Property NextParameter() As DB2_SprocParam
 End Interface

@@ -13,6 +13,7 @@ Public Interface FoxProParams
 End Interface
 
 Public Interface FoxproStoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As FoxProParams
     ReadOnly Property NextParameter() As FoxPro_SprocParam
 End Interface

@@ -13,6 +13,7 @@ Public Interface MySQLParams
 End Interface
 
 Public Interface MySQLStoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As MySQLParams
     ReadOnly Property NextParameter() As MySQL_SprocParam
 End Interface

@@ -16,6 +16,7 @@ End Interface
 ''' Parameters has a setter, so a procedure's whole parameter set can be swapped at once.
 ''' </summary>
 Public Interface OracleStoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As OracleParams
     ReadOnly Property NextParameter() As ORACLE_SprocParam
 End Interface

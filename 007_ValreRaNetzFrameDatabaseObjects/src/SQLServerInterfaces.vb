@@ -16,6 +16,7 @@ End Interface
 ''' Parameters has a setter, so a whole SQLServerParams set can be assigned at once.
 ''' </summary>
 Public Interface SQLServerStoredProcedure
+    ReadOnly Property Name() As String
     Property Parameters() As SQLServerParams
     ReadOnly Property NextParameter() As SQLServer_SprocParam
 End Interface

@@ -2,11 +2,8 @@ Imports System.Data
 ''' <summary> Sql Server Sproc Param - min base for sql server sproc. </summary>
 ''' <remarks> Versions 1.0.1 </remarks>
 <Serializable()> Public Class SqlServerSprocParam
-    Inherits SprocParam
+    Inherits SQLServer_SprocParam
     Private mValue As Object = Nothing
-    ''' <summary> SqlDbType </summary>
-    ''' <remarks> Versions 1.0.1 </remarks>
-    Public SqlDbType As SqlDbType
     ''' <summary> Sql param value. </summary>
     ''' <remarks> Versions 1.0.1 </remarks>
     Public Property Value() As Object
@@ -29,6 +26,7 @@ Imports System.Data
                 End Select
             Else : mValue = value
             End If
+            MyBase.Value = mValue
         End Set
     End Property
 

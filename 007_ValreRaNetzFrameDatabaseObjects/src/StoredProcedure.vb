@@ -2,7 +2,7 @@
 ''' One instance serves all six engine interfaces, and every one of them reads and writes the
 ''' same SprocParams field.
 ''' </summary>
-<Serializable()> Public Class StoredProcedure : Implements SQLServerStoredProcedure, OracleStoredProcedure, DB2StoredProcedure, MySQLStoredProcedure, AccessStoredProcedure, FoxproStoredProcedure
+<Serializable()> Public Class StoredProcedure : Implements SQLServerStoredProcedure, OracleStoredProcedure, DB2StoredProcedure, MySQLStoredProcedure, AccessStoredProcedure, FoxproStoredProcedure, ISqlServerStoredProcedure
     Private mstrName As String
     ''' <summary>
     ''' Shared by all six Parameters properties. Replacing it through one interface replaces it
@@ -14,7 +14,7 @@
         mstrName = Name
     End Sub
 
-    Public ReadOnly Property Name() As String
+    Public ReadOnly Property Name() As String Implements ISqlServerStoredProcedure.Name, SQLServerStoredProcedure.Name, OracleStoredProcedure.Name, DB2StoredProcedure.Name, MySQLStoredProcedure.Name, AccessStoredProcedure.Name, FoxproStoredProcedure.Name
         Get
             Return mstrName
         End Get
@@ -121,6 +121,39 @@
     End Property
 #End Region
 
+#Region "Implementation of interface [ISqlServerStoredProcedure]"
+
+    Property ISqlServerStoredProcedure_Parameters() As ISqlServerParams Implements ISqlServerStoredProcedure.Parameters
+        Get
+            Return mobjSprocParams
+        End Get
+        Set(ByVal Value As ISqlServerParams)
+            mobjSprocParams = Value
+        End Set
+    End Property
+
+    ReadOnly Property ISqlServerStoredProcedure_NextParameter() As SqlServerSprocParam Implements ISqlServerStoredProcedure.NextParameter
+        Get
+            Return mobjSprocParams.NextItem.Ob
+        End Get
+    End Property
+
+    Property Tag() As Object Implements ISqlServerStoredProcedure.Tag
+
+    ''' <summary>
+    ''' Writes the call with its parameter values to the debug output and, when asked, to
+    ''' the file Name.sql in the temporary folder.
+    ''' </summary>
+    Sub Debug(ByVal writeToFile As Boolean) Implements ISqlServerStoredProcedure.Debug
+        Dim lstrCall As String = "EXEC " & mstrName
+        For Each lstrKey As String In mobjSprocParams.KeyList
+            lstrCall &= " " & lstrKey & "='" & CStr(mobjSprocParams(lstrKey).Value) & "'"
+        Next
+        System.Diagnostics.Debug.WriteLine(lstrCall)
+        If writeToFile Then System.IO.File.WriteAllText(System.IO.Path.Combine(System.IO.Path.GetTempPath, mstrName & ".sql"), lstrCall)
+    End Sub
+#End Region
+
 End Class
 
 ''' <summary>
@@ -166,13 +199,13 @@ End Class
 ''' SprocParam subclass in the same base list.
 ''' </summary>
 <Serializable()> Public Class SprocParams : Inherits ValreRa.NetzFrame.Data.Memory.Cortex
-    Implements SQLServerParams, OracleParams, DB2Params, MySQLParams, FoxProParams, AccessParams
+    Implements SQLServerParams, OracleParams, DB2Params, MySQLParams, FoxProParams, AccessParams, ISqlServerParams
 
 #Region " Interface Implementation[ SQLServerParams, OracleParams, DB2Params, MySQLParams, FoxProParams, AccessParams ]"
-    Private Sub GoTop1() Implements SQLServerParams.GoTop, OracleParams.GoTop, DB2Params.GoTop, MySQLParams.GoTop, FoxProParams.GoTop, AccessParams.GoTop
+    Private Sub GoTop1() Implements ISqlServerParams.GoTop, SQLServerParams.GoTop, OracleParams.GoTop, DB2Params.GoTop, MySQLParams.GoTop, FoxProParams.GoTop, AccessParams.GoTop
         MyBase.GoTop()
     End Sub
-    Private ReadOnly Property EOC1() As Boolean Implements SQLServerParams.EOC, OracleParams.EOC, DB2Params.EOC, MySQLParams.EOC, FoxProParams.EOC, AccessParams.EOC
+    Private ReadOnly Property EOC1() As Boolean Implements ISqlServerParams.Eoc, SQLServerParams.EOC, OracleParams.EOC, DB2Params.EOC, MySQLParams.EOC, FoxProParams.EOC, AccessParams.EOC
         Get
             Return MyBase.EOC
         End Get
@@ -182,14 +215,14 @@ End Class
     ''' Add and ADD are the same name in Visual Basic. These three overloads differ only in the
     ''' type enum of the third parameter.
     ''' </summary>
-    Private Sub Add(ByVal Name As String, ByVal Value As Object, ByVal SqlDBType As System.Data.SqlDbType, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements SQLServerParams.Add
-        Dim o As New SQLServer_SprocParam
+    Private Sub Add(ByVal Name As String, ByVal Value As Object, ByVal SqlDBType As System.Data.SqlDbType, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements SQLServerParams.Add, ISqlServerParams.Add
+        Dim o As New SqlServerSprocParam
         o.Name = Name
         o.Value = Value
         o.SqlDBType = SqlDBType
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Name, o)
     End Sub
     Private Sub ADD(ByVal Name As String, ByVal Value As Object, ByVal OracleType As System.Data.OracleClient.OracleType, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements OracleParams.Add
         Dim o As New ORACLE_SprocParam
@@ -279,7 +312,37 @@ End Class
     ''' Shadows the base Clear. Callers reach it only through the six interfaces, since it is
     ''' private here.
     ''' </summary>
-    Private Shadows Sub Clear() Implements OracleParams.Clear, DB2Params.Clear, MySQLParams.Clear, FoxProParams.Clear, AccessParams.Clear, SQLServerParams.Clear
+    Private ReadOnly Property ISqlServerValue(ByVal Key As String) As SqlServerSprocParam Implements ISqlServerParams.Value
+        Get
+            If MyBase.KeyExists(Key) Then Return MyBase.Value(Key, False)
+        End Get
+    End Property
+    Private ReadOnly Property Count1() As Integer Implements ISqlServerParams.Count
+        Get
+            Return MyBase.Count
+        End Get
+    End Property
+    Private ReadOnly Property KeyList1() As IEnumerable(Of String) Implements ISqlServerParams.KeyList
+        Get
+            Return MyBase.KeyList
+        End Get
+    End Property
+    Private ReadOnly Property KeyListOrdered() As String() Implements ISqlServerParams.KeyListOrdered
+        Get
+            Dim larrKeys As String() = MyBase.KeyList
+            Array.Sort(larrKeys)
+            Return larrKeys
+        End Get
+    End Property
+    ''' <summary>
+    ''' Adds the parameters of the given set that this set does not hold yet.
+    ''' </summary>
+    Private Sub Merge(ByRef Params As ISqlServerParams) Implements ISqlServerParams.Merge
+        For Each lstrKey As String In Params.KeyList
+            If Not MyBase.KeyExists(lstrKey) Then MyBase.Add(lstrKey, Params(lstrKey))
+        Next
+    End Sub
+    Private Shadows Sub Clear() Implements ISqlServerParams.Clear, OracleParams.Clear, DB2Params.Clear, MySQLParams.Clear, FoxProParams.Clear, AccessParams.Clear, SQLServerParams.Clear
         MyBase.Clear()
     End Sub
 #End Region

@@ -16,10 +16,16 @@ Namespace ValreRa.NetzFrame.Data.base
     <Serializable()> Public Class Server
         Inherits ObjectZ
         Implements FoxPro_DDL_Server
+        Implements IMssqlServer
         ''' <summary>
         ''' This is raised for every Print message from the current provider connection.
         ''' </summary>
-        Public Event Print(ByVal Message As PrintMessage)
+        Public Event Print(ByVal Message As PrintMessage) Implements IMssqlServer.Print
+        ''' <summary>
+        ''' This is raised after each procedure run through IMssqlServer, with hasError set when the
+        ''' run returned no data set.
+        ''' </summary>
+        Public Event Results As ResultsEventHandler Implements IMssqlServer.Results
 
 #Region " Privates "
         ''' <summary>
@@ -77,6 +83,12 @@ Namespace ValreRa.NetzFrame.Data.base
                 RaiseException(ex)
             End Try
         End Sub
+        ''' <summary>
+        ''' The settings file that implements IDbConnectConfig also implements DBConnectConfig.
+        ''' </summary>
+        Public Sub New(ByVal DbConnectConfig As IDbConnectConfig)
+            Me.New(CType(DbConnectConfig, DBConnectConfig))
+        End Sub
 #End Region
 
 #Region " Properties "
@@ -116,13 +128,13 @@ Namespace ValreRa.NetzFrame.Data.base
                         Return False
                     End If
 
-                    ' ODBC has no case here, so an ODBC config falls out of the Select and returns
-                    ' False. DataProviderType.None throws into the Catch, which also returns
-                    ' False.
+                    ' DataProviderType.None throws into the Catch, which returns False.
                     Select Case mobjDBConnectConfig.DataProvider_Type
                         Case DataProviderType.SQL
                             Return (SQLCanConnect)
                         Case DataProviderType.OLEDB
+                            ' MySQL is reached through ODBC.
+                            If mobjDBConnectConfig.DatabaseProduct_Type = DatabaseProductType.MySQL Then Return (ODBCCanConnect)
                             Return (OLECanConnect)
                         Case DataProviderType.Oracle
                             Return (ORACLECanConnect)
@@ -189,8 +201,8 @@ Namespace ValreRa.NetzFrame.Data.base
                         ORACLE_Open(StoredProcedure)
                     Case DataProviderType.DB2
                         DB2_Open(StoredProcedure)
-                    ' Under OLE DB the product picks the procedure path. Informix, MySQL,
-                    ' PostgreSQL and Sybase have no branch, so a call for them does nothing.
+                    ' Under OLE DB the product picks the procedure path. Informix, PostgreSQL
+                    ' and Sybase have no branch, so a call for them does nothing.
                     Case DataProviderType.OLEDB
                         'REM from here we are going to figure out the
                         '        REM right OLEDB command based on the DatabaseProduct specified
@@ -201,8 +213,9 @@ Namespace ValreRa.NetzFrame.Data.base
                                 FoxPro_Open(StoredProcedure)
                             Case DatabaseProductType.Access
                                 Access_Open(StoredProcedure)
-                            Case DatabaseProductType.MySQL,
-                                 DatabaseProductType.PostgreSQL,
+                            Case DatabaseProductType.MySQL
+                                MySQL_Open(StoredProcedure)
+                            Case DatabaseProductType.PostgreSQL,
                                  DatabaseProductType.Sybase
                         End Select
                     Case DataProviderType.None
@@ -258,8 +271,12 @@ Namespace ValreRa.NetzFrame.Data.base
                                 If Not xobjDataSet Is Nothing Then
                                     Return xobjDataSet.Tables(0)
                                 End If
-                            Case DatabaseProductType.MySQL,
-                                 DatabaseProductType.PostgreSQL,
+                            Case DatabaseProductType.MySQL
+                                xobjDataSet = MySQL_Open(StoredProcedure)
+                                If Not xobjDataSet Is Nothing Then
+                                    Return xobjDataSet.Tables(0)
+                                End If
+                            Case DatabaseProductType.PostgreSQL,
                                  DatabaseProductType.Sybase
                         End Select
 
@@ -305,8 +322,9 @@ Namespace ValreRa.NetzFrame.Data.base
                             Case DatabaseProductType.Access
 
                                 xobjDataSet = Access_Open(StoredProcedure)
-                            Case DatabaseProductType.MySQL,
-                                 DatabaseProductType.PostgreSQL,
+                            Case DatabaseProductType.MySQL
+                                xobjDataSet = MySQL_Open(StoredProcedure)
+                            Case DatabaseProductType.PostgreSQL,
                                  DatabaseProductType.Sybase
                         End Select
 
@@ -327,13 +345,81 @@ Namespace ValreRa.NetzFrame.Data.base
         End Function
 #End Region
 
+#Region "    Methods based on Sproc Execution through IMssqlServer "
+        Public Sub Execute(ByVal StoredProcedure As ISqlServerStoredProcedure) Implements IMssqlServer.Execute
+            ExecuteForDataSet(StoredProcedure)
+        End Sub
+        Public Function ExecuteForDataTable(ByVal StoredProcedure As ISqlServerStoredProcedure) As DataTable Implements IMssqlServer.ExecuteForDataTable
+            Dim xobjDataSet As DataSet = ExecuteForDataSet(StoredProcedure)
+            If Not xobjDataSet Is Nothing AndAlso xobjDataSet.Tables.Count >= 1 Then
+                Return xobjDataSet.Tables(0)
+            End If
+        End Function
+        Public Function ExecuteForDataSet(ByVal StoredProcedure As ISqlServerStoredProcedure) As DataSet Implements IMssqlServer.ExecuteForDataSet
+            Dim xobjDataSet As DataSet = ExecuteForDataSet(CType(StoredProcedure, Objects.StoredProcedure))
+            Dim xblnHasError As Boolean = xobjDataSet Is Nothing
+            RaiseEvent Results(mobjReturned, mobjSprocOuts, xblnHasError)
+            Return xobjDataSet
+        End Function
+        ''' <summary>
+        ''' The sequence overloads run every procedure in order. ExecuteForDataTable returns the
+        ''' table of the last one, ExecuteForDataTableUnion all their tables merged into one.
+        ''' </summary>
+        Public Sub Execute(ByVal StoredProcedures As IEnumerable(Of ISqlServerStoredProcedure)) Implements IMssqlServer.Execute
+            ExecuteForDataSets(StoredProcedures)
+        End Sub
+        Public Function ExecuteForDataTable(ByVal StoredProcedures As IEnumerable(Of ISqlServerStoredProcedure)) As DataTable Implements IMssqlServer.ExecuteForDataTable
+            Dim xobjDataTables As DataTables = ExecuteForDataTables(StoredProcedures)
+            If xobjDataTables.Count >= 1 Then Return xobjDataTables(xobjDataTables.Count - 1)
+        End Function
+        Public Function ExecuteForDataTableUnion(ByVal StoredProcedures As IEnumerable(Of ISqlServerStoredProcedure)) As DataTable Implements IMssqlServer.ExecuteForDataTableUnion
+            Dim xobjDataTable As New DataTable
+            For Each xobjTable As DataTable In ExecuteForDataTables(StoredProcedures)
+                xobjDataTable.Merge(xobjTable)
+            Next
+            Return xobjDataTable
+        End Function
+        Public Function ExecuteForDataTables(ByVal StoredProcedures As IEnumerable(Of ISqlServerStoredProcedure)) As DataTables Implements IMssqlServer.ExecuteForDataTables
+            ExecuteForDataTables = New DataTables
+            For Each xobjDataSet As DataSet In ExecuteForDataSets(StoredProcedures)
+                If Not xobjDataSet Is Nothing AndAlso xobjDataSet.Tables.Count >= 1 Then ExecuteForDataTables.Add(xobjDataSet.Tables(0))
+            Next
+        End Function
+        Public Function ExecuteForDataSets(ByVal StoredProcedures As IEnumerable(Of ISqlServerStoredProcedure)) As DataSets Implements IMssqlServer.ExecuteForDataSets
+            ExecuteForDataSets = New DataSets
+            For Each xobjStoredProcedure As ISqlServerStoredProcedure In StoredProcedures
+                ExecuteForDataSets.Add(ExecuteForDataSet(xobjStoredProcedure))
+            Next
+        End Function
+        ''' <summary>
+        ''' Adds the parameters that SQL Server declares for the procedure and returns their names.
+        ''' </summary>
+        Public Function AddStoredProcedureParams(ByRef StoredProcedure As ISqlServerStoredProcedure) As String() Implements IMssqlServer.AddStoredProcedureParams
+            Try
+                mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
+                mobjSQLConnection = mobjDBConnection
+                Dim xobjSQLCommand As New SqlCommand(StoredProcedure.Name, SQLConnect(mobjSQLConnection))
+                xobjSQLCommand.CommandType = CommandType.StoredProcedure
+                SqlCommandBuilder.DeriveParameters(xobjSQLCommand)
+                SQLDisConnect(mobjSQLConnection)
+                For Each xobjParameter As SqlParameter In xobjSQLCommand.Parameters
+                    StoredProcedure.Parameters.Add(xobjParameter.ParameterName, Nothing, xobjParameter.SqlDbType, xobjParameter.Size, xobjParameter.Direction)
+                Next
+                Return StoredProcedure.Parameters.KeyListOrdered
+            Catch ex As Exception
+                SQLDisConnect(mobjSQLConnection)
+                RaiseException(ex)
+            End Try
+        End Function
+#End Region
+
 #Region "    Methods based on standard datbase queries written in standard database query language "
         ''' <summary>
         ''' Runs a statement with no result. Under OLE DB, FoxPro gets the SET prelude, Access the
         ''' plain OLE path and MySQL the untransacted path. Informix, PostgreSQL and Sybase do
         ''' nothing.
         ''' </summary>
-        Public Sub Execute(ByVal Query As String)
+        Public Sub Execute(ByVal Query As String) Implements IMssqlServer.Execute
             Try
                 If Not mobjDBConnectConfig.Enabled Then
                     Throw New Exception("Connection disabled.")
@@ -375,7 +461,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' Returns the first table only, checking for at least one table. Any further ';'-separated
         ''' statements still execute, but their tables are discarded.
         ''' </summary>
-        Public Function ExecuteForDataTable(ByVal Query As String) As DataTable
+        Public Function ExecuteForDataTable(ByVal Query As String) As DataTable Implements IMssqlServer.ExecuteForDataTable
             Try
                 If Not mobjDBConnectConfig.Enabled Then
                     Throw New Exception("Connection disabled.")
@@ -453,7 +539,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' Returns all tables. For FoxPro, unlike ExecuteForDataTable, this runs the SET prelude
         ''' first.
         ''' </summary>
-        Public Function ExecuteForDataSet(ByVal Query As String) As DataSet
+        Public Function ExecuteForDataSet(ByVal Query As String) As DataSet Implements IMssqlServer.ExecuteForDataSet
             Try
                 If Not mobjDBConnectConfig.Enabled Then
                     Throw New Exception("Connection disabled.")
@@ -501,7 +587,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' other than INSERT, UPDATE and DELETE. Unhandled OLE DB products fall through and return
         ''' 0.
         ''' </summary>
-        Public Function ExecuteForRowsAffected(ByVal Query As String) As Integer
+        Public Function ExecuteForRowsAffected(ByVal Query As String) As Integer Implements IMssqlServer.ExecuteForRowsAffected
             Try
                 If Not mobjDBConnectConfig.Enabled Then
                     Throw New Exception("Connection disabled.")
@@ -544,7 +630,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' Returns what ExecuteScalar gives, unchanged. That is the first column of the first row,
         ''' Nothing when there are no rows, and DBNull for a NULL value.
         ''' </summary>
-        Public Function ExecuteForScalarValue(ByVal Query As String) As Object
+        Public Function ExecuteForScalarValue(ByVal Query As String) As Object Implements IMssqlServer.ExecuteForScalarValue
             Dim xobjReturnValue As Object
             Try
                 If Not mobjDBConnectConfig.Enabled Then
@@ -589,7 +675,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' Returns the key generated by Query, or 0 when none was generated. Unhandled OLE DB
         ''' products also return 0, so 0 cannot tell these cases apart.
         ''' </summary>
-        Public Function ExecuteForIdentity(ByVal Query As String) As Integer
+        Public Function ExecuteForIdentity(ByVal Query As String) As Integer Implements IMssqlServer.ExecuteForIdentity
             Try
                 If Not mobjDBConnectConfig.Enabled Then
                     Throw New Exception("Connection disabled.")
@@ -630,7 +716,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' This holds the return value of the last procedure call. See the notes on each procedure
         ''' path for when it is refreshed or left stale.
         ''' </summary>
-        Public ReadOnly Property Returned() As Object
+        Public ReadOnly Property Returned() As Object Implements IMssqlServer.Returned
             Get
                 Returned = mobjReturned
             End Get
@@ -639,7 +725,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ''' This stays Nothing until a SQL Server, Oracle or DB2 procedure call. FoxPro and Access
         ''' calls do not touch it.
         ''' </summary>
-        Public ReadOnly Property Outputs() As Objects.SprocOutputs
+        Public ReadOnly Property Outputs() As Objects.SprocOutputs Implements IMssqlServer.Outputs
             Get
                 Return mobjSprocOuts
             End Get
@@ -1236,13 +1322,13 @@ Namespace ValreRa.NetzFrame.Data.base
         Private Sub Query_MySQL_Execute(ByVal Query As String)
             Try
                 mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
-                mobjOLEConnection = mobjDBConnection
-                Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
-                Dim xobjOLECommand As New OleDbCommand(Query, xobjOLEConnection)
-                xobjOLECommand.ExecuteNonQuery()
-                OLEDisConnect(mobjOLEConnection)
+                mobjODBCConnection = mobjDBConnection
+                Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
+                Dim xobjODBCCommand As New OdbcCommand(Query, xobjODBCConnection)
+                xobjODBCCommand.ExecuteNonQuery()
+                ODBCDisConnect(mobjODBCConnection)
             Catch ex As Exception
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 RaiseException(ex)
             End Try
         End Sub
@@ -1328,25 +1414,25 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xintCount As Integer = 0
 
                 mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
-                mobjOLEConnection = mobjDBConnection
-                Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
+                mobjODBCConnection = mobjDBConnection
+                Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
                 Dim xobjDataSet As New DataSet
                 For Each xstrQuery As String In xstrQueries
                     Dim xobjDataTable As New DataTable
                     xobjDataTable.TableName = "Data Table " & (xintCount + 1).ToString
-                    Dim xobjOLECommand As New OleDbCommand(xstrQuery, xobjOLEConnection)
-                    Dim xobjOLEDataAdapter As New OleDbDataAdapter(xobjOLECommand)
-                    xobjOLEDataAdapter.Fill(xobjDataTable)
+                    Dim xobjODBCCommand As New OdbcCommand(xstrQuery, xobjODBCConnection)
+                    Dim xobjODBCDataAdapter As New OdbcDataAdapter(xobjODBCCommand)
+                    xobjODBCDataAdapter.Fill(xobjDataTable)
                     If Not xobjDataTable Is Nothing Then
                         xobjDataSet.Tables.Add(xobjDataTable)
                     End If
                     xintCount += 1
                 Next
 
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 Return xobjDataSet
             Catch ex As Exception
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 RaiseException(ex)
             End Try
         End Function
@@ -1396,14 +1482,14 @@ Namespace ValreRa.NetzFrame.Data.base
         Private Function Query_MySQL_ExecuteForRowsAffected(ByVal Query As String) As Integer
             Try
                 mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
-                mobjOLEConnection = mobjDBConnection
-                Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
-                Dim xobjOLECommand As New OleDbCommand(Query, xobjOLEConnection)
-                Dim xintRowsAffected As Integer = xobjOLECommand.ExecuteNonQuery
-                OLEDisConnect(mobjOLEConnection)
+                mobjODBCConnection = mobjDBConnection
+                Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
+                Dim xobjODBCCommand As New OdbcCommand(Query, xobjODBCConnection)
+                Dim xintRowsAffected As Integer = xobjODBCCommand.ExecuteNonQuery
+                ODBCDisConnect(mobjODBCConnection)
                 Return xintRowsAffected
             Catch ex As Exception
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 RaiseException(ex)
             End Try
         End Function
@@ -1465,8 +1551,7 @@ Namespace ValreRa.NetzFrame.Data.base
             End Try
         End Function
         ''' <summary>
-        ''' This is the only MySQL path that goes through ODBC. Every other MySQL path uses OLE DB,
-        ''' so the configured connection must be usable as both. No transaction is opened.
+        ''' Like the other MySQL paths, this goes through ODBC. No transaction is opened.
         ''' </summary>
         Private Function Query_MySQL_ExecuteForIdentity(ByVal Query As String) As Integer
             Try
@@ -1542,14 +1627,14 @@ Namespace ValreRa.NetzFrame.Data.base
         Private Function Query_MySQL_ExecuteForScalarValue(ByVal Query As String) As Object
             Try
                 mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
-                mobjOLEConnection = mobjDBConnection
-                Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
-                Dim xobjOLECommand As New OleDbCommand(Query, xobjOLEConnection)
-                Dim xobjOLEReturnValue As Object = xobjOLECommand.ExecuteScalar
-                OLEDisConnect(mobjOLEConnection)
-                Return xobjOLEReturnValue
+                mobjODBCConnection = mobjDBConnection
+                Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
+                Dim xobjODBCCommand As New OdbcCommand(Query, xobjODBCConnection)
+                Dim xobjODBCReturnValue As Object = xobjODBCCommand.ExecuteScalar
+                ODBCDisConnect(mobjODBCConnection)
+                Return xobjODBCReturnValue
             Catch ex As Exception
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 RaiseException(ex)
             End Try
         End Function
@@ -1634,37 +1719,41 @@ Namespace ValreRa.NetzFrame.Data.base
         Private Function MySQL_Open(ByVal StoredProcedure As Objects.MySQLStoredProcedure) As DataSet
             'REM runs embedded MySQL sprocs
             '===============================
-            Dim xobjOLETrx As OleDbTransaction
+            Dim xobjODBCTrx As OdbcTransaction
             Try
                 mobjDBConnection = New Connection(mobjDBConnectConfig, mobjConnections)
-                mobjOLEConnection = mobjDBConnection
+                mobjODBCConnection = mobjDBConnection
 
-                Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
-                xobjOLETrx = xobjOLEConnection.BeginTransaction
-                Dim xobjOLECommand As New OleDbCommand(StoredProcedure.Name, xobjOLEConnection, xobjOLETrx)
-                xobjOLECommand.CommandType = CommandType.StoredProcedure
+                Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
+                xobjODBCTrx = xobjODBCConnection.BeginTransaction
+                Dim xobjODBCCommand As New OdbcCommand(StoredProcedure.Name, xobjODBCConnection, xobjODBCTrx)
+                xobjODBCCommand.CommandType = CommandType.StoredProcedure
 
                 Dim xobjParam As Objects.MySQL_SprocParam
                 If Not StoredProcedure.Parameters Is Nothing Then
                     StoredProcedure.Parameters.GoTop()
                     Do While Not StoredProcedure.Parameters.EOC
                         xobjParam = StoredProcedure.NextParameter()
-                        xobjOLECommand.Parameters.Add(xobjParam.Name, xobjParam.MySQLType, xobjParam.Size).Value = xobjParam.Value
-                        xobjOLECommand.Parameters(xobjParam.Name).Direction = xobjParam.Direction
+                        ' ODBC takes the type from the value, as the OLE DB types do not apply to it.
+                        xobjODBCCommand.Parameters.AddWithValue(xobjParam.Name, xobjParam.Value).Size = xobjParam.Size
+                        xobjODBCCommand.Parameters(xobjParam.Name).Direction = xobjParam.Direction
                     Loop
                 End If
+                ' ODBC calls a procedure through its call escape, one marker per parameter in the
+                ' order they were added: "{call Name(?,?)}".
+                xobjODBCCommand.CommandText = "{call " & StoredProcedure.Name & "(" & Mid(Replace(Space(xobjODBCCommand.Parameters.Count), " ", ",?"), 2) & ")}"
 
-                Dim xobjOLEDataAdapter As New OleDbDataAdapter(xobjOLECommand)
+                Dim xobjODBCDataAdapter As New OdbcDataAdapter(xobjODBCCommand)
                 Dim xobjDataSet As New DataSet(StoredProcedure.Name)
 
-                xobjOLEDataAdapter.Fill(xobjDataSet)
-                xobjOLETrx.Commit()
-                OLEDisConnect(mobjOLEConnection)
+                xobjODBCDataAdapter.Fill(xobjDataSet)
+                xobjODBCTrx.Commit()
+                ODBCDisConnect(mobjODBCConnection)
 
                 mobjSprocOuts = New Objects.SprocOutputs()
-                Dim xobjEnum As IEnumerator = xobjOLECommand.Parameters.GetEnumerator
+                Dim xobjEnum As IEnumerator = xobjODBCCommand.Parameters.GetEnumerator
                 While xobjEnum.MoveNext
-                    Dim xobjParameter As OleDbParameter = xobjEnum.Current
+                    Dim xobjParameter As OdbcParameter = xobjEnum.Current
                     If xobjParameter.Direction = ParameterDirection.InputOutput Or _
                        xobjParameter.Direction = ParameterDirection.Output Then
                         mobjSprocOuts.Add(xobjParameter.ParameterName, xobjParameter.Value)
@@ -1675,10 +1764,10 @@ Namespace ValreRa.NetzFrame.Data.base
                 End While
                 Return xobjDataSet
             Catch ex As Exception
-                If Not xobjOLETrx Is Nothing Then
-                    xobjOLETrx.Rollback()
+                If Not xobjODBCTrx Is Nothing Then
+                    xobjODBCTrx.Rollback()
                 End If
-                OLEDisConnect(mobjOLEConnection)
+                ODBCDisConnect(mobjODBCConnection)
                 RaiseException(ex)
             End Try
         End Function

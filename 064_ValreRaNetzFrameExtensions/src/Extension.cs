@@ -10,7 +10,7 @@ using ControlExtension = System.Windows.Forms.ComboBox;
 
 namespace ValreRa.NetzFrame.Extensions
 {
-    public static class Extension
+    public static partial class Extension
     {
         public static void AddDistinct(this ControlExtension.ObjectCollection to, object o)
         {

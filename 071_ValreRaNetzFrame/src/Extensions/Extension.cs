@@ -1,6 +1,6 @@
 namespace ValreRa.NetzFrame.Extensions
 {
-    public static class Extension
+    public static partial class Extension
     {
         /// <summary>
         /// Returns a copy one element shorter; an index outside the array drops nothing, so the
