@@ -86,7 +86,11 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             Return WriteToDisk(mstrFileOrPathFileName)
         End Function
 
+        ''' <summary>
+        ''' A location (a folder ending in a path separator) gets the file's own name.
+        ''' </summary>
         Public Function WriteToDisk(ByVal PathFileName As String) As Boolean
+            If PathFileName.EndsWith("\") OrElse PathFileName.EndsWith("/") Then PathFileName &= FileName
             Dim lobjLines As New List(Of String)
             For Each lobjSection As DictionaryEntry In mobjSections
                 lobjLines.Add("[" & CStr(lobjSection.Key) & "]")

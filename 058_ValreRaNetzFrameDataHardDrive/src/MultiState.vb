@@ -43,7 +43,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         Default Public Property State(ByVal Index As String) As State
             Get
                 Try
-                    Dim objN As Neuron = CType(mobjCortex(Index), Neuron)
+                    Dim objN As Neuron = mobjCortex.Item(Index)
                     If objN Is Nothing Then
                         Dim objState As State
                         ' "Client" selects the default state file. Any other name gets its own
@@ -93,7 +93,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                     ' Unlike the indexer, this does not create the state. An unknown index raises
                     ' instead.
                     If mobjCortex.ObExists(Index) Then
-                        Return CType(mobjCortex(Index).Ob, State).Changed
+                        Return CType(mobjCortex.Item(Index).Ob, State).Changed
                     Else
                         Throw New Exception("Index does not exist.")
                     End If
@@ -104,7 +104,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             Set(ByVal Value As Boolean)
                 Try
                     If mobjCortex.ObExists(Index) Then
-                        CType(mobjCortex(Index).Ob, State).Changed = Value
+                        CType(mobjCortex.Item(Index).Ob, State).Changed = Value
                     Else
                         Throw New Exception("Index does not exist.")
                     End If

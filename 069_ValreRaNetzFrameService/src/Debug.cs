@@ -40,10 +40,10 @@ namespace ValreRa.NetzFrame.Service
             mDebugLogFolder = Local.NetzFolderLocation + @"Logs";
 
             // Check if the folder exists
-            if (!Folder.Exists(mDebugLogFolder))
+            if (!new Folder().Exists(mDebugLogFolder))
 
                 // Create the folder
-                Folder.Create(mDebugLogFolder);
+                new Folder().Create(mDebugLogFolder);
 
             // Create the thread
             mThread = new Thread(Looper);
