@@ -15,6 +15,18 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
 
         public static event VoidStringStringParamEventHandler AppSettingsPairFound;
 
+        /// <summary>
+        /// The settings as Write left them. Read from the opened configuration, since Mono's
+        /// RefreshSection does not reload ConfigurationManager.AppSettings.
+        /// </summary>
+        private static System.Collections.Specialized.NameValueCollection AppSettings {
+            get {
+                var settings = new System.Collections.Specialized.NameValueCollection();
+                foreach (KeyValueConfigurationElement e in config.AppSettings.Settings) settings.Add(e.Key, e.Value);
+                return settings;
+            }
+        }
+
         public static void Write(string key, string value, bool encrypt) {
             // A null key selects the default key of AlgorithmForText.
             if (encrypt) value = AlgorithmForText.Encrypt(value, null);
@@ -42,23 +54,21 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
 
             // Only modified sections are saved to the file.
             config.Save(ConfigurationSaveMode.Modified);
-            // Without the refresh, ReadConfig would keep returning cached values from before the
-            // save.
             ConfigurationManager.RefreshSection("appSettings");
         }
 
         public static string ReadConfig(string key) {
-            return ConfigurationManager.AppSettings[key];
+            return AppSettings[key];
         }
 
         public static string ReadConfig(string key, bool isEncrypted) {
-            string value = ConfigurationManager.AppSettings[key];
+            string value = AppSettings[key];
             // Null from a missing key goes to Decrypt as-is when isEncrypted is true.
             return isEncrypted ? AlgorithmForText.Decrypt(value, null) : value;
         }
 
         public static string ReadConfig(string key, bool isEncrypted, string privateKey) {
-            string value = ConfigurationManager.AppSettings[key];
+            string value = AppSettings[key];
             if (privateKey != null)
                 return isEncrypted ? AlgorithmForText.Decrypt(value, privateKey) : value;
 
@@ -70,8 +80,8 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
         /// key, so an empty section never throws.
         /// </summary>
         public static void FindAppConfigPairs(bool valueIsEncrypted) {
-            var appSettings = ConfigurationManager.AppSettings;
-            string[] array1 = ConfigurationManager.AppSettings.AllKeys;
+            var appSettings = AppSettings;
+            string[] array1 = AppSettings.AllKeys;
             foreach (string s in array1)
                 if (AppSettingsPairFound != null)
                     AppSettingsPairFound(s,
@@ -86,8 +96,8 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
         /// A null privateKey falls back to the default key, matching the single-key overload.
         /// </summary>
         public static void FindAppConfigPairs(bool valueIsEncrypted, string privateKey) {
-            var appSettings = ConfigurationManager.AppSettings;
-            string[] array1 = ConfigurationManager.AppSettings.AllKeys;
+            var appSettings = AppSettings;
+            string[] array1 = AppSettings.AllKeys;
             foreach (string s in array1)
                 if (AppSettingsPairFound != null)
                     if (privateKey != null)

@@ -86,3 +86,72 @@ Public Class SettingsFileTests
     End Sub
 
 End Class
+
+Public Class WWDConnectionsTests
+
+    ''' <summary>The connections are read from and written to the folder of the Assembly.Local library.</summary>
+    Private ReadOnly mstrLocation As String = ValreRa.NetzFrame.Assembly.Local.Location
+
+    Private Function NewKey() As String
+        Return "T" & Guid.NewGuid.ToString("N").Substring(0, 8)
+    End Function
+
+    <Fact> Public Sub SavedConnectionsLoadBackForTheActiveKeys()
+        Dim lstrKey As String = NewKey()
+        Dim lobjState As New HardDrive.State(NewFolder())
+        Dim c As New WWDConnections(mstrLocation, lobjState)
+        c.Add(lstrKey, "db.local", "Sales", "sa", "pw")
+        c.WriteToDisk()
+        Assert.Contains("Server=db.local", File.ReadAllText(mstrLocation & lstrKey & ".wwd.ini"))
+        Dim lobjSaved As New HardDrive.State(mstrLocation)
+        Assert.Contains(lstrKey, lobjSaved("ActiveWWDConnections"))
+
+        Dim again As New WWDConnections(mstrLocation, lobjSaved)
+        Assert.Equal("Sales", again.Database(lstrKey))
+        Assert.Equal("sa", again.UserName(lstrKey))
+        Dim r As DBConnectConfigReturn = again(lstrKey)
+        Assert.Equal(ErrorType.None, r.WWDKeyError)
+        Assert.Equal("db.local", r.DBConnectConfig.Server)
+        File.Delete(mstrLocation & lstrKey & ".wwd.ini")
+    End Sub
+
+    <Fact> Public Sub KeysAreLoadedOnlyWhenActiveAndTheirFileIsThere()
+        Dim lstrKey As String = NewKey(), lstrGone As String = NewKey()
+        Dim lobjState As New HardDrive.State(NewFolder())
+        lobjState.Str("ActiveWWDConnections", lstrGone) = "*"
+        Dim c As New WWDConnections(mstrLocation, lobjState)
+        Assert.Empty(CType(lobjState, HardDrive.Extended)("ActiveWWDConnections"))
+        Assert.Equal(ErrorType.NoWWDFileFound, c(lstrKey).WWDKeyError)
+
+        Dim lobjFile As HardDrive.DBConnectConfig = New HardDrive.DbConnectInitZFile(mstrLocation & lstrKey & ".wwd.ini")
+        lobjFile.Server = "db.local"
+        lobjFile.WriteToDisk()
+        Assert.Equal(ErrorType.NoWWDKeyFound, c(lstrKey).WWDKeyError)
+        Assert.Null(c(lstrKey).DBConnectConfig)
+        Assert.Equal("db.local", c(lstrKey, True).DBConnectConfig.Server)
+        Assert.Equal("db.local", c.Server(lstrKey))
+        File.Delete(mstrLocation & lstrKey & ".wwd.ini")
+    End Sub
+
+    <Fact> Public Sub PasswordsAreDecryptedInMemoryOnlyOnce()
+        Dim lstrKey As String = NewKey()
+        Dim lobjFile As New HardDrive.DbConnectInitZFile(mstrLocation & lstrKey & ".wwd.ini")
+        CType(lobjFile, HardDrive.IDbConnectConfig).Server = "db.local"
+        CType(lobjFile, HardDrive.IDbConnectConfig).Password(True) = "pw"
+        lobjFile.WriteToDisk()
+        Dim lobjState As New HardDrive.State(NewFolder())
+        lobjState.Str("ActiveWWDConnections", lstrKey) = "*"
+
+        Dim c As New WWDConnections(mstrLocation, lobjState)
+        Dim lstrStored As String = c.Password(lstrKey)
+        Assert.NotEqual("pw", lstrStored)
+        c.DeCryptPasswordsInMemory()
+        c.DeCryptPasswordsInMemory()
+        Assert.Equal("pw", c.Password(lstrKey))
+        c.EnCryptPasswordsInMemory()
+        Assert.Equal("pw", CType(c(lstrKey).DBConnectConfig, HardDrive.IDbConnectConfig).Password(True))
+        Assert.NotEqual("pw", c.Password(lstrKey))
+        File.Delete(mstrLocation & lstrKey & ".wwd.ini")
+    End Sub
+
+End Class
