@@ -149,12 +149,11 @@ Imports ValreRa.NetzFrame.Syztem
 				strDes = " Description:" & objErr.ErrorText
 				strTmp = objErr.ToString
 				strNumber = str1 + str2 + strNumber + strDes + strTmp
+				sbErrors.Append(strNumber + vbNewLine)
 			Next
 		End If
 		Dim strTest As String
 		strTest = strNumber
-
-		sbErrors.Append(strTest + vbNewLine)
 
 		sbAll.Append(sbErrors)
 
