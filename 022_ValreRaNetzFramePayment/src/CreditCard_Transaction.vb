@@ -568,7 +568,7 @@ Public Class CreditCard_Transaction
                 Return Result
             End If
 
-            If Me.mobjStringZ.IsAllLetters(Input) Then
+            If Me.mobjStringZ.IsAllLetters(Input.Replace(" ", "")) Then
                 ' ToLower makes the match case-insensitive, so "VISA" and "Visa" both map to Visa.
                 Select Case Input.ToLower()
                     Case "visa"

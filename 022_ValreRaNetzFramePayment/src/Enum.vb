@@ -7,6 +7,8 @@ Imports ValreRa.NetzFrame.Data
     AlbeMex
     WebzDesk
     NewProduct
+    ServerWWD
+    WebzDeveloper
 End Enum
 <Serializable()> Public Enum CreditCardType
     Null
