@@ -6,6 +6,7 @@ using System.ServiceProcess;
 using System.Threading;
 using ValreRa.NetzFrame;
 using ValreRa.NetzFrame.Comm;
+using ValreRa.NetzFrame.Containers;
 using ValreRa.NetzFrame.Data.@base.Objects;
 using ValreRa.NetzFrame.Data.HardDrive;
 using ValreRa.NetzFrame.Events;
@@ -133,6 +134,30 @@ namespace ValreRa.Tests
             try { Manager.Open(3); }
             finally { Manager.AttachService -= attach; }
             Assert.Equal(new byte[] { 1, 2, 3 }, asked);
+        }
+    }
+
+    public class ContainerTests
+    {
+        [Fact]
+        public void MultiMapKeepsEveryValueOfAKey()
+        {
+            var map = new MultiMap<string, int>();
+            Assert.True(map.Add("a", 1));
+            map.Add("a", 2);
+            map.Add("b", 3);
+            Assert.Equal(new[] { 1, 2 }, map.GetList("a"));
+            Assert.Equal(2, map.GetValue("a", v => v > 1));
+            Assert.Equal(0, map.GetValue("z", v => true));
+            Assert.Empty(map.GetList("a", v => v > 5));
+            Assert.Null(map.GetList("z", v => true));
+            bool removed;
+            Assert.Equal(new[] { 1, 2 }, map.Remove("a", out removed));
+            Assert.True(removed);
+            Assert.Null(map.Remove("a", out removed));
+            Assert.False(removed);
+            Assert.Equal(new[] { "b" }, map.GetKeys());
+            Assert.Equal(new List<string> { "b" }, map.GetKeys2());
         }
     }
 }
