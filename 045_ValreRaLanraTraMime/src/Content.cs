@@ -1,9 +1,10 @@
 using System.Net.Mime;
 using System.Web;
-using ValreRa.LanraTra.Data;
-using ValreRa.LanraTra.Data.@base;
-using ValreRa.LanraTra.Data.@base.Objects;
+using ValreRa.NetzFrame.Data;
+using ValreRa.NetzFrame.Data.@base;
+using ValreRa.NetzFrame.Data.@base.Objects;
 using ValreRa.LanraTra.Desk.Controls;
+using ValreRa.NetzFrame.Desk.Controls;
 
 namespace ValreRa.LanraTra.Mime
 {
@@ -19,7 +20,7 @@ namespace ValreRa.LanraTra.Mime
         {
             // On error the text becomes "Error", which then reaches the ContentType constructor in
             // TypeDb.
-            mText = hasError ? "Error" : sprocOuts.Value["@Text"].ToString();
+            mText = hasError ? "Error" : sprocOuts["@Text"].ToString();
         }
         /// <summary>
         /// Returns the type of the file passed to the method.
@@ -56,8 +57,8 @@ namespace ValreRa.LanraTra.Mime
                 mServer.AddStoredProcedureParams(ref msproc);
             }
             // The split happens at the rightmost '.', so for "a.tar.gz" the suffix is "gz".
-            StringZz.Split(StringZz.SplitMode.Right, '.', ref pathFileName, ref suffix);
-            msproc.Parameters.Value["@Suffix"].Value = suffix;
+            StringZz.Split(StringZz.SplitMode.Right, '.', ref pathFileName, out suffix);
+            msproc.Parameters["@Suffix"].Value = suffix;
             mServer.Execute(msproc);
 
             // mText is static and set only by the Results handler, so this returns whatever that

@@ -75,6 +75,10 @@ namespace ValreRa.NetzFrame.Data.@base
         Objects.ISqlServerStoredProcedure Insert(IMssqlServer sqLserver);
         Objects.ISqlServerStoredProcedure Update(IMssqlServer sqLserver);
         Objects.ISqlServerStoredProcedure Delete(IMssqlServer sqLserver);
+        /// <summary>
+        /// Builds the named procedure with the entity's current values; the four above call it.
+        /// </summary>
+        void GetSproc(ref IMssqlServer sqLserver, string sprocName, ref Objects.ISqlServerStoredProcedure sproc);
     }
 
     [CLSCompliant(false)]

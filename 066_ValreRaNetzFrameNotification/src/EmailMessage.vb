@@ -23,6 +23,9 @@ Partial Public NotInheritable Class EmailMessage
     Draft = 4
     FollowUp = 5
     Sent = 6
+    ' The names that Email2 gives to a message being sent and to one received.
+    Start = Outgoing
+    Receive = Incoming
   End Enum
   Private menumOperationStatus As OperationStatus = OperationStatus.None
   Private mstrAddressTo As String = String.Empty
@@ -586,7 +589,7 @@ Partial Public NotInheritable Class EmailMessage
         ' while an empty part in the middle leaves ";;".
         Return lamstr.ToString().TrimEnd(";")
       End If
-      Dim lamchk = Validation.Check.EmailAddress(s)
+      Dim lamchk = New Validation.Check().EmailAddress(s)
       If lamchk.succeeded Then Return s
       If s.IndexOf("<", StringComparison.Ordinal) > -1 Then
         Return s.ToString().Replace("<Post@>", "").Split("<")(1).Replace(">", "").Replace("""", "").Trim() 'http://stackoverflow.com/questions/4205990/regex-replace-free-text-email-addresses-from-a-string
@@ -852,10 +855,10 @@ Partial Public NotInheritable Class EmailMessage
       mobjCredentials = New Net.NetworkCredential(mstrUserName, mstrPassword)
     End Sub
 
-    Public Sub AddCredentials(pUserName As String, pPassword As String, pPasswordIsEncrypted As Boolean)
+    Public Sub AddCredentials(pUserName As String, pPassword As String, encrypted As Boolean)
       mstrUserName = pUserName
       mstrPassword = pPassword
-      mbooPasswordIsEncrypted = pPasswordIsEncrypted
+      mbooPasswordIsEncrypted = encrypted
       ' IIf evaluates both arguments, so Decrypt runs on the password even when it is not marked
       ' encrypted.
       Dim lampw As String = IIf(mbooPasswordIsEncrypted, Encryption.AlgorithmForText.Decrypt(mstrPassword, Nothing), mstrPassword)

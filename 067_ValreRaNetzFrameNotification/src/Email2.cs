@@ -9,6 +9,7 @@ namespace ValreRa.NetzFrame.Notification
     using System.Net;
     using System.Net.Mail;
     using Desk.Controls;
+    using LanraTra.Desk.Controls;
     using Exceptions;
     using Extensions;
     using LumiSoft.Net;
@@ -181,7 +182,7 @@ namespace ValreRa.NetzFrame.Notification
                 // supply one if the location lacks a trailing separator.
                 cFileFolder = Local.NetzFolderLocation + fileFolder;
             }
-            if (!Folder.Exists(cFileFolder)) Folder.Create(cFileFolder);
+            if (!new Folder().Exists(cFileFolder)) new Folder().Create(cFileFolder);
         }
 
         private void Test()
@@ -324,9 +325,9 @@ namespace ValreRa.NetzFrame.Notification
 
         private static bool SprocHasError(ref SprocOutputs sprocOuts, out string errorMessage)
         {
-            if ((bool)sprocOuts.Value("@HasError"))
+            if ((bool)sprocOuts["@HasError"])
             {
-                errorMessage = (string)sprocOuts.Value("@ErrorMessage");
+                errorMessage = (string)sprocOuts["@ErrorMessage"];
                 Debug.WriteLine("Stored procedure error message: " + errorMessage);
 
                 return true;
