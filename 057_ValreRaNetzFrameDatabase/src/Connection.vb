@@ -358,11 +358,11 @@ Namespace ValreRa.NetzFrame.Data.base
 
             Try
 
-                Dim ConnStr As New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
+                mobjConnectionString = New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
 
                 Try
 
-                    mobjSQLConnection = New SqlConnection(ConnStr.Iz)
+                    mobjSQLConnection = New SqlConnection(mobjConnectionString.Iz)
                     mobjSQLConnection.Open()
 
                 Catch ex As SqlClient.SqlException
@@ -417,11 +417,11 @@ Namespace ValreRa.NetzFrame.Data.base
                 End If
             End If
             Try
-                Dim ConnStr As New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
+                mobjConnectionString = New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
 
                 Try
 
-                    mobjOLEConnection = New OleDb.OleDbConnection(ConnStr.Iz)
+                    mobjOLEConnection = New OleDb.OleDbConnection(mobjConnectionString.Iz)
                     mobjOLEConnection.Open()
 
                 Catch ex As OleDb.OleDbException
@@ -478,11 +478,11 @@ Namespace ValreRa.NetzFrame.Data.base
 
             Try
 
-                Dim ConnStr As New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
+                mobjConnectionString = New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
 
                 Try
 
-                    mobjORACLEConnection = New System.Data.OracleClient.OracleConnection(ConnStr.Iz)
+                    mobjORACLEConnection = New System.Data.OracleClient.OracleConnection(mobjConnectionString.Iz)
                     mobjORACLEConnection.Open()
 
                 Catch ex As OracleClient.OracleException
@@ -525,11 +525,11 @@ Namespace ValreRa.NetzFrame.Data.base
 
             Try
 
-                Dim ConnStr As New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
+                mobjConnectionString = New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections)
 
                 Try
 
-                    mobjDB2Connection = New IBM.Data.DB2.DB2Connection(ConnStr.Iz)
+                    mobjDB2Connection = New IBM.Data.DB2.DB2Connection(mobjConnectionString.Iz)
                     mobjDB2Connection.Open()
 
                 Catch ex As IBM.Data.DB2.DB2Exception
@@ -589,11 +589,11 @@ Namespace ValreRa.NetzFrame.Data.base
 
                 ' ODBC is the only provider that passes True as the third ConnectionString
                 ' argument.
-                Dim ConnStr As New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections, True)
+                mobjConnectionString = New ConnectionString(mobjDBConnectConfig, mobjAvailableConnections, True)
 
                 Try
 
-                    mobjODBCConnection = New Odbc.OdbcConnection(ConnStr.Iz)
+                    mobjODBCConnection = New Odbc.OdbcConnection(mobjConnectionString.Iz)
                     mobjODBCConnection.Open()
 
                 Catch ex As Odbc.OdbcException

@@ -33,9 +33,10 @@ Public Class DatabaseTests
         Return lobjConfig
     End Function
 
-    Private Function NewServer(ByVal Config As DBConnectConfig) As Server
+    Private Function NewServer(ByVal Config As DBConnectConfig, Optional ByVal WithoutTemplate As String = Nothing) As Server
         Dim lobjConnections As New InitZFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValreRa.NetzFrame.Data.base.ini"), False)
         lobjConnections.Open()
+        If WithoutTemplate IsNot Nothing Then lobjConnections.Delete("ODBC_Connection_Strings", WithoutTemplate)
         Dim lobjServer As New Server(Config, lobjConnections)
         AddHandler lobjServer.Exception, Sub(ex) mcolErrors.Add(ex.Message)
         AddHandler lobjServer.ExceptionMessage, Sub(m, t) mcolErrors.Add(t.ToString & ": " & m)
@@ -76,6 +77,11 @@ Public Class DatabaseTests
         lobjServer = NewServer(Settings(True, "wrong"))
         Assert.False(lobjServer.CanConnect)
         Assert.StartsWith("AlertOnly: ERROR [28000]", mcolErrors(0))
+
+        mcolErrors.Clear()
+        lobjServer = NewServer(Settings(True, "valrera"), "MySQL Server")
+        Assert.False(lobjServer.CanConnect)
+        Assert.Equal("No connection string.", mcolErrors(0))
     End Sub
 
 End Class
