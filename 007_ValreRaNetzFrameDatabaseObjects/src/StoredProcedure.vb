@@ -201,6 +201,15 @@ End Class
 <Serializable()> Public Class SprocParams : Inherits ValreRa.NetzFrame.Data.Memory.Cortex
     Implements SQLServerParams, OracleParams, DB2Params, MySQLParams, FoxProParams, AccessParams, ISqlServerParams
 
+    ''' <summary>
+    ''' The parameters are walked in the order of their keys. The engines that bind parameters by
+    ''' position key them by their position, written with four digits so that this order is the
+    ''' order in which they were added.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New(SortType.Ascending)
+    End Sub
+
 #Region " Interface Implementation[ SQLServerParams, OracleParams, DB2Params, MySQLParams, FoxProParams, AccessParams ]"
     Private Sub GoTop1() Implements ISqlServerParams.GoTop, SQLServerParams.GoTop, OracleParams.GoTop, DB2Params.GoTop, MySQLParams.GoTop, FoxProParams.GoTop, AccessParams.GoTop
         MyBase.GoTop()
@@ -231,7 +240,7 @@ End Class
         o.OracleType = OracleType
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Count.ToString("D4"), o)
     End Sub
     Private Sub ADD(ByVal Name As String, ByVal Value As Object, ByVal DB2Type As IBM.Data.DB2.DB2Type, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements DB2Params.Add
         Dim o As New DB2_SprocParam
@@ -240,7 +249,7 @@ End Class
         o.DB2Type = DB2Type
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Count.ToString("D4"), o)
     End Sub
     ''' <summary>
     ''' The three OleDb-based adders need distinct names because their parameter lists are
@@ -253,7 +262,7 @@ End Class
         o.MySQLType = MySQLType
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Count.ToString("D4"), o)
     End Sub
     Private Sub AddFoxPro(ByVal Name As String, ByVal Value As Object, ByVal FoxProType As System.Data.OleDb.OleDbType, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements FoxProParams.Add
         Dim o As New FoxPro_SprocParam
@@ -262,7 +271,7 @@ End Class
         o.FoxProType = FoxProType
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Count.ToString("D4"), o)
     End Sub
     Private Sub AddAccess(ByVal Name As String, ByVal Value As Object, ByVal AccessType As System.Data.OleDb.OleDbType, ByVal Size As Integer, ByVal ParameterDirection As System.Data.ParameterDirection) Implements AccessParams.Add
         Dim o As New Access_SprocParam
@@ -271,7 +280,7 @@ End Class
         o.AccessType = AccessType
         o.Size = Size
         o.Direction = ParameterDirection
-        MyBase.Add(o)
+        MyBase.Add(Count.ToString("D4"), o)
     End Sub
 
     ''' <summary>

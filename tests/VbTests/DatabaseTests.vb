@@ -57,10 +57,11 @@ Public Class DatabaseTests
         Assert.Equal(2L, CLng(lobjRows.Rows(1)("N")))
         Assert.Equal(3L, CLng(lobjServer.ExecuteForScalarValue("SELECT COUNT(*) FROM Item")))
 
-        lobjServer.Execute("CREATE OR REPLACE PROCEDURE ItemsNamed(IN pName VARCHAR(20), IN pFrom INT) SELECT Id, Name FROM Item WHERE Name = pName AND Id >= pFrom ORDER BY Id")
+        lobjServer.Execute("CREATE OR REPLACE PROCEDURE ItemsNamed(IN pName VARCHAR(20), IN pFrom INT, IN pTo INT) SELECT Id, Name FROM Item WHERE Name = pName AND Id BETWEEN pFrom AND pTo ORDER BY Id")
         Dim lobjProcedure As MySQLStoredProcedure = New StoredProcedure("ItemsNamed")
         lobjProcedure.Parameters.Add("pName", "NUT", OleDbType.VarChar, 20, ParameterDirection.Input)
         lobjProcedure.Parameters.Add("pFrom", lintFirst + 2, OleDbType.Integer, 4, ParameterDirection.Input)
+        lobjProcedure.Parameters.Add("pTo", lintFirst + 9, OleDbType.Integer, 4, ParameterDirection.Input)
         lobjRows = lobjServer.ExecuteForDataTable(CType(lobjProcedure, StoredProcedure))
         Assert.Equal(1, lobjRows.Rows.Count)
         Assert.Equal(lintFirst + 2, CInt(lobjRows.Rows(0)("Id")))
