@@ -12,4 +12,6 @@ Public Enum ProtocolType As Integer
     Null = 0
     HTTP = 1
     HTTPS = 2
+    ' The name that the PayDesk and error report clients give to the SSL channel on port 443.
+    TCP = HTTPS
 End Enum

@@ -21,58 +21,57 @@ Imports ValreRa.NetzFrame.Syztem
 
 Public Class Proxy
   Inherits NetzFrame.Data.Remoting.Client.Proxy
-  Implements [Interface].StoredProcedureProxy
-  Implements [Interface].QueryProxy
-  Implements [Interface].DataDeskFileProxy
-  Implements NetzFrame.Syztem.Extended
+  Implements StoredProcedureProxy
+  Implements QueryProxy
+  Implements DataDeskFileProxy
+  Implements Extended
 
 
 #Region " Event "
 
 
   Public Event Exception2(ByVal Message As String, ByVal ExceptionType As ExceptionType)
-  Public Event Exception(ByVal ex As Exception)
-  Public Event Message(ByVal What As String)
 
 
 #Region " Interface.StoredProcedureProxy Events "
 
 
   ''' <summary>
-  ''' The two interfaces declare events with the same names. Separate private events keep
-  ''' StoredProcedureProxy subscribers apart from DataDeskFileProxy subscribers, and callers reach
-  ''' them through the interface.
+  ''' The two interfaces declare events with the same names. Separate events keep
+  ''' StoredProcedureProxy subscribers apart from DataDeskFileProxy subscribers: the stored
+  ''' procedure ones are public, for callers that hold the Proxy itself, and the desk file ones are
+  ''' reached through their interface.
   ''' </summary>
-  Private Event Print2(ByVal This As NetzFrame.Data.base.Objects.PrintMessage) Implements [Interface].StoredProcedureProxy.Print
+  Public Event Print(ByVal This As NetzFrame.Data.base.Objects.PrintMessage) Implements StoredProcedureProxy.Print
 
-  Private Event StoredProcedureReturn2(ByVal RtnSprocReturned As Object) Implements [Interface].StoredProcedureProxy.StoredProcedureReturn
+  Public Event StoredProcedureReturn(ByVal RtnSprocReturned As Object) Implements StoredProcedureProxy.StoredProcedureReturn
 
-  Private Event StoredProcedureOutputs2(ByVal RtnSprocOutputs As NetzFrame.Data.base.Objects.SprocOutputs) Implements [Interface].StoredProcedureProxy.StoredProcedureOutputs
+  Public Event StoredProcedureOutputs(ByVal RtnSprocOutputs As NetzFrame.Data.base.Objects.SprocOutputs) Implements StoredProcedureProxy.StoredProcedureOutputs
 
 
 #End Region
 #Region " Interface.DataDeskFileProxy Events "
 
 
-  Private Event ScalarValueReturn(ByVal This As Object) Implements [Interface].DataDeskFileProxy.ScalarValueReturn
+  Private Event ScalarValueReturn(ByVal This As Object) Implements DataDeskFileProxy.ScalarValueReturn
 
-  Private Event DataTableReturn(ByVal This As System.Data.DataTable) Implements [Interface].DataDeskFileProxy.DataTableReturn
+  Private Event DataTableReturn(ByVal This As System.Data.DataTable) Implements DataDeskFileProxy.DataTableReturn
 
-  Private Event DataSetReturn(ByVal This As System.Data.DataSet) Implements [Interface].DataDeskFileProxy.DataSetReturn
+  Private Event DataSetReturn(ByVal This As System.Data.DataSet) Implements DataDeskFileProxy.DataSetReturn
 
-  Private Event IdentityReturn(ByVal This As Integer) Implements [Interface].DataDeskFileProxy.IdentityReturn
+  Private Event IdentityReturn(ByVal This As Integer) Implements DataDeskFileProxy.IdentityReturn
 
-  Private Event RowsAffectedReturn(ByVal This As Integer) Implements [Interface].DataDeskFileProxy.RowsAffectedReturn
+  Private Event RowsAffectedReturn(ByVal This As Integer) Implements DataDeskFileProxy.RowsAffectedReturn
 
-  Private Event BeginExecute() Implements [Interface].DataDeskFileProxy.BeginExecute
+  Private Event BeginExecute() Implements DataDeskFileProxy.BeginExecute
 
-  Private Event StoredProcedureReturn(ByVal This As Object) Implements [Interface].DataDeskFileProxy.StoredProcedureReturn
+  Private Event StoredProcedureReturn2(ByVal This As Object) Implements DataDeskFileProxy.StoredProcedureReturn
 
-  Private Event StoredProcedureOutputs(ByVal This As NetzFrame.Data.base.Objects.SprocOutputs) Implements [Interface].DataDeskFileProxy.StoredProcedureOutputs
+  Private Event StoredProcedureOutputs2(ByVal This As NetzFrame.Data.base.Objects.SprocOutputs) Implements DataDeskFileProxy.StoredProcedureOutputs
 
-  Private Event Print(ByVal This As NetzFrame.Data.base.Objects.PrintMessage) Implements [Interface].DataDeskFileProxy.Print
+  Private Event Print2(ByVal This As NetzFrame.Data.base.Objects.PrintMessage) Implements DataDeskFileProxy.Print
 
-  Private Event EndExecute() Implements [Interface].DataDeskFileProxy.EndExecute
+  Private Event EndExecute() Implements DataDeskFileProxy.EndExecute
 
 
 #End Region
@@ -170,7 +169,7 @@ Public Class Proxy
         End Select
 
         If Not mbooConfigError Then
-          MyBase.Configure(NetzFrame.Data.Remoting.Client.ProxyType.Remoting, mobReturns)
+          MyBase.Configure(NetzFrame.Data.Remoting.Client.ProxyType.Remoting, DirectCast(mobReturns, NetzFrame.Data.Remoting.ChannelConfig))
         End If
       Else
         Me.mbooConfigError = True
@@ -268,30 +267,30 @@ Public Class Proxy
   ''' Received event. Outputs are raised before the return value, and either one is skipped when
   ''' Nothing.
   ''' </summary>
-  Private Sub Execute(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) Implements [Interface].StoredProcedureProxy.Execute
+  Public Sub Execute(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) Implements StoredProcedureProxy.Execute
     Try
       Dim objStoredProcedureReturns As AlbeMex.User.Com.StoredProcedureReturns
       objStoredProcedureReturns = Me.mobjRemoServer.Execute(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
       If Not objStoredProcedureReturns.RtnSprocOutputs Is Nothing Then
-        RaiseEvent StoredProcedureOutputs2(objStoredProcedureReturns.RtnSprocOutputs)
+        RaiseEvent StoredProcedureOutputs(objStoredProcedureReturns.RtnSprocOutputs)
       End If
       If Not objStoredProcedureReturns.RtnSprocReturned Is Nothing Then
-        RaiseEvent StoredProcedureReturn2(objStoredProcedureReturns.RtnSprocReturned)
+        RaiseEvent StoredProcedureReturn(objStoredProcedureReturns.RtnSprocReturned)
       End If
     Catch ex As Exception
       Me.mobjMessageCatcher.Listen(ex.Message)
     End Try
   End Sub
 
-  Private Function ExecuteForDataTable(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) As System.Data.DataTable Implements [Interface].StoredProcedureProxy.ExecuteForDataTable
+  Private Function ExecuteForDataTable(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) As System.Data.DataTable Implements StoredProcedureProxy.ExecuteForDataTable
     Try
       Dim StoredProcedureReturnsWithDataTable As AlbeMex.User.Com.StoredProcedureReturnsWithDataTable
       StoredProcedureReturnsWithDataTable = Me.mobjRemoServer.ExecuteForDataTable(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
       If Not StoredProcedureReturnsWithDataTable.RtnSprocOutputs Is Nothing Then
-        RaiseEvent StoredProcedureOutputs2(StoredProcedureReturnsWithDataTable.RtnSprocOutputs)
+        RaiseEvent StoredProcedureOutputs(StoredProcedureReturnsWithDataTable.RtnSprocOutputs)
       End If
       If Not StoredProcedureReturnsWithDataTable.RtnSprocReturned Is Nothing Then
-        RaiseEvent StoredProcedureReturn2(StoredProcedureReturnsWithDataTable.RtnSprocReturned)
+        RaiseEvent StoredProcedureReturn(StoredProcedureReturnsWithDataTable.RtnSprocReturned)
       End If
       Return StoredProcedureReturnsWithDataTable.RtnDataTable
     Catch ex As Exception
@@ -301,15 +300,15 @@ Public Class Proxy
     End Try
   End Function
 
-  Private Function ExecuteForDataSet(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) As System.Data.DataSet Implements [Interface].StoredProcedureProxy.ExecuteForDataSet
+  Private Function ExecuteForDataSet(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) As System.Data.DataSet Implements StoredProcedureProxy.ExecuteForDataSet
     Try
       Dim StoredProcedureReturnsWithDataSet As AlbeMex.User.Com.StoredProcedureReturnsWithDataSet
       StoredProcedureReturnsWithDataSet = Me.mobjRemoServer.ExecuteForDataSet(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
       If Not StoredProcedureReturnsWithDataSet.RtnSprocOutputs Is Nothing Then
-        RaiseEvent StoredProcedureOutputs2(StoredProcedureReturnsWithDataSet.RtnSprocOutputs)
+        RaiseEvent StoredProcedureOutputs(StoredProcedureReturnsWithDataSet.RtnSprocOutputs)
       End If
       If Not StoredProcedureReturnsWithDataSet.RtnSprocReturned Is Nothing Then
-        RaiseEvent StoredProcedureReturn2(StoredProcedureReturnsWithDataSet.RtnSprocReturned)
+        RaiseEvent StoredProcedureReturn(StoredProcedureReturnsWithDataSet.RtnSprocReturned)
       End If
       Return StoredProcedureReturnsWithDataSet.RtnDataSet
     Catch ex As Exception
@@ -327,7 +326,7 @@ Public Class Proxy
   ''' message catcher instead of throwing. The Integer ones then return 0, the Object and data ones
   ''' Nothing.
   ''' </summary>
-  Private Sub Execute(ByVal Query As String, ByVal WWDKey As String) Implements [Interface].QueryProxy.Execute
+  Private Sub Execute(ByVal Query As String, ByVal WWDKey As String) Implements QueryProxy.Execute
     Try
       Me.mobjRemoServer.Execute(Query, WWDKey)
     Catch ex As Exception
@@ -336,7 +335,7 @@ Public Class Proxy
   End Sub
 
 
-  Private Function ExecuteForDataTable(ByVal Query As String, ByVal WWDKey As String) As System.Data.DataTable Implements [Interface].QueryProxy.ExecuteForDataTable
+  Private Function ExecuteForDataTable(ByVal Query As String, ByVal WWDKey As String) As System.Data.DataTable Implements QueryProxy.ExecuteForDataTable
     Try
       Return Me.mobjRemoServer.ExecuteForDataTable(Query, WWDKey)
     Catch ex As Exception
@@ -344,7 +343,7 @@ Public Class Proxy
     End Try
   End Function
 
-  Private Function ExecuteForDataSet(ByVal Query As String, ByVal WWDKey As String) As System.Data.DataSet Implements [Interface].QueryProxy.ExecuteForDataSet
+  Private Function ExecuteForDataSet(ByVal Query As String, ByVal WWDKey As String) As System.Data.DataSet Implements QueryProxy.ExecuteForDataSet
     Try
       Return Me.mobjRemoServer.ExecuteForDataSet(Query, WWDKey)
     Catch ex As Exception
@@ -352,7 +351,7 @@ Public Class Proxy
     End Try
   End Function
 
-  Private Function ExecuteForRowsAffected(ByVal Query As String, ByVal WWDKey As String) As Integer Implements [Interface].QueryProxy.ExecuteForRowsAffected
+  Private Function ExecuteForRowsAffected(ByVal Query As String, ByVal WWDKey As String) As Integer Implements QueryProxy.ExecuteForRowsAffected
     Try
       Return Me.mobjRemoServer.ExecuteForRowsAffected(Query, WWDKey)
     Catch ex As Exception
@@ -360,7 +359,7 @@ Public Class Proxy
     End Try
   End Function
 
-  Private Function ExecuteForScalarValue(ByVal Query As String, ByVal WWDKey As String) As Object Implements [Interface].QueryProxy.ExecuteForScalarValue
+  Private Function ExecuteForScalarValue(ByVal Query As String, ByVal WWDKey As String) As Object Implements QueryProxy.ExecuteForScalarValue
     Try
       Return Me.mobjRemoServer.ExecuteForScalarValue(Query, WWDKey)
     Catch ex As Exception
@@ -368,7 +367,7 @@ Public Class Proxy
     End Try
   End Function
 
-  Private Function ExecuteForIdentity(ByVal Query As String, ByVal WWDKey As String) As Integer Implements [Interface].QueryProxy.ExecuteForIdentity
+  Private Function ExecuteForIdentity(ByVal Query As String, ByVal WWDKey As String) As Integer Implements QueryProxy.ExecuteForIdentity
     Try
       Return Me.mobjRemoServer.ExecuteForIdentity(Query, WWDKey)
     Catch ex As Exception
@@ -456,7 +455,7 @@ Public Class Proxy
   ''' <summary>
   ''' Created on first use and kept for later calls.
   ''' </summary>
-  Private ReadOnly Property Sprocket() As Sprocket Implements NetzFrame.Syztem.Extended.Sprocket
+  Private ReadOnly Property Sprocket() As Sprocket Implements Extended.Sprocket
     Get
       Try
         If Me.mobjSprocket Is Nothing Then Me.mobjSprocket = New Sprocket
@@ -472,7 +471,7 @@ Public Class Proxy
   ''' Returns how many files were picked. If the dialog is dismissed, FileNames is an empty array,
   ''' so nothing runs and 0 is returned; 0 is also returned when an exception is reported.
   ''' </summary>
-  Private Function OpenFileDialog() As Integer Implements [Interface].DataDeskFileProxy.OpenFileDialog
+  Private Function OpenFileDialog() As Integer Implements DataDeskFileProxy.OpenFileDialog
     Try
       Dim objOpenFileDialog As New System.Windows.Forms.OpenFileDialog
       objOpenFileDialog.Multiselect = True
@@ -495,7 +494,7 @@ Public Class Proxy
   ''' Execute(String) catches its own exceptions, so one failing file still gets its EndExecute and
   ''' the batch goes on.
   ''' </summary>
-  Private Sub Execute(ByVal DataDeskSprocOrQueryPathFileNames() As String) Implements [Interface].DataDeskFileProxy.Execute
+  Private Sub Execute(ByVal DataDeskSprocOrQueryPathFileNames() As String) Implements DataDeskFileProxy.Execute
     Try
       ' Clearing the flag here means a Cancel from an earlier batch does not stop this one.
       mbooCancel = False
@@ -520,7 +519,7 @@ Public Class Proxy
   ''' Runs one desk file. InStr matches ".wwdq" anywhere in the path, not only as the extension, and
   ''' the query test comes first.
   ''' </summary>
-  Private Sub Execute(ByVal DataDeskSprocOrQueryPathFileName As String) Implements [Interface].DataDeskFileProxy.Execute
+  Private Sub Execute(ByVal DataDeskSprocOrQueryPathFileName As String) Implements DataDeskFileProxy.Execute
     Try
       If InStr(DataDeskSprocOrQueryPathFileName, ".wwdq") > 0 Then
 
@@ -598,20 +597,20 @@ Public Class Proxy
             Case 0
               Dim objStoredProcedureReturns As AlbeMex.User.Com.StoredProcedureReturns
               objStoredProcedureReturns = Me.mobjRemoServer.Execute(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
-              RaiseEvent StoredProcedureOutputs(objStoredProcedureReturns.RtnSprocOutputs)
-              RaiseEvent StoredProcedureReturn(objStoredProcedureReturns.RtnSprocReturned)
+              RaiseEvent StoredProcedureOutputs2(objStoredProcedureReturns.RtnSprocOutputs)
+              RaiseEvent StoredProcedureReturn2(objStoredProcedureReturns.RtnSprocReturned)
             Case 1
               Dim StoredProcedureReturnsWithDataTable As AlbeMex.User.Com.StoredProcedureReturnsWithDataTable
               StoredProcedureReturnsWithDataTable = Me.mobjRemoServer.ExecuteForDataTable(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
               RaiseEvent DataTableReturn(StoredProcedureReturnsWithDataTable.RtnDataTable)
-              RaiseEvent StoredProcedureOutputs(StoredProcedureReturnsWithDataTable.RtnSprocOutputs)
-              RaiseEvent StoredProcedureReturn(StoredProcedureReturnsWithDataTable.RtnSprocReturned)
+              RaiseEvent StoredProcedureOutputs2(StoredProcedureReturnsWithDataTable.RtnSprocOutputs)
+              RaiseEvent StoredProcedureReturn2(StoredProcedureReturnsWithDataTable.RtnSprocReturned)
             Case 2
               Dim StoredProcedureReturnsWithDataSet As AlbeMex.User.Com.StoredProcedureReturnsWithDataSet
               StoredProcedureReturnsWithDataSet = Me.mobjRemoServer.ExecuteForDataSet(StoredProcedure, WWDKey, Me.mobjPrintMessageWrapper)
               RaiseEvent DataSetReturn(StoredProcedureReturnsWithDataSet.RtnDataSet)
-              RaiseEvent StoredProcedureOutputs(StoredProcedureReturnsWithDataSet.RtnSprocOutputs)
-              RaiseEvent StoredProcedureReturn(StoredProcedureReturnsWithDataSet.RtnSprocReturned)
+              RaiseEvent StoredProcedureOutputs2(StoredProcedureReturnsWithDataSet.RtnSprocOutputs)
+              RaiseEvent StoredProcedureReturn2(StoredProcedureReturnsWithDataSet.RtnSprocReturned)
             Case Else
               Throw New Exception("ReturnType case error.")
           End Select
@@ -628,7 +627,7 @@ Public Class Proxy
     End Try
   End Sub
 
-  Private Sub Cancel() Implements [Interface].DataDeskFileProxy.Cancel
+  Private Sub Cancel() Implements DataDeskFileProxy.Cancel
     mbooCancel = True
   End Sub
 

@@ -81,7 +81,7 @@ Public Class Sprocket : Inherits ObjectZ
     Private Function BuildSQLServerSproc(ByVal SprocName As String, ByVal SprocParamDataTable As DataTable) As StoredProcedure
 
         Try
-            Dim DesiredSproc As New SQLServerStoredProcedure(SprocName)
+            Dim DesiredSproc As SQLServerStoredProcedure = New StoredProcedure(SprocName)
 
             ' A Nothing table gives a procedure with no parameters; an empty table does the same,
             ' because lastcount is -1 and the loop never runs.
@@ -123,7 +123,7 @@ Public Class Sprocket : Inherits ObjectZ
 
             End If
 
-            BuildSQLServerSproc = DesiredSproc
+            BuildSQLServerSproc = DirectCast(DesiredSproc, StoredProcedure)
 
         Catch ex As Exception
             RaiseException(ex)
@@ -133,7 +133,7 @@ Public Class Sprocket : Inherits ObjectZ
 
     Private Function BuildOracleSproc(ByVal SprocName As String, ByVal SprocParamDataTable As DataTable) As StoredProcedure
         Try
-            Dim DesiredSproc As New OracleStoredProcedure(SprocName)
+            Dim DesiredSproc As OracleStoredProcedure = New StoredProcedure(SprocName)
 
             If SprocParamDataTable Is Nothing = False Then
 
@@ -168,7 +168,7 @@ Public Class Sprocket : Inherits ObjectZ
 
             End If
 
-            BuildOracleSproc = DesiredSproc
+            BuildOracleSproc = DirectCast(DesiredSproc, StoredProcedure)
 
         Catch ex As Exception
             RaiseException(ex)
@@ -177,7 +177,7 @@ Public Class Sprocket : Inherits ObjectZ
 
     Private Function BuildDB2Sproc(ByVal SprocName As String, ByVal SprocParamDataTable As DataTable) As StoredProcedure
         Try
-            Dim DesiredSproc As New DB2StoredProcedure(SprocName)
+            Dim DesiredSproc As DB2StoredProcedure = New StoredProcedure(SprocName)
 
             If SprocParamDataTable Is Nothing = False Then
 
@@ -212,7 +212,7 @@ Public Class Sprocket : Inherits ObjectZ
 
             End If
 
-            BuildDB2Sproc = DesiredSproc
+            BuildDB2Sproc = DirectCast(DesiredSproc, StoredProcedure)
 
         Catch ex As Exception
             RaiseException(ex)
@@ -224,7 +224,7 @@ Public Class Sprocket : Inherits ObjectZ
     ''' </summary>
     Private Function BuildAccessSproc(ByVal SprocName As String, ByVal SprocParamDataTable As DataTable) As StoredProcedure
         Try
-            Dim DesiredSproc As New AccessStoredProcedure(SprocName)
+            Dim DesiredSproc As AccessStoredProcedure = New StoredProcedure(SprocName)
 
             If SprocParamDataTable Is Nothing = False Then
 
@@ -258,7 +258,7 @@ Public Class Sprocket : Inherits ObjectZ
 
             End If
 
-            BuildAccessSproc = DesiredSproc
+            BuildAccessSproc = DirectCast(DesiredSproc, StoredProcedure)
 
         Catch ex As Exception
             RaiseException(ex)
@@ -267,7 +267,7 @@ Public Class Sprocket : Inherits ObjectZ
 
     Private Function BuildFoxProSproc(ByVal SprocName As String, ByVal SprocParamDataTable As DataTable) As StoredProcedure
         Try
-            Dim DesiredSproc As New FoxproStoredProcedure(SprocName)
+            Dim DesiredSproc As FoxproStoredProcedure = New StoredProcedure(SprocName)
 
             If SprocParamDataTable Is Nothing = False Then
 
@@ -301,7 +301,7 @@ Public Class Sprocket : Inherits ObjectZ
 
             End If
 
-            BuildFoxProSproc = DesiredSproc
+            BuildFoxProSproc = DirectCast(DesiredSproc, StoredProcedure)
 
         Catch ex As Exception
             RaiseException(ex)

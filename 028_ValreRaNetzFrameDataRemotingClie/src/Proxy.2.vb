@@ -22,10 +22,14 @@ Imports ValreRa.NetzFrame.Data.HardDrive
     TCP = 2
     WebService = 3
     HTTPWeb = 4
+    ' The names that the other parts give to the HTTP remoting channel.
+    Remoting = HTTP
+    HTTPChannel = HTTP
 End Enum
 #End Region
 
 #Region " INTERFACES "
+Namespace Global.ValreRa.NetzFrame.Data.Remoting
 Public Interface WebServiceProxy
     Function Open() As SoapHttpClientProtocol
 End Interface
@@ -35,6 +39,9 @@ Public Interface HTTPWebProxy
     Function Open(ByVal ReturnAsStringArray As Boolean) As String()
     Sub Open(ByVal OutputToPathFileName As String)
 End Interface
+End Namespace
+
+Namespace Global.ValreRa.NetzFrame.Data.Remoting.Channel
 
 Friend Interface Web
     Overloads Function DomainProxy() As IWebProxy
@@ -47,6 +54,7 @@ Friend Interface Remoting
     Overloads Sub DomainProxy(ByRef ClientChannel As HttpClientChannel)
     Overloads Sub DomainProxy(ByRef ClientChannel As HttpChannel)
 End Interface
+End Namespace
 #End Region
 
 #Region " CLASSES "
@@ -275,7 +283,7 @@ End Class
 
             mobjServerFormatter.TypeFilterLevel = TypeFilterLevel.Low
 
-            mobjHTTPChannel = New HttpChannel(mobjHttpClientChannelConfig.Properties, mobjClientFormatter, mobjServerFormatter)
+            mobjHTTPChannel = New HttpChannel(CType(mobjHttpClientChannelConfig, Dictionary).Properties, mobjClientFormatter, mobjServerFormatter)
             ProxySupport.DomainProxy(mobjHTTPChannel)
 
             ChannelServices.RegisterChannel(mobjHTTPChannel)
@@ -304,9 +312,9 @@ End Class
                 AddHandler mobjEncyrptionServerSinkProvider.Exception, AddressOf RaiseException
                 mobjEncyrptionServerSinkProvider.Next = mobjServerFormatter
 
-                mobjHTTPChannel = New HttpChannel(ChannelConfig.Properties, mobjClientFormatter, mobjEncyrptionServerSinkProvider)
+                mobjHTTPChannel = New HttpChannel(CType(ChannelConfig, Dictionary).Properties, mobjClientFormatter, mobjEncyrptionServerSinkProvider)
             Else
-                mobjHTTPChannel = New HttpChannel(ChannelConfig.Properties, mobjClientFormatter, mobjServerFormatter)
+                mobjHTTPChannel = New HttpChannel(CType(ChannelConfig, Dictionary).Properties, mobjClientFormatter, mobjServerFormatter)
             End If
 
             If ChannelConfig.UseDefaultProxy Then
@@ -380,7 +388,7 @@ End Class
 #End Region
 
 #Region " PROPERTY "
-    Private ReadOnly Property ProxySupport() As Remoting
+    Private ReadOnly Property ProxySupport() As Channel.Remoting
         Get
             Try
                 If mobjProxySupport Is Nothing Then mobjProxySupport = New ProxySupport

@@ -95,14 +95,12 @@ Imports System.Security.Cryptography.X509Certificates
             Dim objType As Type = GetType(HttpChannel)
             Dim objFld As FieldInfo = _
                 objType.GetField("_clientChannel", BindingFlags.NonPublic Or BindingFlags.Instance)
+            'Mono names the field client
+            If objFld Is Nothing Then objFld = objType.GetField("client", BindingFlags.NonPublic Or BindingFlags.Instance)
 
             Dim myClientChannel As HttpClientChannel = CType(objFld.GetValue(ClientChannel), HttpClientChannel)
 
-            Dim objType1 As Type = GetType(HttpClientChannel)
-            Dim objFld1 As FieldInfo = _
-                objType1.GetField("_proxyObject", BindingFlags.NonPublic Or BindingFlags.Instance)
-
-            objFld1.SetValue(myClientChannel, Web_DomainProxy())
+            Remoting_DomainProxy(myClientChannel)
 
         Catch ex As Exception
             RaiseException(ex)
@@ -117,7 +115,12 @@ Imports System.Security.Cryptography.X509Certificates
             Dim objFld1 As FieldInfo = _
                 objType1.GetField("_proxyObject", BindingFlags.NonPublic Or BindingFlags.Instance)
 
-            objFld1.SetValue(ClientChannel, Web_DomainProxy())
+            'Mono's channel keeps no proxy object: its requests take the default web proxy
+            If objFld1 Is Nothing Then
+                Net.WebRequest.DefaultWebProxy = Web_DomainProxy()
+            Else
+                objFld1.SetValue(ClientChannel, Web_DomainProxy())
+            End If
 
         Catch ex As Exception
             RaiseException(ex)

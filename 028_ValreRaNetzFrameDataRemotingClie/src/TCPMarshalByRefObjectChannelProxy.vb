@@ -9,7 +9,7 @@ Imports System.Runtime.Remoting
 	Inherits ValreRa.NetzFrame.Syztem.ObjectZ
 
 #Region " Class Member Declarations "
-	Private mobjTCPClientChannelConfig As ValreRa.NetzFrame.Data.Remoting.Channel.TcpClientChannelConfig
+	Private mobjTCPClientChannelConfig As ValreRa.NetzFrame.Data.Remoting.TcpClientChannelConfig
 
 	Private mobjTCPChannel As TcpChannel
 
@@ -41,7 +41,7 @@ Imports System.Runtime.Remoting
 
 	End Sub
 
-	Public Sub Configure(ByVal ChannelConfig As ValreRa.NetzFrame.Data.Remoting.Channel.TcpClientChannelConfig)
+	Public Sub Configure(ByVal ChannelConfig As ValreRa.NetzFrame.Data.Remoting.TcpClientChannelConfig)
 		Try
 			mintChannelPort = ChannelConfig.Port
 			ChannelConfig.Port = 0

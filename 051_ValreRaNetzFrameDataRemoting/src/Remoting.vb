@@ -12,6 +12,15 @@ Public Enum HTTPChannelType
     HTTPHostChannel = 1
     HTTPIISChannel = 2
     HTTPSIISChannel = 3
+    ' The names that the other parts give to these channels: plain HTTP to the own host, HTTP
+    ' through IIS, and HTTPS (SSL) through IIS.
+    HTTP = HTTPHostChannel
+    Binary = HTTPHostChannel
+    DecryptedHTTPChannel = HTTPHostChannel
+    HTTPWeb = HTTPIISChannel
+    HTTPS = HTTPSIISChannel
+    SecureHTTPChannel = HTTPSIISChannel
+    TCPSSL = HTTPSIISChannel
 End Enum
 
 <Serializable()> _

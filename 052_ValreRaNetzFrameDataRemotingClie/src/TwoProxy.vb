@@ -20,6 +20,10 @@ Public Enum Status
   Onn
   Connected
   Selected
+  ' The names that the desks give to these states.
+  TurnedOff = Off
+  NotConnected = Failed
+  Configured = Onn
 End Enum
    
    Private menuP1Status As Status
@@ -50,7 +54,7 @@ End Enum
       End Try
    End Sub
    
-   Default Public Property Proxy1(Optional ByVal Reset As Boolean = False) As Proxy
+   Public Property Proxy1(Optional ByVal Reset As Boolean = False) As Proxy
      Get
          ' A reset only triggers ConnectP1 when no proxy object exists yet. An existing proxy is
          ' returned unchecked.

@@ -39,7 +39,7 @@ Namespace Client
                              ByVal HTTPSChannelPort As Int16)
 
             Try
-                Dim lobjConfig As New HttpClientChannelConfig
+                Dim lobjConfig As HttpClientChannelConfig = New ChannelConfig
                 ' The path is appended to DomainHost as it stands, so a host ending in "/" gives a
                 ' double slash before AlbeMex.
                 lobjConfig.DomainHost = DomainHost & "/AlbeMex"
@@ -47,7 +47,7 @@ Namespace Client
                 lobjConfig.Port = HTTPSChannelPort
                 lobjConfig.HTTPChannelType = HTTPChannelType.TCPSSL
                 lobjConfig.UseDefaultProxy = True
-                MyBase.Configure(ValreRa.NetzFrame.Data.Remoting.Client.ProxyType.HTTPChannel, lobjConfig)
+                MyBase.Configure(ValreRa.NetzFrame.Data.Remoting.Client.ProxyType.HTTPChannel, DirectCast(lobjConfig, ChannelConfig))
             Catch ex As Exception
                 ' Configuration errors are raised as events rather than thrown, so the caller is
                 ' not interrupted here.
