@@ -11,6 +11,8 @@ Imports ValreRa.NetzFrame.Assembly
     NoWWDKeyFound
     NoWWDFileFound
     WWDHostNotAvailable
+    ' The name that the admin client gives to a host that refuses its connection.
+    WWDServerOffline = WWDHostNotAvailable
 End Enum
 
 <Serializable()> Public Structure DBConnectConfigReturn

@@ -183,7 +183,7 @@ Public NotInheritable Class Host
 
     End Property
 
-    Private Property State(Optional ByVal WriteToDisk As Boolean = True) As State Implements WWD_Administration.State
+    Private Property State(Optional ByVal WriteToDisk As Boolean = True) As State Implements WWD_Administration.StateFromServer
 
         Get
 
@@ -240,7 +240,7 @@ Public NotInheritable Class Host
 
     End Sub
 
-    Private ReadOnly Property DBConnectConfig(ByVal WWDKey As String) As DBConnectConfigReturn Implements WWD_Administration.DBConnectConfig
+    Private ReadOnly Property DBConnectConfig(ByVal WWDKey As String) As DBConnectConfigReturn Implements WWD_Administration.WWDConnection
 
         Get
 
@@ -911,7 +911,7 @@ Public NotInheritable Class Host
 
     Private Property RegistrationKey(Optional ByVal PKey As String = Nothing, _
                                      Optional ByVal RegisteredEmailAddress As String = Nothing) As String _
-                                     Implements WWD_Administration.RegistrationKey
+                                     Implements WWD_Administration.EncryptedRegistrationKey
 
         Get
 
