@@ -2,13 +2,13 @@ Imports System.Drawing
 Imports System.Windows.Forms
 Imports System.Drawing.Drawing2D
 Imports System.ComponentModel
-Imports ValreRa.LanraTra.Syztem
-Imports ValreRa.LanraTra.Data.HardDrive
+Imports ValreRa.NetzFrame.Syztem
+Imports ValreRa.NetzFrame.Data.HardDrive
 Imports System.Reflection
 Imports System.Resources
 
 
-Namespace LanraTra.Desk.Controls2
+Namespace NetzFrame.Desk.Controls0
     ''' <summary>
     ''' Owner-drawn menu item with a 24 pixel icon margin, a gradient highlight when selected, and
     ''' the shortcut shown after a tab.

@@ -1,6 +1,6 @@
-Namespace LanraTra.Desk.Controls2
+Namespace NetzFrame.Desk.Controls2
 Partial Class MediaBrowserControls
-    Inherits ValreRa.LanraTra.Desk.Controls0.UserControlZ
+    Inherits ValreRa.NetzFrame.Desk.Controls0.UserControlZ
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

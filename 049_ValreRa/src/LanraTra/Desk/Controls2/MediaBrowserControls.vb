@@ -1,10 +1,10 @@
 Imports System.Windows.Forms
-Imports ValreRa.LanraTra.Desk.Controls0
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Desk.Controls0
+Imports ValreRa.NetzFrame.Syztem
 Imports System.Resources
 
 
-Namespace LanraTra.Desk.Controls2
+Namespace NetzFrame.Desk.Controls2
     ''' <summary>
     ''' Toolbar of five media buttons that only raise events; the host does the stepping, and this
     ''' control keeps no position of its own.

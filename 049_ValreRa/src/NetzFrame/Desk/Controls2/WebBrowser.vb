@@ -52,6 +52,8 @@ Namespace NetzFrame.Desk.Controls2
     ''' </summary>
     Public Enum Transition As Integer
         Null = 0
+        None = Null
+        NoTransition = Null
         Box_in = 1
         Box_out = 2
         Circle_in = 3
@@ -748,6 +750,30 @@ Namespace NetzFrame.Desk.Controls2
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' A new page replaces the document, so the body kept from the last one is dropped.
+    ''' </summary>
+    Private Sub AxWebBrowser1_BeforeNavigate2(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_BeforeNavigate2Event)
+        Try
+            mobjHTMLDocument = Nothing
+            mstrHTML = Nothing
+        Catch ex As Exception
+            RaiseException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Takes the loaded document and keeps its body for DocumentBodyHTML.
+    ''' </summary>
+    Private Sub DocumentComplete()
+        Try
+            mobjHTMLDocument = CType(AxWebBrowser1.Document, HTMLDocument)
+            If mobjHTMLDocument IsNot Nothing Then mstrHTML = mobjHTMLDocument.body.innerHTML
+        Catch ex As Exception
+            RaiseException(ex)
+        End Try
+    End Sub
 
     Private Sub AxWebBrowser1_DocumentComplete(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent) Handles AxWebBrowser1.DocumentComplete
         Try
