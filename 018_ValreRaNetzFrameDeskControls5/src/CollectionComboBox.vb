@@ -49,7 +49,7 @@ Public Class CollectionComboBox : Inherits ValidatingColorCaptionBoxedComboBox
 
 #Region " Properties "
 
-  Private WithEvents mobjDataCollection As Base
+  Private WithEvents mobjDataCollection As New Base
 
   ''' <summary>
   ''' False by default, so unknown text is accepted as typed until this is set.
@@ -86,6 +86,24 @@ Public Class CollectionComboBox : Inherits ValidatingColorCaptionBoxedComboBox
 #End Region
 
 #Region " Methods "
+
+  ''' <summary>
+  ''' Adds the entries of a data file that ships in this assembly (a header line, then one
+  ''' comma-separated entry a line) to the collection, and lists the ShowIndex field of every entry.
+  ''' </summary>
+  Protected Sub LoadData(ByVal DataFileName As String, Optional ByVal ShowIndex As Short = 1S)
+    Try
+      Using objReader As New System.IO.StreamReader(GetType(CollectionComboBox).Assembly.GetManifestResourceStream("ValreRa.NetzFrame.Desk.Controls5." & DataFileName))
+        mobjDataCollection.Header = objReader.ReadLine()
+        Do While objReader.Peek >= 0
+          mobjDataCollection.Add(objReader.ReadLine())
+        Loop
+      End Using
+      Me.Strings(ShowIndex) = mobjDataCollection
+    Catch ex As Exception
+      RaiseException(ex)
+    End Try
+  End Sub
 
 #End Region
 

@@ -46,6 +46,10 @@ Public Class CountriesComboBox : Inherits CollectionComboBox
 
 #Region " Event Handlers "
 
+  Private Sub Me_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    LoadData("Countries.txt")
+  End Sub
+
   Private mbooShownTip As Boolean
   ''' <summary>
   ''' Double-clicking looks up "United States" through FindItem.

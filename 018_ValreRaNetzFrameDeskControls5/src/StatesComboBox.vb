@@ -46,6 +46,10 @@ Public Class StatesComboBox : Inherits CollectionComboBox
 
 #Region " Event Handlers "
 
+  Private Sub Me_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    LoadData("States.txt")
+  End Sub
+
 #End Region
 
 End Class

@@ -48,6 +48,10 @@ Public Class StatesProvincesComboBox : Inherits StatesComboBox
 
 #Region " Event Handlers "
 
+  Private Sub StatesProvincesComboBox_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    LoadData("Provinces.txt")
+  End Sub
+
 #End Region
 
 End Class

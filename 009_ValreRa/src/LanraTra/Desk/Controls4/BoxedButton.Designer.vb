@@ -1,4 +1,4 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 	Partial Class BoxedButton
 
 #Region " Windows Form Designer generated code "

@@ -1,12 +1,12 @@
 Imports System
 
-Imports ValreRa.LanraTra.Syztem
-Imports ValreRa.LanraTra.Desk.Controls0
+Imports ValreRa.NetzFrame.Syztem
+Imports ValreRa.NetzFrame.Desk.Controls0
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 	<Serializable()> _
 	Partial Public Class BoxedButton
-		Inherits ValreRa.LanraTra.Desk.Controls0.UserControlZ
+		Inherits ValreRa.NetzFrame.Desk.Controls0.UserControlZ
 
 		Public Sub New()
 			MyBase.New()
@@ -51,7 +51,7 @@ Namespace LanraTra.Desk.Controls4
 			End Set
 		End Property
 
-		Public Overrides Property Enabled() As Boolean
+		Public Shadows Property Enabled() As Boolean
 			Get
 				Return Me.Button1.Enabled
 			End Get

@@ -1,12 +1,12 @@
 Imports System
 
-Imports ValreRa.LanraTra.Syztem
-Imports ValreRa.LanraTra.Desk.Controls0
+Imports ValreRa.NetzFrame.Syztem
+Imports ValreRa.NetzFrame.Desk.Controls0
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 	<Serializable()> _
 	Partial Public Class BoxedComboBox
-		Inherits ValreRa.LanraTra.Desk.Controls0.ValidatingUserControlZ
+		Inherits ValreRa.NetzFrame.Desk.Controls0.ValidatingUserControlZ
 
 		''' <summary>
 		''' Items, caption and tooltip all live on the designer children, so they must exist before
@@ -94,7 +94,7 @@ Namespace LanraTra.Desk.Controls4
 			End Get
 		End Property
 
-		Public Overrides Property Enabled() As Boolean
+		Public Shadows Property Enabled() As Boolean
 			Get
 				Return Me.ComboBox1.Enabled
 			End Get

@@ -1,6 +1,6 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     Partial Class ColorCaptionBoxedComboBox
-        Inherits ValreRa.LanraTra.Desk.Controls4.BoxedComboBox
+        Inherits ValreRa.NetzFrame.Desk.Controls4.BoxedComboBox
 
 #Region " Windows Form Designer generated code "
 

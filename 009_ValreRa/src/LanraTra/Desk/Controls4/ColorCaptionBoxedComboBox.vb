@@ -1,8 +1,8 @@
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     ''' <summary>
     ''' Boxed combo box whose caption colour follows CaptionColor. The base ResetCaption event sets
     ''' it back to the default colour.
@@ -28,12 +28,12 @@ Namespace LanraTra.Desk.Controls4
         ''' etc
         ''' Or default value from Control.DefaultForeColor. 
         ''' </summary>
-        Public Property CaptionColor() As ValreRa.LanraTra.Desk.Controls4.Caption_Color
+        Public Property CaptionColor() As ValreRa.NetzFrame.Desk.Controls4.Caption_Color
             Get
                 ' Returns the stored value, not the colour read back from the GroupBox.
                 CaptionColor = menuCaptionColor
             End Get
-            Set(ByVal Value As ValreRa.LanraTra.Desk.Controls4.Caption_Color)
+            Set(ByVal Value As ValreRa.NetzFrame.Desk.Controls4.Caption_Color)
                 Try
                     menuCaptionColor = Value
                     ' The value is stored before the switch. A value with no case leaves the

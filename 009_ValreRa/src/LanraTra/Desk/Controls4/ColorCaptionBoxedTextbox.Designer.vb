@@ -1,6 +1,6 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     Partial Class ColorCaptionBoxedTextbox
-        Inherits ValreRa.LanraTra.Desk.Controls4.BoxedTextBox
+        Inherits ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox
 
 #Region " Windows Form Designer generated code "
 

@@ -1,8 +1,8 @@
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     <Serializable()> Public Class CreditCardExpirationDateComboBox
 
         ''' <summary>
@@ -99,7 +99,7 @@ Namespace LanraTra.Desk.Controls4
 
                 Me.RaiseMessage("OK")
 
-                Dim MonthYear As New ValreRa.LanraTra.Data.MonthYear
+                Dim MonthYear As New ValreRa.NetzFrame.Data.MonthYear
                 With MonthYear
                     .Month = mstrMonth
                     .Year = mstrYear

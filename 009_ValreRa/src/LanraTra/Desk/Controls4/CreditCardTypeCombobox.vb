@@ -1,8 +1,8 @@
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     ''' <summary>
     ''' Card type picker with a fixed list of four types. The caption and required flag come from
     ''' the designer.

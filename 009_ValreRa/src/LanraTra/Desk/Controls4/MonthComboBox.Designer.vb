@@ -1,6 +1,6 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     Partial Class MonthComboBox
-        Inherits ValreRa.LanraTra.Desk.Controls0.ValidatingUserControlZ
+        Inherits ValreRa.NetzFrame.Desk.Controls0.ValidatingUserControlZ
 
         'UserControl overrides dispose to clean up the component list.
         Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -1,8 +1,8 @@
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
     ''' <summary>
     ''' Two-digit month picker. It raises MonthSelected with "01" to "12" and MonthSelectedEnglish
     ''' with the English month name. Any other text cancels validation.

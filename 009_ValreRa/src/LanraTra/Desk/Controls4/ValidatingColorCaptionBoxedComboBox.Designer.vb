@@ -1,4 +1,4 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 Partial Class ValidatingColorCaptionBoxedComboBox
     Private Components As System.ComponentModel.IContainer
 

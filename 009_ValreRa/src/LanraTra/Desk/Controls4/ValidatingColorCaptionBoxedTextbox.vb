@@ -1,6 +1,6 @@
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 <Serializable()> Public Class ValidatingColorCaptionBoxedTextbox
     Inherits ColorCaptionBoxedTextbox
 

@@ -1,4 +1,4 @@
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 
 Partial Class YearNowFutureComboBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox

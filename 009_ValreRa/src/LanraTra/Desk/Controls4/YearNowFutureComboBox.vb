@@ -1,9 +1,9 @@
 Option Explicit On
 
-Imports ValreRa.LanraTra.Desk.Controls0
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Desk.Controls0
+Imports ValreRa.NetzFrame.Syztem
 
-Namespace LanraTra.Desk.Controls4
+Namespace NetzFrame.Desk.Controls4
 
 <Serializable()> Public Class YearNowFutureComboBox : Inherits ValidatingUserControlZ
     Public Event YearSelected(ByVal Year As String)

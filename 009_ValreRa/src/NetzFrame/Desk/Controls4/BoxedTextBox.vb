@@ -1,0 +1,122 @@
+Imports ValreRa.NetzFrame.Syztem
+
+Namespace NetzFrame.Desk.Controls4
+    ''' <summary>
+    ''' A text box in a captioned group box, the text-entry sibling of BoxedComboBox: the caption is
+    ''' bold while the box has focus, and the first edit after entering clears the message and
+    ''' raises ResetCaption.
+    ''' </summary>
+    <Serializable()> Public Class BoxedTextBox
+        Inherits ValreRa.NetzFrame.Desk.Controls0.ValidatingUserControlZ
+
+        Public Event TextChanged(ByVal aText As String)
+        Public Event ResetCaption()
+
+        Friend WithEvents GroupBox1 As New GroupBox
+        Friend WithEvents TextBox1 As New TextBox
+        Private mbooDoOnce As Boolean
+
+        Public Sub New()
+            MyBase.New()
+            Me.GroupBox1.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+            Me.GroupBox1.Size = New System.Drawing.Size(312, 48)
+            Me.GroupBox1.Text = "Caption"
+            Me.TextBox1.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+            Me.TextBox1.Location = New System.Drawing.Point(8, 18)
+            Me.TextBox1.Size = New System.Drawing.Size(296, 22)
+            Me.GroupBox1.Controls.Add(Me.TextBox1)
+            Me.Controls.Add(Me.GroupBox1)
+            Me.Size = New System.Drawing.Size(312, 48)
+        End Sub
+
+        Public Property Caption() As String
+            Get
+                Return Me.GroupBox1.Text
+            End Get
+            Set(ByVal Value As String)
+                Me.GroupBox1.Text = Value
+            End Set
+        End Property
+
+        Public Overrides Property Text() As String
+            Get
+                Return Me.TextBox1.Text
+            End Get
+            Set(ByVal Value As String)
+                Me.TextBox1.Text = Value
+            End Set
+        End Property
+
+        Public Property PasswordChar() As Char
+            Get
+                Return Me.TextBox1.PasswordChar
+            End Get
+            Set(ByVal Value As Char)
+                Me.TextBox1.PasswordChar = Value
+            End Set
+        End Property
+
+        Public Property TextAlign() As HorizontalAlignment
+            Get
+                Return Me.TextBox1.TextAlign
+            End Get
+            Set(ByVal Value As HorizontalAlignment)
+                Me.TextBox1.TextAlign = Value
+            End Set
+        End Property
+
+        Public ReadOnly Property TextIsInteger() As Boolean
+            Get
+                Dim intValue As Integer
+                Return Integer.TryParse(Me.TextBox1.Text.Trim, intValue)
+            End Get
+        End Property
+
+        Public ReadOnly Property TextAsInteger() As Integer
+            Get
+                Try
+                    Return CInt(Me.TextBox1.Text.Trim)
+                Catch ex As Exception
+                    Return Nothing
+                End Try
+            End Get
+        End Property
+
+        Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Enter
+            Try
+                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Bold)
+                Me.TextBox1.Font = New Font(Me.TextBox1.Font, FontStyle.Regular)
+                mbooDoOnce = True
+            Catch ex As Exception
+                RaiseException(ex)
+            End Try
+        End Sub
+
+        Private Sub TextBox1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Leave
+            Try
+                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Regular)
+            Catch ex As Exception
+                RaiseException(ex)
+            End Try
+        End Sub
+
+        Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
+            Try
+                If mbooDoOnce Then
+                    RaiseMessage("") : RaiseEvent ResetCaption() : mbooDoOnce = False
+                End If
+                RaiseEvent TextChanged(Me.TextBox1.Text.Trim)
+            Catch ex As Exception
+                RaiseException(ex)
+            End Try
+        End Sub
+
+        Private Sub GroupBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupBox1.Enter
+            Me.TextBox1.Focus()
+        End Sub
+
+        Private Sub MeException(ByVal Ex As System.Exception) Handles MyBase.Exception
+            Xception.Handler(Ex)
+        End Sub
+    End Class
+End Namespace
