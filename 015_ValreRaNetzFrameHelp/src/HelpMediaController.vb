@@ -1,6 +1,6 @@
 Imports ValreRa.NetzFrame.Syztem
 
-Partial Public Class HelpMediaController
+Partial Public Class Media
     Inherits ObjectZ
     Implements Show, Setup
 
@@ -114,6 +114,43 @@ Partial Public Class HelpMediaController
     End Sub
 
 #End Region 'Setup Interface Methods
+
+#Region " Show Interface Methods "
+
+    ''' <summary>
+    ''' Writes the topic's Media Desk resource locator (.dzrl) beside the caller, naming the
+    ''' topic's media file on the remote host, and opens it with the program that .dzrl files are
+    ''' associated with (Media Desk).
+    ''' </summary>
+    Private Sub ShowMedia( _
+        ByVal HelpID As Short, _
+        ByVal HelpTitle As String, _
+        Optional ByVal FileSuffix As String = ".wmv" _
+        ) Implements Show.Media
+
+        Try
+
+            Dim strMediaDeskFileName As String = ChangeMediaDeskFileName(HelpID)
+            If strMediaDeskFileName Is Nothing Then Exit Sub
+
+            mstruMediaInfo.FileName = strMediaDeskFileName.Substring(0, strMediaDeskFileName.Length - ".dzrl".Length) & FileSuffix
+            mobjMediaDeskFile = New MediaFile(CallerLocation, CallerLocation & strMediaDeskFileName)
+            mobjMediaDeskFile(MediaSeries) = mstruMediaInfo.FileName
+            mobjMediaDeskFile.Title = HelpTitle
+            mobjMediaDeskFile.RemoteDomainHost = mstruMediaInfo.RemoteDomainHost
+            mobjMediaDeskFile.ShowBackgroundImage = mstruMediaInfo.ShowBackgroundInfo
+            mobjMediaDeskFile.WriteToDisk()
+
+            System.Diagnostics.Process.Start(mobjMediaDeskFile.PathFileName)
+
+        Catch ex As Exception
+            RaiseException(ex)
+
+        End Try
+
+    End Sub
+
+#End Region 'Show Interface Methods
 
 
 #Region " Events "
