@@ -65,11 +65,10 @@ Public NotInheritable Class AboutForm
     End Sub
 
     ''' <summary>
-    ''' Exceptions from the base form go back through RaiseException to reach the shared error
-    ''' handling.
+    ''' Exceptions from the base form go to the shared error handling.
     ''' </summary>
     Private Sub AboutForm_Exception(ByVal Ex As System.Exception) Handles MyBase.Exception
-        Me.RaiseException(Ex)
+        ValreRa.NetzFrame.Syztem.Xception.Handler(Ex)
     End Sub
 
 #End Region

@@ -1,4 +1,4 @@
-Namespace ValreRa.LanraTra.Desk
+Namespace ValreRa.NetzFrame.Desk
 
     'Messages
     Public Enum Mode As Integer

@@ -1,4 +1,4 @@
-Namespace ValreRa.LanraTra.Desk
+Namespace ValreRa.NetzFrame.Desk
     Partial Class OCAProxyDocStateMDIChild
         Inherits OCADocStateMDIChild
 

@@ -1,7 +1,7 @@
-Namespace ValreRa.LanraTra.Desk
+Namespace ValreRa.NetzFrame.Desk
     <Serializable()>
     Public Class OCAProxyDocStateMDIChild
-        Friend Event UpdateProxy(ByVal Proxy As ValreRa.LanraTra.Data.Remoting.Client.Proxy)
+        Friend Event UpdateProxy(ByVal Proxy As ValreRa.NetzFrame.Data.Remoting.Client.Proxy)
         Protected Event ProxyChanged()
 
         Public Sub New()
@@ -32,16 +32,16 @@ Namespace ValreRa.LanraTra.Desk
 
         End Sub
 
-        Private WithEvents mobjProxy As ValreRa.LanraTra.Data.Remoting.Client.Proxy
+        Private WithEvents mobjProxy As ValreRa.NetzFrame.Data.Remoting.Client.Proxy
         ''' <summary>
         ''' Assigning through WithEvents moves the handlers below from the old proxy to the new one;
         ''' setting Nothing leaves none attached.
         ''' </summary>
-        Public Overridable Property Proxy() As ValreRa.LanraTra.Data.Remoting.Client.Proxy
+        Public Overridable Property Proxy() As ValreRa.NetzFrame.Data.Remoting.Client.Proxy
             Get
                 Return Me.mobjProxy
             End Get
-            Set(ByVal Value As ValreRa.LanraTra.Data.Remoting.Client.Proxy)
+            Set(ByVal Value As ValreRa.NetzFrame.Data.Remoting.Client.Proxy)
                 ' The field is set before either event so listeners reading Proxy see the new
                 ' value. A throwing listener is reported through RaiseException rather than to the
                 ' caller, the new proxy stays set, and ProxyChanged is skipped if UpdateProxy
@@ -55,7 +55,7 @@ Namespace ValreRa.LanraTra.Desk
                 End Try
             End Set
         End Property
-        Private Sub mobjProxy_ExceptionMessage(ByVal Message As String, ByVal ExceptionType As ValreRa.LanraTra.Syztem.ExceptionType) Handles mobjProxy.ExceptionMessage
+        Private Sub mobjProxy_ExceptionMessage(ByVal Message As String, ByVal ExceptionType As ValreRa.NetzFrame.Syztem.ExceptionType) Handles mobjProxy.ExceptionMessage
             Me.RaiseException(Message, ExceptionType)
         End Sub
         Private Sub mobjProxy_Message(ByVal What As String) Handles mobjProxy.Message

@@ -1,11 +1,11 @@
-Namespace ValreRa.LanraTra.Desk
+Namespace ValreRa.NetzFrame.Desk
     <Serializable()>
     Public Class OCAProxyStateMDIChild
         ''' <summary>
         ''' Friend keeps UpdateProxy listeners inside this assembly; ProxyChanged is only for
         ''' derived windows.
         ''' </summary>
-        Friend Event UpdateProxy(ByVal Proxy As ValreRa.LanraTra.Data.Remoting.Client.Proxy)
+        Friend Event UpdateProxy(ByVal Proxy As ValreRa.NetzFrame.Data.Remoting.Client.Proxy)
         Protected Event ProxyChanged()
 
         Public Sub New()
@@ -27,16 +27,16 @@ Namespace ValreRa.LanraTra.Desk
 
         End Sub
 
-        Private WithEvents mobjProxy As ValreRa.LanraTra.Data.Remoting.Client.Proxy
+        Private WithEvents mobjProxy As ValreRa.NetzFrame.Data.Remoting.Client.Proxy
         ''' <summary>
         ''' Assigning through WithEvents detaches the handlers below from the old proxy and attaches
         ''' them to the new one; setting Nothing leaves none attached.
         ''' </summary>
-        Public Overridable Property Proxy() As ValreRa.LanraTra.Data.Remoting.Client.Proxy
+        Public Overridable Property Proxy() As ValreRa.NetzFrame.Data.Remoting.Client.Proxy
             Get
                 Return Me.mobjProxy
             End Get
-            Set(ByVal Value As ValreRa.LanraTra.Data.Remoting.Client.Proxy)
+            Set(ByVal Value As ValreRa.NetzFrame.Data.Remoting.Client.Proxy)
                 ' The field is set before the events so listeners reading Proxy see the new value.
                 ' With no Try here, a throwing listener reaches the caller with the new proxy
                 ' already set.
@@ -45,7 +45,7 @@ Namespace ValreRa.LanraTra.Desk
                 RaiseEvent ProxyChanged()
             End Set
         End Property
-        Private Sub mobjProxy_ExceptionMessage(ByVal Message As String, ByVal ExceptionType As ValreRa.LanraTra.Syztem.ExceptionType) Handles mobjProxy.ExceptionMessage
+        Private Sub mobjProxy_ExceptionMessage(ByVal Message As String, ByVal ExceptionType As ValreRa.NetzFrame.Syztem.ExceptionType) Handles mobjProxy.ExceptionMessage
             Me.RaiseException(Message, ExceptionType)
         End Sub
         ''' <summary>

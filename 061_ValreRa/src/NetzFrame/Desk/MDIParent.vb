@@ -74,7 +74,7 @@ Public Class MDIParent
     Protected Overloads Sub RaiseException(ByVal Mode As ErrorMessage)
         Try
             ' Clearing the last message lets the next error show again even if its text repeats.
-            If Mode = ValreRa.NetzFrame.Security.ErrorMessage.Reset Then mstrLastErrorMessage = ""
+            If Mode = ErrorMessage.Reset Then mstrLastErrorMessage = ""
         Catch ex As Exception
             RaiseException(ex)
         End Try

@@ -96,10 +96,9 @@ Namespace ValreRa.NetzFrame.Desk
         Protected Friend WithEvents mobjYNCMessageWrapper As YNCMessageWrapper
 
         ''' <summary>
-        ''' This is the default property, so Me(key) and Me() both land here; the key defaults to
-        ''' "Client".
+        ''' This is the default property, so Me(key) lands here.
         ''' </summary>
-        Protected Friend Default Property State(Optional ByVal Index As String = "Client") As State
+        Protected Friend Default Property State(ByVal Index As String) As State
             Get
 
                 Try
@@ -189,6 +188,23 @@ Namespace ValreRa.NetzFrame.Desk
         ' event handlers
         ' ****************************
         ' ****************************
+        ''' <summary>
+        ''' A child's Cancel drops its edits from the shared states: none of them counts as changed.
+        ''' </summary>
+        Private Sub ChildForm_Cancel()
+
+            Try
+
+                If mobjMultiState IsNot Nothing Then mobjMultiState.SetAllChanged(False)
+
+            Catch ex As Exception
+
+                RaiseException(ex)
+
+            End Try
+
+        End Sub
+
         Private Sub State_HasChanged(ByVal YNCMessageWrapper As YNCMessageWrapper)
 
             Try

@@ -129,6 +129,17 @@ Partial Public Class TwoProxyDocStateMDIParent
         End Try
     End Sub
 
+    Private Sub TwoProxyDocStateMDIParent_Loaded()
+        Try
+            ' The connection pair reads its hosts and ports from the Client state; its status comes
+            ' from those settings until a proxy connects.
+            If mobjTwoProxy Is Nothing Then mobjTwoProxy = New TwoProxy(State("Client"))
+            mobjTwoProxy.SetStatus()
+        Catch ex As Exception
+            RaiseException(ex)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' This only replaces the parent's reference. Later children get the new pair, and children
     ''' already open are not told.
