@@ -33,9 +33,10 @@ Public Class DatabaseTests
         Return lobjConfig
     End Function
 
-    Private Function NewServer(ByVal Config As DBConnectConfig) As Server
+    Private Function NewServer(ByVal Config As DBConnectConfig, Optional ByVal WithoutTemplate As String = Nothing) As Server
         Dim lobjConnections As New InitZFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValreRa.NetzFrame.Data.base.ini"), False)
         lobjConnections.Open()
+        If WithoutTemplate IsNot Nothing Then lobjConnections.Delete("ODBC_Connection_Strings", WithoutTemplate)
         Dim lobjServer As New Server(Config, lobjConnections)
         AddHandler lobjServer.Exception, Sub(ex) mcolErrors.Add(ex.Message)
         AddHandler lobjServer.ExceptionMessage, Sub(m, t) mcolErrors.Add(t.ToString & ": " & m)
@@ -56,10 +57,11 @@ Public Class DatabaseTests
         Assert.Equal(2L, CLng(lobjRows.Rows(1)("N")))
         Assert.Equal(3L, CLng(lobjServer.ExecuteForScalarValue("SELECT COUNT(*) FROM Item")))
 
-        lobjServer.Execute("CREATE OR REPLACE PROCEDURE ItemsNamed(IN pName VARCHAR(20), IN pFrom INT) SELECT Id, Name FROM Item WHERE Name = pName AND Id >= pFrom ORDER BY Id")
+        lobjServer.Execute("CREATE OR REPLACE PROCEDURE ItemsNamed(IN pName VARCHAR(20), IN pFrom INT, IN pTo INT) SELECT Id, Name FROM Item WHERE Name = pName AND Id BETWEEN pFrom AND pTo ORDER BY Id")
         Dim lobjProcedure As MySQLStoredProcedure = New StoredProcedure("ItemsNamed")
         lobjProcedure.Parameters.Add("pName", "NUT", OleDbType.VarChar, 20, ParameterDirection.Input)
         lobjProcedure.Parameters.Add("pFrom", lintFirst + 2, OleDbType.Integer, 4, ParameterDirection.Input)
+        lobjProcedure.Parameters.Add("pTo", lintFirst + 9, OleDbType.Integer, 4, ParameterDirection.Input)
         lobjRows = lobjServer.ExecuteForDataTable(CType(lobjProcedure, StoredProcedure))
         Assert.Equal(1, lobjRows.Rows.Count)
         Assert.Equal(lintFirst + 2, CInt(lobjRows.Rows(0)("Id")))
@@ -76,6 +78,11 @@ Public Class DatabaseTests
         lobjServer = NewServer(Settings(True, "wrong"))
         Assert.False(lobjServer.CanConnect)
         Assert.StartsWith("AlertOnly: ERROR [28000]", mcolErrors(0))
+
+        mcolErrors.Clear()
+        lobjServer = NewServer(Settings(True, "valrera"), "MySQL Server")
+        Assert.False(lobjServer.CanConnect)
+        Assert.Equal("No connection string.", mcolErrors(0))
     End Sub
 
 End Class
