@@ -9,6 +9,7 @@ Imports ValreRa.NetzFrame.Syztem
 <Serializable()> _
 Public Class UserControlZ
     Inherits System.Windows.Forms.UserControl
+    Implements Desk.Controls.IDrill, IUnique, IId
 
     ''' <summary>
     ''' Raised only by this class, once per load; derived classes handle it to do first-entry
@@ -179,6 +180,40 @@ Public Class UserControlZ
     End Property
 #End Region
 
+#End Region
+
+#Region "        Keys and drill (the C# desk controls of 062 find and key their controls by these)..."
+    ''' <summary>
+    ''' Raised by GetControll: a handler hands back the control that this one stands for.
+    ''' </summary>
+    Public Event GetControl As Events.VoidToutEventHandler(Of Control)
+
+    ''' <summary>
+    ''' False keeps Drill from searching this control and its children.
+    ''' </summary>
+    Public Property DrillMe() As Boolean = True Implements Desk.Controls.IDrill.DrillMe
+    Public Property Guid() As String = String.Empty Implements IUnique.Guid
+    Public Property Mapped() As Boolean Implements IUnique.Mapped
+    Public Property Id() As UInteger Implements IId.Id
+
+    ''' <summary>
+    ''' Name, Id and Tag joined with no separator: Name "box", Id 1 and Tag "Server" give "box1Server".
+    ''' </summary>
+    Public ReadOnly Property Key() As String
+        Get
+            Return Name & Id & If(Tag Is Nothing, "", Tag.ToString)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The control that the GetControl handler hands back, as T; Nothing when there is no handler
+    ''' or the control is no T.
+    ''' </summary>
+    Public Function GetControll(Of T As Class)() As T
+        Dim lobjItem As Control = Nothing
+        RaiseEvent GetControl(lobjItem)
+        Return TryCast(lobjItem, T)
+    End Function
 #End Region
 
 #Region "    Methods..."

@@ -23,6 +23,11 @@ namespace ValreRa.NetzFrame.Extensions
         #region Numbers and text
 
         /// <summary>
+        /// True for null and for a value whose text is empty.
+        /// </summary>
+        public static bool IsNullOrEmpty(this object value) => value == null || value.ToString() == "";
+
+        /// <summary>
         /// Odd is tested as "not even" because in C# % keeps the dividend's sign: -3 % 2 is -1, so
         /// comparing against 1 would miss negatives.
         /// </summary>

@@ -12,7 +12,7 @@ namespace ValreRa.NetzFrame.Syztem
         /// Casts o to T, rethrowing after a debug trace; null is rejected up front so a cast to a
         /// value type fails the same way.
         /// </summary>
-        public static T Typ<T>(Object o)
+        public static T Typ<T>(this Object o)
         {
             try
             {
@@ -31,7 +31,7 @@ namespace ValreRa.NetzFrame.Syztem
         /// Deep-copies t by binary serialization round trip; every type in the graph must be
         /// serializable or Serialize throws.
         /// </summary>
-        public static T Lone<T>(T t) where T : class
+        public static T Lone<T>(this T t) where T : class
         {
             try
             {

@@ -33,6 +33,35 @@ Namespace NetzFrame.Desk.Controls4
 
 #Region " Properties "
 
+		Public ReadOnly Property CB() As System.Windows.Forms.ComboBox
+			Get
+				Return Me.ComboBox1
+			End Get
+		End Property
+
+		''' <summary>
+		''' False holds back TextChanged until the user enters the box again.
+		''' </summary>
+		Public Property TextChangedEventOn() As Boolean = True
+
+		Public Property [ReadOnly]() As Boolean
+			Get
+				Return Not Me.ComboBox1.Enabled
+			End Get
+			Set(ByVal Value As Boolean)
+				Me.ComboBox1.Enabled = Not Value
+			End Set
+		End Property
+
+		Public Property CaptionColor() As Color
+			Get
+				Return Me.GroupBox1.ForeColor
+			End Get
+			Set(ByVal Value As Color)
+				Me.GroupBox1.ForeColor = Value
+			End Set
+		End Property
+
 		Public ReadOnly Property Items() As System.Windows.Forms.ComboBox.ObjectCollection
 			Get
 				Return Me.ComboBox1.Items
@@ -165,6 +194,7 @@ Namespace NetzFrame.Desk.Controls4
 				' font from the box.
 				Me.ComboBox1.Font = New Font(Me.ComboBox1.Font, FontStyle.Regular)
 				mbooDoOnce = True
+				TextChangedEventOn = True
 			Catch ex As Exception
 				RaiseException(ex)
 			End Try
@@ -194,7 +224,7 @@ Namespace NetzFrame.Desk.Controls4
 				Else
 					If mbooShowUntilTextChange Then Me.ToolTip1.SetToolTip(Me.ComboBox1, strText)
 				End If
-				RaiseEvent TextChanged(strText)
+				If TextChangedEventOn Then RaiseEvent TextChanged(strText)
 			Catch ex As Exception
 				RaiseException(ex)
 			End Try

@@ -8,6 +8,7 @@ Namespace NetzFrame.Desk.Controls4
     ''' </summary>
     <Serializable()> Public Class BoxedTextBox
         Inherits ValreRa.NetzFrame.Desk.Controls0.ValidatingUserControlZ
+        Implements IKey
 
         Public Event TextChanged(ByVal aText As String)
         Public Event ResetCaption()
@@ -40,10 +41,11 @@ Namespace NetzFrame.Desk.Controls4
 
         Public Overrides Property Text() As String
             Get
+                If Crypt Then Return Security.Encryption.AlgorithmForText.Encrypt(Me.TextBox1.Text.Trim)
                 Return Me.TextBox1.Text
             End Get
             Set(ByVal Value As String)
-                Me.TextBox1.Text = Value
+                Me.TextBox1.Text = If(Crypt, Security.Encryption.AlgorithmForText.Decrypt(Value), Value)
             End Set
         End Property
 
@@ -62,6 +64,60 @@ Namespace NetzFrame.Desk.Controls4
             End Get
             Set(ByVal Value As HorizontalAlignment)
                 Me.TextBox1.TextAlign = Value
+            End Set
+        End Property
+
+        Public Property [ReadOnly]() As Boolean
+            Get
+                Return Me.TextBox1.ReadOnly
+            End Get
+            Set(ByVal Value As Boolean)
+                Me.TextBox1.ReadOnly = Value
+            End Set
+        End Property
+
+        Public Property CaptionColor() As Color
+            Get
+                Return Me.GroupBox1.ForeColor
+            End Get
+            Set(ByVal Value As Color)
+                Me.GroupBox1.ForeColor = Value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' True hands Text out encrypted and takes it in encrypted, as the C# RichTextBoxZ does.
+        ''' </summary>
+        Public Property Crypt() As Boolean
+
+        ''' <summary>
+        ''' Drops every TextChanged handler, so a caller can switch what typing does.
+        ''' </summary>
+        Public Sub ClearTextChangedEvent()
+            TextChangedEvent = Nothing
+        End Sub
+
+        Private ReadOnly Property KeyOfBox() As String Implements IKey.Key
+            Get
+                Return Key
+            End Get
+        End Property
+
+        Private Property NameOfBox() As String Implements IName.Name
+            Get
+                Return Name
+            End Get
+            Set(ByVal Value As String)
+                Name = Value
+            End Set
+        End Property
+
+        Private Property TagOfBox() As Object Implements ITag.Tag
+            Get
+                Return Tag
+            End Get
+            Set(ByVal Value As Object)
+                Tag = Value
             End Set
         End Property
 

@@ -3,11 +3,11 @@ using System.ComponentModel;
 using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
-using ValreRa.LanraTra.Data.HardDrive;
-using ValreRa.LanraTra.Events;
-using ValreRa.LanraTra.Syztem;
+using ValreRa.NetzFrame.Data.HardDrive;
+using ValreRa.NetzFrame.Events;
+using ValreRa.NetzFrame.Syztem;
 
-namespace ValreRa.LanraTra.Desk.Controls
+namespace ValreRa.NetzFrame.Desk.Controls
 {
     /// <summary>
     /// Wraps one rich text box and one web browser in two tabs. Tab 0 edits the raw text, and tab 1
@@ -67,13 +67,13 @@ namespace ValreRa.LanraTra.Desk.Controls
             // with a path separator.
             mFilePathName = Local.NetzFolderLocation + @"Temp\";
 
-            if (!Folder.Exists(mFilePathName))
-                Folder.Create(mFilePathName);
+            if (!new Folder().Exists(mFilePathName))
+                new Folder().Create(mFilePathName);
 
             // Each instance gets its own temp file name under the shared Temp folder, so two boxes
             // on one form never overwrite each other's rendered page. The file itself is only
             // written when the HTML tab is shown.
-            mFilePathName += Guid.NewGuid();
+            mFilePathName += System.Guid.NewGuid();
 
             SetStyle(ControlStyles.StandardDoubleClick, true);
             UpdateStyles();
@@ -188,8 +188,8 @@ namespace ValreRa.LanraTra.Desk.Controls
         {
             base.Dispose();
 
-            if (File.Exists(mFilePathName))
-                File.Delete(mFilePathName);
+            if (System.IO.File.Exists(mFilePathName))
+                System.IO.File.Delete(mFilePathName);
         }
 
         #endregion

@@ -1,6 +1,5 @@
-using ValreRa.LanraTra.Security;
-using ValreRa.LanraTra.Syztem;
-using ValreRa.LanraTra.Syztem2;
+using ValreRa.NetzFrame.Security;
+using ValreRa.NetzFrame.Syztem;
 
 namespace ValreRa.LanraTra.Desk.Controls
 {

@@ -2,17 +2,17 @@ using System;
 using System.Linq;
 using System.ComponentModel;
 using System.Data;
-using ValreRa.LanraTra.Data;
-using ValreRa.LanraTra.Syztem;
-using ValreRa.LanraTra.Events;
-using ValreRa.LanraTra.Exceptions;
+using ValreRa.NetzFrame.Data;
+using ValreRa.NetzFrame.Syztem;
+using ValreRa.NetzFrame.Events;
+using ValreRa.NetzFrame.Exceptions;
 using Et = ValreRa.LanraTra.Desk.Controls.Drill;
 
 namespace ValreRa.LanraTra.Desk.Controls
 {
 	using System.Diagnostics;
 	using System.Globalization;
-	using Data.@base.Objects;
+	using NetzFrame.Data.@base.Objects;
 
 	/// <summary>
 	/// Pick list
@@ -499,7 +499,7 @@ namespace ValreRa.LanraTra.Desk.Controls
 		private EditModeType mEditMode = EditModeType.ReadWrite;
 		protected readonly DBpopTable mdBpopTable = new DBpopTable();
 		private IContainer components = null;
-		private ValreRa.LanraTra.Data.@base.Objects.SprocOutputs DataReturned { get; set; }
+		private ValreRa.NetzFrame.Data.@base.Objects.SprocOutputs DataReturned { get; set; }
 
 		protected DbPopControl()
 		{

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using ValreRa.LanraTra.Exceptions;
+using ValreRa.NetzFrame.Exceptions;
 
 namespace ValreRa.LanraTra.Desk.Controls
 {

@@ -1,11 +1,11 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
-using ValreRa.LanraTra.Data;
-using ValreRa.LanraTra.Data.@base.Objects;
-using ValreRa.LanraTra.Data.HardDrive;
-using ValreRa.LanraTra.Syztem;
-using Ss = ValreRa.LanraTra.Desk.Controls.Store;
+using ValreRa.NetzFrame.Data;
+using ValreRa.NetzFrame.Data.@base.Objects;
+using ValreRa.NetzFrame.Data.HardDrive;
+using ValreRa.NetzFrame.Syztem;
+using Ss = ValreRa.NetzFrame.Desk.Controls.Store;
 
 namespace ValreRa.LanraTra.Desk.Controls
 {
@@ -278,7 +278,7 @@ namespace ValreRa.LanraTra.Desk.Controls
 			mdbCc.Server = Ss.Disk.Get<string>("dblogonControl1", "boxedTextBox11Server", false);
 			mdbCc.Database = Ss.Disk.Get<string>("dblogonControl1", "boxedTextBox22Database", false);
 			mdbCc.UserName = Ss.Disk.Get<string>("dblogonControl1", "boxedTextBox33UserName", false);
-			mdbCc.set_Password(false, Ss.Disk.Get<string>("dblogonControl1", "boxedTextBox44Password", false));
+			mdbCc[false] = Ss.Disk.Get<string>("dblogonControl1", "boxedTextBox44Password", false);
 			return mdbCc;
 		}
 		/// <summary>
@@ -293,7 +293,7 @@ namespace ValreRa.LanraTra.Desk.Controls
 				return (!string.IsNullOrEmpty(mdbCc.Server)
 					&& !string.IsNullOrEmpty(mdbCc.Database)
 					&& !string.IsNullOrEmpty(mdbCc.UserName)
-					&& !string.IsNullOrEmpty(mdbCc.get_Password(true)));
+					&& !string.IsNullOrEmpty(mdbCc[true]));
 			}
 		}
 

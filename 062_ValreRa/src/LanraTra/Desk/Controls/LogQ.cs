@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Concurrent;
 using System.Windows.Forms;
-using ValreRa.LanraTra.Local;
 
 namespace ValreRa.LanraTra.Desk.Controls
 {

@@ -17,7 +17,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         {
         }
 
-        public DataTableSprocOutputs(DataTable data, SprocOutputs sprocOuts, int sprocReturned)
+        public DataTableSprocOutputs(DataTable data, SprocOutputs sprocOuts, object sprocReturned)
         {
             mDataTable = data;
             mSprocOutputs = sprocOuts ?? new SprocOutputs();

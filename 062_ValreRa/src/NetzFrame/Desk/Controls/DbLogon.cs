@@ -81,10 +81,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
       private void InitializeComponent()
       {
          this.groupBox1 = new System.Windows.Forms.GroupBox();
-         this.boxedTextBox4 = new ValreRa.NetzFrame.Desk.Controls.BoxedTextBox();
-         this.boxedTextBox3 = new ValreRa.NetzFrame.Desk.Controls.BoxedTextBox();
-         this.boxedTextBox2 = new ValreRa.NetzFrame.Desk.Controls.BoxedTextBox();
-         this.boxedTextBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedTextBox();
+         this.boxedTextBox4 = new ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox();
+         this.boxedTextBox3 = new ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox();
+         this.boxedTextBox2 = new ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox();
+         this.boxedTextBox1 = new ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox();
          this.groupBox2 = new System.Windows.Forms.GroupBox();
          this.boxedCheckBox2 = new ValreRa.NetzFrame.Desk.Controls.BoxedCheckBox();
          this.boxedCheckBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedCheckBox();

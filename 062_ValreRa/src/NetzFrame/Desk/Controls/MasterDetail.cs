@@ -454,14 +454,14 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 // Removes any earlier text handler before attaching the one for this mode, so
                 // handlers never pile up and the modes never both run.
                 boxedTextBox1.ClearTextChangedEvent();
-                boxedTextBox1.TextChanged += SearchDatabase;
+                boxedTextBox1.TextChanged += aText => SearchDatabase?.Invoke(boxedTextBox1, null);
                 // A database search runs at once, even when the text is empty.
                 if(SearchDatabase!=null) SearchDatabase(boxedTextBox1, null);
             }
             else if (radioButton2.Checked)
             {
                 boxedTextBox1.ClearTextChangedEvent();
-                boxedTextBox1.TextChanged += SearchMemory;
+                boxedTextBox1.TextChanged += aText => SearchMemory?.Invoke(boxedTextBox1, null);
                 // A memory search with blank text is skipped, but it still searches as the user
                 // types.
                 if (SearchMemory != null && boxedTextBox1.Text.Trim() != "") SearchMemory(boxedTextBox1, null);

@@ -97,9 +97,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
             sprocOuts.Add("RTN", returned);
 
             if (mCurIdbControls[idx] != null)
-                ValreRa.NetzFrame.Desk.Store.Db.Check(mCurIdbControls[idx], sprocOuts, out hasError);
+                Store.Db.Check(mCurIdbControls[idx], sprocOuts, out hasError);
             else
-                ValreRa.NetzFrame.Desk.Store.Db.Check(ref sprocOuts, out hasError);
+                Store.Db.Check(ref sprocOuts, out hasError);
         }
 
         /// <summary>
@@ -156,11 +156,11 @@ namespace ValreRa.NetzFrame.Desk.Controls
         /// </summary>
         private static void Route(ref Control cntrl, ref byte id)
         {
-            if (!mDBsetFlag && ValreRa.NetzFrame.Desk.Store.Db.Open())
+            if (!mDBsetFlag && Store.Db.Open())
             {
-                ValreRa.NetzFrame.Desk.Store.Db.Server(1).Results += DbServer1Results;
-                ValreRa.NetzFrame.Desk.Store.Db.Server(2).Results += DbServer2Results;
-                ValreRa.NetzFrame.Desk.Store.Db.Server(3).Results += DbServer3Results;
+                Store.Db.Server(1).Results += DbServer1Results;
+                Store.Db.Server(2).Results += DbServer2Results;
+                Store.Db.Server(3).Results += DbServer3Results;
                 mDBsetFlag = true;
             }
             else if (!mDBsetFlag)
@@ -183,7 +183,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 switch (lc.Mode)
                 {
                     case DbMode.GetAll:
-                        var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sproc(lTag, lc.Mode);
+                        var lsproc1 = Store.Db.Sprocs(lTag).Sproc(lTag, lc.Mode);
                         if (lsproc1 == null)
                         {
                             Debug.WriteLine("Qpro Route lsproc = null. 2");
@@ -196,7 +196,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         DbExecuteForDataTable(lsproc1, id, out lData);
                         break;
                     case DbMode.GetAssigned:
-                        var lsprocs1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sprocs(lTag, lc.Mode);
+                        var lsprocs1 = Store.Db.Sprocs(lTag).Sprocs(lTag, lc.Mode);
 
                         if (lsprocs1 == null)
                         {
@@ -222,7 +222,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             else if (cntrl is DBpick)
             {
                 var lc = cntrl.Typ<DBpick>();
-                var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
+                var lsproc1 = Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
                 lsproc1 = lsproc1.Lone();
                 if (lsproc1 == null)
                     Debug.WriteLine("Qpro Route lsproc = null.");
@@ -242,7 +242,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             else if (cntrl is DBpop)
             {
                 var lc = cntrl.Typ<DBpop>();
-                var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
+                var lsproc1 = Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
                 lsproc1 = lsproc1.Lone();
 
                 // A pop control without parameters is skipped with nothing run and nothing shown.
@@ -265,7 +265,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             else if (cntrl is DBselect)
             {
                 var lc = cntrl.Typ<DBselect>();
-                var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
+                var lsproc1 = Store.Db.Sprocs(lc.DBsetname).Sproc(lc.DBsetname, lc.Mode);
                 lsproc1 = lsproc1.Lone();
                 if (lsproc1 == null)
                     Debug.WriteLine("Qpro Route lsproc = null.");
@@ -285,7 +285,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 var lc = cntrl.Typ<IDbPopControl>();
 
                 var lTag = cntrl.Tag.ToString();
-                var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sproc(lTag, lc.Mode);
+                var lsproc1 = Store.Db.Sprocs(lTag).Sproc(lTag, lc.Mode);
                 lsproc1 = lsproc1.Lone();
 
                 if (lsproc1 == null)
@@ -311,7 +311,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     case DbMode.None:
                         break;
                     case DbMode.GetAll:
-                        var lsproc1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sproc(lTag, mCurIdbControls[id - 1].Mode);
+                        var lsproc1 = Store.Db.Sprocs(lTag).Sproc(lTag, mCurIdbControls[id - 1].Mode);
                         lsproc1 = lsproc1.Lone();
 
                         if (lsproc1 == null)
@@ -324,7 +324,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                         break;
                     case DbMode.GetAssigned:
-                        var lsprocs1 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sprocs(mCurIdbControls[id - 1].Mode);
+                        var lsprocs1 = Store.Db.Sprocs(lTag).Sprocs(mCurIdbControls[id - 1].Mode);
                         lsprocs1 = lsprocs1.Lone();
 
                         if (lsprocs1 == null)
@@ -334,8 +334,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         }
                         else
                         {
-                            foreach (ISqlServerStoredProcedure lsproc2 in lsprocs1)
-                                lsproc2.Debug(true);
+                            foreach (ISqlServerStoredProcedure lsproc in lsprocs1)
+                                lsproc.Debug(true);
 
                             DbExecuteForDataTable(lsprocs1, id, out lData);
                         }
@@ -343,7 +343,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     case DbMode.EditAdd:
                     case DbMode.EditChange:
                     case DbMode.EditTrash:
-                        var lsproc2 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sproc(lTag, mCurIdbControls[id - 1].Mode);
+                        var lsproc2 = Store.Db.Sprocs(lTag).Sproc(lTag, mCurIdbControls[id - 1].Mode);
                         lsproc2 = lsproc2.Lone();
 
                         if (lsproc2 == null)
@@ -357,7 +357,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         break;
                     case DbMode.EditAssign:
                     case DbMode.EditUnAssign:
-                        var lsprocs2 = ValreRa.NetzFrame.Desk.Store.Db.Sprocs(lTag).Sprocs(mCurIdbControls[id - 1].Mode);
+                        var lsprocs2 = Store.Db.Sprocs(lTag).Sprocs(mCurIdbControls[id - 1].Mode);
                         lsprocs2 = lsprocs2.Lone();
 
                         if (lsprocs2 == null)
@@ -433,7 +433,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         /// </summary>
         private static void DbExecuteForDataTable(ISqlServerStoredProcedure sproc, byte id, out DataTableSprocOutputs data)
         {
-            var lserver = ValreRa.NetzFrame.Desk.Store.Db.Server(id);
+            var lserver = Store.Db.Server(id);
 
             data = new DataTableSprocOutputs(lserver.ExecuteForDataTable(sproc), lserver.Outputs, lserver.Returned);
         }
@@ -443,7 +443,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         /// </summary>
         private static void DbExecuteForDataTable(SqlServerStoredProcedures sprocs, byte id, out DataTableSprocOutputs data)
         {
-            var lserver = ValreRa.NetzFrame.Desk.Store.Db.Server(id);
+            var lserver = Store.Db.Server(id);
             lserver.ExecuteForDataTable(sprocs);
 
 
@@ -452,13 +452,13 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
         private static void DbExecute(ISqlServerStoredProcedure sproc, byte id)
         {
-            var lserver = ValreRa.NetzFrame.Desk.Store.Db.Server(id);
+            var lserver = Store.Db.Server(id);
             lserver.Execute(sproc);
         }
 
         private static void DbExecute(IEnumerable<ISqlServerStoredProcedure> sprocs, byte id)
         {
-            var lserver = ValreRa.NetzFrame.Desk.Store.Db.Server(id);
+            var lserver = Store.Db.Server(id);
             lserver.Execute(sprocs);
         }
 

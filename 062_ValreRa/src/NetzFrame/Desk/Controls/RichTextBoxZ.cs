@@ -10,7 +10,7 @@ using ValreRa.NetzFrame.Syztem;
 namespace ValreRa.NetzFrame.Desk.Controls
 {
 
-    public class RichTextBoxZ : RichTextBox, IKey, IText
+    public class RichTextBoxZ : RichTextBox, IKey, IText, ILines
     {
         private uint mId;
         private string mGuid = "";
@@ -42,7 +42,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             if (!Uri.TryCreate(e.LinkText, UriKind.Absolute, out uri)) return;
             if (uri.Scheme != Uri.UriSchemeHttp && uri.Scheme != Uri.UriSchemeHttps &&
                 uri.Scheme != Uri.UriSchemeMailto && uri.Scheme != Uri.UriSchemeFtp) return;
-            Process.Start(uri.AbsoluteUri);
+            System.Diagnostics.Process.Start(uri.AbsoluteUri);
         }
 
         public bool Crypt

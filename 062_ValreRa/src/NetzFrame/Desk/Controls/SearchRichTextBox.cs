@@ -21,7 +21,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         public SearchRichTextBox()
         {
             InitializeComponent();
-            this.boxedTextBox1.TextChanged += new EventHandler(this.BoxedTextBox1TextChanged);
+            this.boxedTextBox1.TextChanged += aText => BoxedTextBox1TextChanged(boxedTextBox1, null);
             this.richTextBoxZ1.Validating += new CancelEventHandler(this.RichTextBoxZ1Validating);
             this.richTextBoxZ1.Validated += new EventHandler(this.RichTextBoxZ1Validated);
             this.boxedTextBox1.KeyDown += new KeyEventHandler(this.ControlKeyDown);

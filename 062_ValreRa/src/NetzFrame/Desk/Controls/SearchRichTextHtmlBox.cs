@@ -38,7 +38,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
          InitializeComponent();
 
 
-         boxedTextBox1.TextChanged += BoxedTextBox1TextChanged;
+         boxedTextBox1.TextChanged += aText => BoxedTextBox1TextChanged(boxedTextBox1, null);
          boxedTextHtmlBox1.Validating += BoxedTextHtmlBox1Validating;
          boxedTextHtmlBox1.Validated += BoxedTextHtmlBox1Validated;
          boxedTextHtmlBox1.Navigate += BoxedTextHtmlBox1Navigate;
@@ -248,7 +248,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
       private void InitializeComponent()
       {
-         this.boxedTextBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedTextBox();
+         this.boxedTextBox1 = new ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox();
          this.groupBox1 = new System.Windows.Forms.GroupBox();
          this.boxedTextHtmlBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedRichTextHtmlBox();
          this.groupBox1.SuspendLayout();

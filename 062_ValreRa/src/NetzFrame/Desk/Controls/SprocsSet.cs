@@ -6,7 +6,7 @@ using ValreRa.NetzFrame.Data;
 using ValreRa.NetzFrame.Data.@base.Objects;
 using ValreRa.NetzFrame.Exceptions;
 using ValreRa.NetzFrame.Extensions;
-using ValreRa.NetzFrame.Local;
+using static ValreRa.NetzFrame.Local;
 using ValreRa.NetzFrame.Syztem;
 
 namespace ValreRa.NetzFrame.Desk.Controls
@@ -31,7 +31,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             if (sproc == null)
             {
                 sproc = new StoredProcedure(SprocName(tag, mode));
-                Store.Db.Server().AddStoredProcedureParams(ref sproc);
+                Store.Db.Server(1).AddStoredProcedureParams(ref sproc);
                 TryAdd(setKey, sproc);
             }
 
@@ -74,8 +74,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         var value = val;
                         // Each value gets its own copy, so setting the key parameter leaves the
                         // cached definition untouched.
-                        var sproc = new StoredProcedure(sprocToAdd);
-                        sproc.Parameters[key].Value = C.Typ(value);
+                        var sproc = sprocToAdd.Lone();
+                        sproc.Parameters[key].Value = C.Typ<T>(value);
                         if (mSprocsTable == null) mSprocsTable = new SqlServerStoredProceduresTable(mode, sproc);
                         else mSprocsTable.Add(mode, sproc);
                     }
@@ -92,7 +92,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                             foreach (var sp in sprocs)
                             {
                                 var sproc = sp;
-                                sproc.Parameters[key].Value = C.Typ(value);
+                                sproc.Parameters[key].Value = C.Typ<T>(value);
                             }
                         }
                     }
@@ -107,7 +107,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                             foreach (var sp in sprocs)
                             {
                                 var sproc = sp;
-                                sproc.Parameters[key].Value = C.Typ(value);
+                                sproc.Parameters[key].Value = C.Typ<T>(value);
                             }
                             mSprocsTable.Sprocs(mode).Add(sprocs);
                         }
@@ -124,7 +124,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 foreach (var sp in sprocs)
                 {
                     var sproc = sp;
-                    sproc.Debug(offLine: false);
+                    sproc.Debug(writeToFile: false);
                 }
             }
             return mSprocsTable != null ? mSprocsTable.Sprocs(mode) : null;
@@ -142,8 +142,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     mSprocsTable.Sprocs(mode).Count == 0)
                 {
                     var sprocToAdd = Sproc(tag, mode);
-                    var sproc = new StoredProcedure(sprocToAdd);
-                    sproc.Parameters[key].Value = C.Typ(value);
+                    var sproc = sprocToAdd.Lone();
+                    sproc.Parameters[key].Value = C.Typ<T>(value);
                     if (mSprocsTable == null) mSprocsTable = new SqlServerStoredProceduresTable(mode, sproc);
                     else mSprocsTable.Add(mode, sproc);
                 }
@@ -153,7 +153,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     foreach (var sp in sprocs)
                     {
                         var sproc = sp;
-                        sproc.Parameters[key].Value = C.Typ(value);
+                        sproc.Parameters[key].Value = C.Typ<T>(value);
                     }
                 }
             }
@@ -163,7 +163,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
             foreach (var sp in sprocss)
             {
                 var sproc = sp;
-                sproc.Debug(offLine: false);
+                sproc.Debug(writeToFile: false);
             }
             return mSprocsTable.Sprocs(mode);
         }

@@ -14,7 +14,7 @@ using ValreRa.NetzFrame.Data.@base.Objects;
 using ValreRa.NetzFrame.Data.HardDrive;
 using ValreRa.NetzFrame.Desk.Controls;
 using ValreRa.NetzFrame.Exceptions;
-using ValreRa.NetzFrame.Persist;
+using ValreRa.NetzFrame.Extensions;
 using ValreRa.NetzFrame.Syztem;
 
 namespace ValreRa.NetzFrame.Desk.Controls
@@ -142,7 +142,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 // 3.
                 for (byte index = 1; index < 4; index++)
                 {
-                    IMssqlServer server = new Server(DbCc.Val());
+                    var server = new Server(DbCc.Val());
                     if (server.CanConnect)
                         mDbEngine.TryAdd(index , server);
                     else
@@ -281,7 +281,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         {
 							cntrl.Validated += ControlSetValue;
 						}
-						if      (cntrl is DBpick ) C.Typ<DBpick>(cntrl).TextChanged += DbPick;
+						if      (cntrl is DBpick ) C.Typ<DBpick>(cntrl).TextChanged += aText => DbPick(cntrl, aText);
 						else if (cntrl is DBpop  ) C.Typ<DBpop>(cntrl).DataPop += DbDataPop;
 						else if (cntrl is DBselect) PopDBselect(C.Typ<DBselect>(cntrl));
 					}
@@ -447,10 +447,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
 			{
 				// @HasError must come back as a boolean output. Its error text is shown in the
 				// message form, and the success text is sent to the status message.
-				if ((bool)spOuts.get_Value("@HasError"))
+				if ((bool)spOuts["@HasError"])
 				{
 					hasError = true;
-					string mError = spOuts.get_Value("@ErrorMessage").ToString();
+					string mError = spOuts["@ErrorMessage"].ToString();
 					Store.Frame.ShowMesageForm("Database Error", mError, 4);
 				}
 				else
@@ -509,11 +509,11 @@ namespace ValreRa.NetzFrame.Desk.Controls
 			internal static void Check(ref SprocOutputs spOuts, out bool hasError)
 			{
 				string mError;
-				if ((bool)spOuts.get_Value("@HasError"))
+				if ((bool)spOuts["@HasError"])
 				{
 					hasError = true;
 					mError = "Data operation failed.";
-					string mErr = spOuts.get_Value("@ErrorMessage").ToString();
+					string mErr = spOuts["@ErrorMessage"].ToString();
 					Store.Frame.ShowMesageForm("Database Error", mErr, 4);
 				}
 				else
@@ -553,7 +553,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     }
                     else
 					{
-                        ((Control)edit).Invoke(mCityDelegate, edit, spOuts.get_Value("@ID").ToString());						
+                        ((Control)edit).Invoke(mCityDelegate, edit, spOuts["@ID"].ToString());						
 						break;
 					}
                 }
@@ -565,14 +565,14 @@ namespace ValreRa.NetzFrame.Desk.Controls
 				{
 					// The parameter is looked up in the set named by the owning IDbControl's Tag
 					// for its current Mode, using the sender's Tag as the parameter name.
-					return Sprocs(mEdit.Tag.ToString()).Sproc(mEdit.Tag.ToString(), mEdit.Mode).Parameters.get_Value(sender.Tag.ToString());
+					return Sprocs(mEdit.Tag.ToString()).Sproc(mEdit.Tag.ToString(), mEdit.Mode).Parameters[sender.Tag.ToString()];
 				}
 				throw new AppException("Drill.UpControl<IDBControl> failed error for Control sender: " + sender.Name + " text: " + sender.Text + " tag: " + sender.Tag);
 			}
 			
 			private static SqlServerSprocParam SprocParam(DBpick sender)
 			{
-				return Sprocs(sender.DBsetname).Sproc(sender.DBsetname, sender.Mode).Parameters.get_Value(sender.Tag.ToString());
+				return Sprocs(sender.DBsetname).Sproc(sender.DBsetname, sender.Mode).Parameters[sender.Tag.ToString()];
 			}
 
 			private static IEnumerable<SqlServerSprocParam> SprocParams(Control sender)
@@ -583,7 +583,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 					SqlServerStoredProcedures mSprocs = Sprocs(cntrl.Tag.ToString()).Sprocs(cntrl.Mode, false);
 					// Gathers the same-named parameter from every procedure of the mode, so one
 					// search text fills all of them.
-					if (mSprocs != null) mRes.AddRange(mSprocs.Select(item => item.Parameters.get_Value(sender.Tag.ToString())));
+					if (mSprocs != null) mRes.AddRange(mSprocs.Select(item => item.Parameters[sender.Tag.ToString()]));
 					else Debug.WriteLine(@"SprocParams(Control sender) lsprocs is null for: "+cntrl.Name);
 					return mRes;
 				}
@@ -652,9 +652,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
 				// The file name is the folder, the store name and the user name joined with no
 				// separator, plus ".ini". A store named "App" and a user named "bob" give
 				// "{folder}Appbob.ini".
-				string file = Local.NetzFolderLocation + Store.mName + Syztem.Environment.get_UserName(1) + ".ini";
+				string file = Local.NetzFolderLocation + Store.mName + Syztem.Environment.get_UserName(true) + ".ini";
 				mIZfile = new InitZFile(file, true);
-				mIZfile.Open(FileOpenMode.OpenExisting);
+				mIZfile.Open(FileOpenMode.Open);
 			}
 
 			public static T Get<T>(string section, string element, bool isCrypted = false)
