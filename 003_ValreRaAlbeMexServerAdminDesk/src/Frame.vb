@@ -25,7 +25,7 @@ Public Class Frame
             ' These names appear in every connection status message below.
             Proxy1Name = "Administrator"
             Proxy2Name = "SSL Administrator"
-            AddWindowsMenu()
+            AddWindowsMenu(True)
         Catch ex As Exception
             RaiseException(ex)
         End Try
@@ -412,6 +412,24 @@ Public Class Frame
             RaiseMessage("Not connected to AlbeMex server.")
         End If
     End Sub
+    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            Dim fmWrongKeys As New WrongWWDKeysReceivedForm
+            AddHandler fmWrongKeys.RefreshMessages, AddressOf RefreshMessages
+            ShowChildForm(fmWrongKeys)
+        Catch ex As Exception
+            RaiseException(ex)
+        End Try
+    End Sub
+    Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            Dim fmMessages As New WWDServerMessagesForm
+            AddHandler fmMessages.RefreshMessages, AddressOf RefreshMessages
+            ShowChildForm(fmMessages)
+        Catch ex As Exception
+            RaiseException(ex)
+        End Try
+    End Sub
     Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
         Try
             If TwoProxy.P1Status = ValreRa.NetzFrame.Data.Remoting.Client.TwoProxy.Status.Connected Then
@@ -611,7 +629,7 @@ Public Class Frame
     End Sub
     Private Sub Frame_P2_FailedToConnect() Handles Me.P2_FailedToConnect
         Try
-            RaiseMessage(, Me.Proxy2Name & " failed to connect.")
+            RaiseMessage(Nothing, Me.Proxy2Name & " failed to connect.")
         Catch ex As Exception
             RaiseException(ex)
         End Try

@@ -13,6 +13,12 @@ Imports ValreRa.NetzFrame.Assembly
     WWDHostNotAvailable
     ' The name that the admin client gives to a host that refuses its connection.
     WWDServerOffline = WWDHostNotAvailable
+    ' The names that the admin desk and its controls give to a key that is not active and to a key
+    ' with no settings file.
+    NoWWDKey = NoWWDKeyFound
+    WrongKey = NoWWDKeyFound
+    NoINIFile = NoWWDFileFound
+    InvalidKey = NoWWDFileFound
 End Enum
 
 <Serializable()> Public Structure DBConnectConfigReturn

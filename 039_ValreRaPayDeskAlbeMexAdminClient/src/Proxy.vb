@@ -56,7 +56,7 @@ Public Class Proxy
 #Region " get promo code percentage discount value "
     Public Function GetDiscount(ByRef PromoCode As String, ByRef ProductType As Integer) As Integer
         Try
-            Dim objSproc As New StoredProcedure("PromoCodeDiscount")
+            Dim objSproc As SQLServerStoredProcedure = New StoredProcedure("PromoCodeDiscount")
             objSproc.Parameters.Add("@pPromoCode", PromoCode, SqlDbType.VarChar, 10, ParameterDirection.Input)
             objSproc.Parameters.Add("@pProductType", ProductType, SqlDbType.Int, 4, ParameterDirection.Input)
             objSproc.Parameters.Add("@pUnitDiscount", Nothing, SqlDbType.Int, 4, ParameterDirection.Output)
@@ -65,7 +65,7 @@ Public Class Proxy
             SprocReset()
             mobjSprocProxy.Execute(objSproc, PayWWDKey)
             If mintSprocRtn = 1 Then
-                Return CInt(mobjSprocOuts("@pUnitDiscount").Ob)
+                Return CInt(mobjSprocOuts.Item("@pUnitDiscount").Ob)
             Else
                 Output(Out.DiscountFailed)
                 Return -1
@@ -85,7 +85,7 @@ Public Class Proxy
       SprocReset()
       mobjSprocProxy.Execute(objSproc, PayWWDKey)
       If mintSprocRtn = 1 Then
-        Dim TranKey As String = mobjSprocOuts("@pConfirmationKey").Ob.ToString.Trim
+        Dim TranKey As String = mobjSprocOuts.Item("@pConfirmationKey").Ob.ToString.Trim
         If TranKey = ConfirmKey Then
           Output(Out.PaymentSuccess, aCreditCardInfo.ProductType)
           Return True
@@ -106,7 +106,7 @@ Public Class Proxy
 #Region " register software "
   Public Function Register(ByVal SoftwareProductType As NetzFrame.Payment.ProductType, ByVal RegistrationEmailAddress As String, ByVal MachineDomainName As String) As RegistrationResult
     Try
-      Dim objSproc As New StoredProcedure("RegisterSoftware")
+      Dim objSproc As SQLServerStoredProcedure = New StoredProcedure("RegisterSoftware")
       objSproc.Parameters.Add("@pSoftware", SoftwareProductType.ToString, SqlDbType.VarChar, 50, ParameterDirection.Input)
       objSproc.Parameters.Add("@pComputerMachineDomainName", MachineDomainName, SqlDbType.VarChar, 100, ParameterDirection.Input)
       objSproc.Parameters.Add("@pRegistrationEmailAddress", RegistrationEmailAddress, SqlDbType.VarChar, 50, ParameterDirection.Input)
@@ -151,7 +151,7 @@ Public Class Proxy
 
   Private Function GetPKey() As String
     Try
-      Dim objKey As Object = mobjSprocOuts("@pPKey").Ob
+      Dim objKey As Object = mobjSprocOuts.Item("@pPKey").Ob
       If Not objKey Is Nothing Then
         Dim PKey As String = objKey.ToString
         If PKey <> "" Then

@@ -24,6 +24,13 @@ Public Enum Status
   TurnedOff = Off
   NotConnected = Failed
   Configured = Onn
+  ' The admin desk's names: a configured proxy can connect and is connected on first use; a
+  ' failed one is disconnected, one turned off is disposed, and one not yet worked out is running.
+  CanConnect = Onn
+  Connecting = Onn
+  Disconnected = Failed
+  Disposed = Off
+  Running = Null
 End Enum
    
    Private menuP1Status As Status

@@ -238,7 +238,7 @@ Public Class MDIParent
     'Note: Forms save themselves to disk on close so we do not need a module wide _all variable. 
     '=====================================================================
     Protected Overloads Sub ShowChildForm(ByVal ChildForm As MDIChild, _
-                                          ByVal OpenOnce As Boolean)
+                                          Optional ByVal OpenOnce As Boolean = False)
         Try
             If Not ChildForm Is Nothing Then
                 ' Prevents duplicate AddHandler calls, which would make every error from this form

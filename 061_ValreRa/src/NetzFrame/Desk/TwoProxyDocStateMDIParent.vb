@@ -110,10 +110,10 @@ Partial Public Class TwoProxyDocStateMDIParent
 
 #Region "Methods"
     ''' <summary>
-    ''' Shadows, not Overrides, means a call through a DocStateMDIParent reference runs the base
+    ''' An overload, not an override: a call through a DocStateMDIParent reference runs the base
     ''' version. The child then gets no connection pair and no update handler.
     ''' </summary>
-    Protected Shadows Sub ShowChildForm(ByVal ChildForm As ValreRa.NetzFrame.Desk.OCATwoProxyDocStateMDIChild, Optional ByVal OpenOnce As Boolean = False)
+    Protected Overloads Sub ShowChildForm(ByVal ChildForm As ValreRa.NetzFrame.Desk.OCATwoProxyDocStateMDIChild, Optional ByVal OpenOnce As Boolean = False)
         Try
             ' This is assigned before the base call, so the child already holds the connection
             ' pair when the base class shows it.
