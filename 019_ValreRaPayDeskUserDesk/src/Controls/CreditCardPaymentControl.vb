@@ -86,7 +86,7 @@ Namespace Controls
                 Place(CardNumberBox, "Card Number", True, 0, 342, 274)
                 Place(VerifyCodeBox, "Verify Code", True, 276, 342, 136)
                 Place(CreditCardExpirationDateComboBox1, Nothing, True, 0, 392, 152)
-                Button1.SetBounds(276, 410, 136, 30) : Button1.Text = "Buy &Now"
+                Button1.SetBounds(276, 410, 136, 30) : Button1.Text = "Buy &Now" : Button1.Enabled = False
                 LinkLabel1.SetBounds(0, 470, 200, 20) : LinkLabel1.Text = "Privacy Policy"
                 LinkLabel2.SetBounds(212, 470, 200, 20) : LinkLabel2.Text = "Support"
                 Controls.AddRange(New Control() {Label1, Label2, PriceLabel1, CheckBox1, Button1, LinkLabel1, LinkLabel2})
@@ -198,14 +198,17 @@ Namespace Controls
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Buy Now opens once every required box has passed its check.
+        ''' </summary>
+        Private Sub Me_RequiredValidationsComplete() Handles Me.RequiredValidationsComplete
+            Button1.Enabled = True
+        End Sub
+
         Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
             Try
                 mobjTransaction.BillToCompany(CheckBox1.Checked)
-                If ValidateChildren(ValidationConstraints.None) Then
-                    RaiseEvent BuyNow(mobjTransaction.PaymentCreditCardInfo)
-                Else
-                    RaiseMessage("Please correct the entry in red.")
-                End If
+                RaiseEvent BuyNow(mobjTransaction.PaymentCreditCardInfo)
             Catch ex As Exception
                 RaiseException(ex)
             End Try

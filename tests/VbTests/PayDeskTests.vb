@@ -1,0 +1,139 @@
+Imports System.Windows.Forms
+Imports ValreRa.NetzFrame.Desk.Controls4
+Imports ValreRa.PayDesk.User.Desk.Controls
+
+''' <summary>
+''' The payment host stand-in (stubs/PayDeskServer) in an application domain of its own, as in a
+''' process of its own; it keeps what it received.
+''' </summary>
+Public Class PayHostRunner
+    Inherits MarshalByRefObject
+
+    Private mobjListener As Net.Sockets.TcpListener
+
+    Public Sub Start()
+        mobjListener = PayDeskServer.PaymentHost.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PayDeskServer.ini"), 443)
+    End Sub
+
+    Public Function Received() As String()
+        Return PayDeskServer.PaymentHost.Received.ToArray()
+    End Function
+
+    Public Sub [Stop]()
+        mobjListener.Stop()
+    End Sub
+
+End Class
+
+''' <summary>
+''' PayDesk (job 7) against the payment host stand-in, reached at https://localhost:443 through the
+''' registry setting that 039's Proxy reads (AlbeMex/TestURL/WWD_URL).
+''' </summary>
+Public Class PayDeskTests
+
+    Friend Shared Function StartPayHost(ByRef Domain As AppDomain) As PayHostRunner
+        Domain = AppDomain.CreateDomain("PayDeskServer", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Dim objHost As PayHostRunner = CType(Domain.CreateInstanceAndUnwrap(GetType(PayHostRunner).Assembly.FullName, GetType(PayHostRunner).FullName), PayHostRunner)
+        objHost.Start()
+        SaveSetting("AlbeMex", "TestURL", "WWD_URL", "localhost")
+        Dim strThumbprint As String = New Security.Cryptography.X509Certificates.X509Certificate2(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localhost.pfx"), "").Thumbprint
+        Net.ServicePointManager.ServerCertificateValidationCallback = Function(s, Cert, Chain, Errors) Cert.GetCertHashString() = strThumbprint
+        Return objHost
+    End Function
+
+    Friend Shared Sub StopPayHost(ByVal Host As PayHostRunner, ByVal Domain As AppDomain)
+        Net.ServicePointManager.ServerCertificateValidationCallback = Nothing
+        DeleteSetting("AlbeMex", "TestURL")
+        Host.Stop()
+        AppDomain.Unload(Domain)
+    End Sub
+
+    ''' <summary>Closes each error dialog that opens, keeping its text.</summary>
+    Friend Shared Function ErrorDialogCloser(ByVal Shown As List(Of String)) As Timer
+        Dim objTimer As New Timer With {.Interval = 100}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each Dialog As Form In Application.OpenForms.OfType(Of ValreRa.NetzFrame.Desk.ErrorForm).ToArray()
+                                          Shown.Add(String.Join(" ", Ui.Find(Of TextBoxBase)(Dialog)?.Text))
+                                          Dialog.Close()
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        Return objTimer
+    End Function
+
+    ''' <summary>Types into a box as its user does: focus in, text, and on to the next box.</summary>
+    Private Shared Sub Enter(ByVal Box As Control, ByVal Text As String)
+        Dim objEdit As Control = If(CType(Ui.Find(Of TextBox)(Box), Control), Ui.Find(Of ComboBox)(Box))
+        objEdit.Focus() : Application.DoEvents()
+        objEdit.Text = Text : Application.DoEvents()
+    End Sub
+
+    Private Shared Function Box(ByVal Pay As Control, ByVal Caption As String) As Control
+        Return Ui.Find(Of BoxedTextBox)(Pay, Function(b) b.Caption.StartsWith(Caption))
+    End Function
+
+    ''' <summary>
+    ''' Fills the purchase form of PayDesk as a buyer does (the card passes 022's checks).
+    ''' </summary>
+    Friend Shared Sub FillPurchase(ByVal Pay As CreditCardPaymentControl, ByVal PromoCode As String)
+        Enter(Ui.Find(Of ProductTypeComboBox)(Pay), "AlbeMex")
+        Enter(Box(Pay, "Quantity"), "2")
+        Enter(Box(Pay, "Promo Code"), PromoCode)
+        Enter(Box(Pay, "Email Address"), "buyer@example.com")
+        Enter(Box(Pay, "First Name"), "Ada")
+        Enter(Box(Pay, "Last Name"), "Lovelace")
+        Enter(Box(Pay, "Billing Address"), "1 Main Street")
+        Enter(Box(Pay, "City"), "Springfield")
+        Enter(Ui.Find(Of ValreRa.NetzFrame.Desk.Controls5.StatesComboBox)(Pay), "IL")
+        Enter(Ui.Find(Of ValreRa.NetzFrame.Desk.Controls5.CountriesComboBox)(Pay), "US")
+        Enter(Box(Pay, "Zip Code"), "62701")
+        Enter(Ui.Find(Of CreditCardTypeCombobox)(Pay), "Visa")
+        Enter(Box(Pay, "Card Number"), "4111-1111-1111-1111")
+        Enter(Box(Pay, "Verify Code"), "123")
+        Enter(Ui.Find(Of MonthComboBox)(Pay), "12")
+        Enter(Ui.Find(Of YearNowFutureComboBox)(Pay), (Date.Today.Year + 1).ToString())
+        Ui.Find(Of CheckBox)(Pay).Focus() : Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub PayDesk_PricesWithThePromoDiscountAndSendsTheCheckedPaymentWhichTheHostRefuses()
+        Dim objDomain As AppDomain = Nothing
+        Dim objHost As PayHostRunner = StartPayHost(objDomain)
+        Dim colErrors As New List(Of String)
+        Dim strPriceList As String = Nothing, strPrice As String = Nothing, booBuyable As Boolean, booCharged As Boolean = True, strButton As String = Nothing
+        Try
+            Ui.Run(Sub()
+                       Dim Closer As Timer = ErrorDialogCloser(colErrors)
+                       Dim Form As New ValreRa.PayDesk.User.Desk.SDIForm()
+                       Ui.ShowAndActivate(Form)
+                       Dim Pay As CreditCardPaymentControl = Ui.Find(Of CreditCardPaymentControl)(Form)
+                       strPriceList = Ui.Find(Of Label)(Pay, Function(l) l.Text.Contains("$")).Text
+                       FillPurchase(Pay, "WELCOME10")
+                       strPrice = Ui.Find(Of PriceLabel)(Pay).Amount
+                       Dim BuyNow As Button = Ui.Find(Of Button)(Pay)
+                       booBuyable = BuyNow.Enabled
+                       BuyNow.PerformClick()
+                       Ui.WaitFor(Function() colErrors.Count > 0)
+                       booCharged = Pay.CreditCardWasCharged
+                       strButton = BuyNow.Text
+                       Form.Close()
+                       Closer.Stop()
+                   End Sub)
+            Dim astrReceived As String() = objHost.Received()
+            Assert.Equal("AlbeMex $375   WebzDesk $395   Support $75", strPriceList)
+            Assert.Equal("675.00", strPrice)
+            Assert.True(booBuyable)
+            Assert.Contains(astrReceived, Function(r) r.StartsWith("PromoCodeDiscount @pProductType=2 @pPromoCode=WELCOME10 "))
+            Dim strPayment As String = astrReceived.Single(Function(r) r.StartsWith("CreditCardPayment "))
+            Assert.Contains("@pProductQuantity=2", strPayment)
+            Assert.Contains("@pCreditCardNumber=4111111111111111", strPayment)
+            Assert.Contains("@pCreditCardExpirationDate=12/" & (Date.Today.Year + 1).ToString(), strPayment)
+            Assert.Contains("Credit card charge failure. Please call customer service.", String.Join("|", colErrors))
+            Assert.False(booCharged)
+            Assert.Equal("Buy &Now", strButton)
+        Finally
+            StopPayHost(objHost, objDomain)
+        End Try
+    End Sub
+
+End Class
