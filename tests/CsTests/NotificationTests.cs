@@ -34,7 +34,10 @@ namespace ValreRa.Tests
 
         private void Serve()
         {
-            using (TcpClient client = mListener.AcceptTcpClient())
+            TcpClient accepted;
+            // A test that fails before sending stops the listener while it waits: no session.
+            try { accepted = mListener.AcceptTcpClient(); } catch (SocketException) { return; }
+            using (TcpClient client = accepted)
             {
                 var reader = new StreamReader(client.GetStream());
                 var writer = new StreamWriter(client.GetStream()) { AutoFlush = true, NewLine = "\r\n" };
@@ -78,6 +81,9 @@ namespace ValreRa.Tests
             string folder = Path.Combine(Path.GetTempPath(), "valrera-mail2") + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(folder);
             File.WriteAllText(folder + "prices.pdf", "%PDF-1.4 prices");
+            // Email2 reads its attachments folder from the options of the store that its desk opened.
+            System.Environment.SetEnvironmentVariable("SystemDrive", Path.Combine(Path.GetTempPath(), "ValreRa.Tests.Drive"));
+            ValreRa.NetzFrame.Desk.Controls.Store.Open("SpekTor1.0.0.0");
             using (var smtp = new SmtpStandIn())
             {
                 var message = new EmailMessage("user@mail.example", "desk@mail.example") { Subject = "Prices", Body = "The list is attached.", Priority = MailPriority.High, Uid = 7 };

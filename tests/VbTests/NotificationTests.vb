@@ -26,7 +26,14 @@ Friend NotInheritable Class SmtpStandIn
     End Sub
 
     Private Sub Serve()
-        Using lobjClient As TcpClient = mListener.AcceptTcpClient()
+        Dim lobjAccepted As TcpClient
+        ' A test that fails before sending stops the listener while it waits: no session.
+        Try
+            lobjAccepted = mListener.AcceptTcpClient()
+        Catch ex As SocketException
+            Return
+        End Try
+        Using lobjClient As TcpClient = lobjAccepted
             Dim lobjReader As New StreamReader(lobjClient.GetStream())
             Dim lobjWriter As New StreamWriter(lobjClient.GetStream())
             lobjWriter.AutoFlush = True
