@@ -75,7 +75,7 @@ Public Class PayDeskTests
     ''' <summary>
     ''' Fills the purchase form of PayDesk as a buyer does (the card passes 022's checks).
     ''' </summary>
-    Friend Shared Sub FillPurchase(ByVal Pay As CreditCardPaymentControl, ByVal PromoCode As String)
+    Friend Shared Sub FillPurchase(ByVal Pay As CreditCardPaymentControl, ByVal PromoCode As String, Optional ByVal CardNumber As String = "4111-1111-1111-1111")
         Enter(Ui.Find(Of ProductTypeComboBox)(Pay), "AlbeMex")
         Enter(Box(Pay, "Quantity"), "2")
         Enter(Box(Pay, "Promo Code"), PromoCode)
@@ -88,7 +88,7 @@ Public Class PayDeskTests
         Enter(Ui.Find(Of ValreRa.NetzFrame.Desk.Controls5.CountriesComboBox)(Pay), "US")
         Enter(Box(Pay, "Zip Code"), "62701")
         Enter(Ui.Find(Of CreditCardTypeCombobox)(Pay), "Visa")
-        Enter(Box(Pay, "Card Number"), "4111-1111-1111-1111")
+        Enter(Box(Pay, "Card Number"), CardNumber)
         Enter(Box(Pay, "Verify Code"), "123")
         Enter(Ui.Find(Of MonthComboBox)(Pay), "12")
         Enter(Ui.Find(Of YearNowFutureComboBox)(Pay), (Date.Today.Year + 1).ToString())
@@ -131,6 +131,35 @@ Public Class PayDeskTests
             Assert.Contains("Credit card charge failure. Please call customer service.", String.Join("|", colErrors))
             Assert.False(booCharged)
             Assert.Equal("Buy &Now", strButton)
+        Finally
+            StopPayHost(objHost, objDomain)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PayDesk_KeepsBuyNowClosedForACardThatFailsItsCheckAndGivesNoDiscountForAnUnknownCode()
+        Dim objDomain As AppDomain = Nothing
+        Dim objHost As PayHostRunner = StartPayHost(objDomain)
+        Dim colErrors As New List(Of String), colMessages As New List(Of String)
+        Dim strPrice As String = Nothing, booBuyable As Boolean = True
+        Try
+            Ui.Run(Sub()
+                       Dim Closer As Timer = ErrorDialogCloser(colErrors)
+                       Dim Form As New ValreRa.PayDesk.User.Desk.SDIForm()
+                       Ui.ShowAndActivate(Form)
+                       Dim Pay As CreditCardPaymentControl = Ui.Find(Of CreditCardPaymentControl)(Form)
+                       AddHandler Pay.Message, Sub(m) colMessages.Add(m)
+                       FillPurchase(Pay, "NOSUCH1", "4111-1111-1111-1112")
+                       strPrice = Ui.Find(Of PriceLabel)(Pay).Amount
+                       booBuyable = Ui.Find(Of Button)(Pay).Enabled
+                       Form.Close()
+                       Closer.Stop()
+                   End Sub)
+            Assert.Equal("750.00", strPrice)
+            Assert.Contains("Setting the promo discount failed. Please call customer service.", String.Join("|", colErrors))
+            Assert.Contains("Visa card number not valid.", colMessages)
+            Assert.False(booBuyable)
+            Assert.DoesNotContain(objHost.Received(), Function(r) r.StartsWith("CreditCardPayment "))
         Finally
             StopPayHost(objHost, objDomain)
         End Try
