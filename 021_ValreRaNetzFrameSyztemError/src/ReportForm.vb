@@ -137,6 +137,42 @@ Public Class ReportForm
         End Try
     End Sub
 
+    Private Sub SetGUI(ByVal GUISet As GUISet)
+        Try
+            Select Case GUISet
+                Case GUISet.ViewError
+                    Me.ErrorReportSplashControl1.Visible = False
+
+                Case GUISet.Reset
+                    Me.ErrorReportSplashControl1.Visible = True
+
+                Case GUISet.EmailSent
+                    Me.RaiseMessage("The error report is in your e-mail program, ready to send.", HorizontalAlignment.Center)
+
+                Case GUISet.ReportReceived
+                    Me.RaiseMessage("The error report was received. Thank you.", HorizontalAlignment.Center)
+
+                Case GUISet.SolutionReturned
+                    Me.AppendSolution()
+                    Me.SetGUI(GUISet.ViewError)
+                    Me.RaiseMessage("A solution to the error was returned.", HorizontalAlignment.Center)
+
+                Case GUISet.CantConnectToWWD
+                    ' The next Send e-mails the report instead.
+                    mbooEmail = True
+                    Me.RaiseMessage("The error report server can't be reached: Send e-mails the report.", HorizontalAlignment.Center)
+
+                Case Else
+                    Throw New Exception("GUISet case error.")
+
+            End Select
+
+        Catch ex As Exception
+            Me.RaiseException(ex)
+
+        End Try
+    End Sub
+
     Private Sub LinkLabel1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkLabel1.Click
         Try
             SetGUI(GUISet.Reset)
@@ -365,10 +401,10 @@ Public Class ReportForm
     Private Sub ReportForm_Exception(ByVal Ex As System.Exception) Handles MyBase.Exception
         EventLog.WriteEntry("ValreRa.NetzFrame.Syztem.Error.ReportForm", "Unhandled exception.", EventLogEntryType.Error)
     End Sub
-    Private Sub mobjWWDProxy_Exception2(ByVal Message As String, ByVal ExceptionType As AlbeMex.User.Com.ExceptionType) Handles mobjWWDProxy.Exception2
+    Private Sub mobjWWDProxy_Exception2(ByVal Message As String, ByVal ExceptionType As Syztem.ExceptionType) Handles mobjWWDProxy.Exception2
         Me.RaiseException(Message, ExceptionType)
     End Sub
-    Private Sub mobjWWDProxy_ExceptionMessage(ByVal ErrorMessage As String, ByVal ExceptionType As AlbeMex.User.Com.ExceptionType) Handles mobjWWDProxy.ExceptionMessage
+    Private Sub mobjWWDProxy_ExceptionMessage(ByVal ErrorMessage As String, ByVal ExceptionType As Syztem.ExceptionType) Handles mobjWWDProxy.ExceptionMessage
         Me.RaiseException(ErrorMessage, ExceptionType)
     End Sub
     Private Sub mobjWWDProxy_ExceptionMessages(ByVal ErrorMessages As System.Collections.Specialized.StringCollection) Handles mobjWWDProxy.ExceptionMessages
