@@ -90,6 +90,8 @@ Partial Public Class MediaForm
       Dim lstrElementKey As String
       For Each lstrElementKey In lstrElementKeys
         lstrMediaFileName = Me.Doc.Str(MediaSeries.Trim, lstrElementKey.Trim, "-1")
+        ' A series saved by PublishForm is keyed by the media file: "a.mp3=Normal;Network".
+        If InStr(lstrMediaFileName, ";") > 0 Then lstrMediaFileName = lstrElementKey.Trim
         If lstrMediaFileName = "-1" Then
           Me.RaiseException("Media File Name is missing.", ExceptionType.Info)
         End If

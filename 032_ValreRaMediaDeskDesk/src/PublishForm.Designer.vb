@@ -86,7 +86,9 @@ Partial Class PublishForm
         Me.MediaSeriesDataGrid1.Name = "MediaSeriesDataGrid1"
         Me.MediaSeriesDataGrid1.Size = New System.Drawing.Size(662, 314)
         Me.MediaSeriesDataGrid1.TabIndex = 0
-        Me.MediaSeriesDataGrid1.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle4, Me.DataGridTableStyle3, Me.DataGridTableStyle2})
+        ' The three styles map no table (MappingName ""); Mono refuses a second style of the same
+        ' mapping name, so one stands for them.
+        Me.MediaSeriesDataGrid1.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle4})
         '
         'DataGridTableStyle4
         '

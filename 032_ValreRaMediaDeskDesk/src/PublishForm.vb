@@ -124,7 +124,7 @@ Public Class PublishForm
 
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
-            Dim MF As New MediaForm(Doc.FileName(False), ComboBox1.Text.Trim)
+            Dim MF As New MediaForm(CallerAssemblyLocation, Doc.FileOrPathFileName, ComboBox1.Text.Trim)
             ShowChildFormInFrame(MF, False)
         Catch ex As Exception
             RaiseException(ex)

@@ -2,7 +2,9 @@
 // It loads the page itself: a local file, or an http page through WebClient (which uses the
 // machine's proxy setting, http_proxy on Mono), and shows the page's title and text. It keeps the
 // back/forward history, zooms the text, prints it, and raises BeforeNavigate2 (which can cancel)
-// and DocumentComplete as the real control does. Scripts, images, sound and video are not played.
+// and DocumentComplete as the real control does. Scripts and images are not run or shown; the
+// page's sound (<bgsound src>) and video (<img dynsrc>) go to the media player stand-in, and the
+// view tells what was played.
 // Caller: 049 NetzFrame/Desk/Controls2/WebBrowser.
 using System;
 using System.Collections.Generic;
@@ -11,6 +13,7 @@ using System.Drawing;
 using System.Drawing.Printing;
 using System.IO;
 using System.Net;
+using System.Text.RegularExpressions;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using SHDocVw;
@@ -137,6 +140,12 @@ namespace AxSHDocVw
             mobjDocument = new mshtml.HTMLDocument(url, html);
             mobjDocument.Changed += (s, e) => Show();
             Show();
+            foreach (Match media in Regex.Matches(html, "<(?:bgsound\\s[^>]*\\bsrc|img\\s[^>]*\\bdynsrc)=\"([^\"]*)\"", RegexOptions.IgnoreCase))
+            {
+                string src = media.Groups[1].Value;
+                try { mobjView.AppendText("\nPlayed " + src + " (" + MediaPlayer.Player.Play(src) + " bytes)"); }
+                catch (Exception ex) { mobjView.AppendText("\nCannot play " + src + ": " + ex.Message); }
+            }
             DocumentComplete?.Invoke(this, new DWebBrowserEvents2_DocumentCompleteEvent(this, url));
         }
 
