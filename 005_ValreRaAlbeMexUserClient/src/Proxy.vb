@@ -560,6 +560,7 @@ Public Class Proxy
 
         Dim WWDDeskFile As NetzFrame.Data.HardDrive.InitZFile
         WWDDeskFile = New NetzFrame.Data.HardDrive.InitZFile(DataDeskSprocOrQueryPathFileName, False)
+        WWDDeskFile.Open(NetzFrame.Data.HardDrive.FileOpenMode.Read)
         Dim StoredProcedureName As String = WWDDeskFile.Str("StoredProcedureForm", "TextBox1.Text")
         If StoredProcedureName = "" Then
           Me.RaiseException("Storedprocedure name blank.", ExceptionType.Information)
