@@ -41,8 +41,8 @@ Public Class XceptionTests
         Dim shown As String = Nothing
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms
-                                        If TypeOf f Is ErrorReportForm Then
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                        If TypeOf f Is ErrorReportForm AndAlso Not f.InvokeRequired Then
                                             closer.Stop()
                                             shown = f.Controls.OfType(Of RichTextBox).First.Text
                                             f.Close()
