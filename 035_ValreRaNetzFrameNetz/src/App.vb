@@ -36,7 +36,7 @@ Public Class App
     Dim bolDev As Boolean
     Dim objForm As FormZ
     Try
-      Dim objAssembly As [Assembly] = [Assembly].LoadFrom(Me.mstrLocation)
+      Dim objAssembly As [Assembly] = Me.LoadFrom(Me.mstrLocation)
       If objAssembly Is Nothing Then
         Me.RaiseException("Assembly did not load from given location.", ExceptionType.Normal)
         Return Nothing
@@ -88,7 +88,7 @@ Public Class App
     Dim bolDev As Boolean
     Dim objMDIParent As MDIParent
     Try
-      Dim objAssembly As [Assembly] = [Assembly].LoadFrom(Me.mstrLocation)
+      Dim objAssembly As [Assembly] = Me.LoadFrom(Me.mstrLocation)
       If objAssembly Is Nothing Then
         Me.RaiseException("Assembly did not load from given location.", ExceptionType.Normal)
         Return Nothing
@@ -140,7 +140,7 @@ Public Class App
     Dim bolDev As Boolean
     Dim objSDIForm As SDIForm
     Try
-      Dim objAssembly As [Assembly] = [Assembly].LoadFrom(Me.mstrLocation)
+      Dim objAssembly As [Assembly] = Me.LoadFrom(Me.mstrLocation)
       If objAssembly Is Nothing Then
         Me.RaiseException("Assembly did not load from given location.", ExceptionType.Normal)
         Return Nothing
@@ -309,7 +309,7 @@ Public Class App
 #Region " Private "
   Private Function AssemblyType(ByVal Location As String, ByVal aType As String) As Type
     Try
-      Dim objAssembly As [Assembly] = [Assembly].LoadFrom(Location)
+      Dim objAssembly As [Assembly] = Me.LoadFrom(Location)
       If objAssembly Is Nothing Then
         Me.RaiseException("Assembly did not load from given location.", ExceptionType.Normal)
         Return Nothing
@@ -325,6 +325,22 @@ Public Class App
     End Try
   End Function
 
+  ''' <summary>
+  ''' Assembly.LoadFrom as the .NET Framework does it for an http location, which Mono does not:
+  ''' the file is downloaded (through the default proxy) into the user's download cache and loaded
+  ''' from there.
+  ''' </summary>
+  Private Function LoadFrom(ByVal Location As String) As [Assembly]
+    Dim objUri As New Uri(Location)
+    If objUri.IsFile Then Return [Assembly].LoadFrom(Location)
+    Dim strFile As String = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData), "assembly/dl3/" & objUri.Host & objUri.AbsolutePath)
+    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strFile))
+    Using objClient As New Net.WebClient
+      objClient.DownloadFile(objUri, strFile)
+    End Using
+    Return [Assembly].LoadFrom(strFile)
+  End Function
+
   Private Function IsSafeArgument(ByVal Value As String) As Boolean
     If Value Is Nothing Then Return True
     Return Regex.IsMatch(Value, "^[A-Za-z0-9._:/\-]*$")
@@ -333,7 +349,7 @@ Public Class App
 
 #Region " Variable "
   Private WithEvents mobjProcess As Syztem.Process
-  Private WithEvents mobjAlgo As AlgorithmForText
+  Private WithEvents mobjAlgo As Symmetric.AlgorithmForText
   Private WithEvents mobjTrustList As Data.HardDrive.TextFile
   Private mstrType As String
   Private mstrLocation As String
@@ -347,7 +363,7 @@ Public Class App
       Me.mobjProcess = New Syztem.Process
       Me.mstrGAC = Syztem.Environment.FindGACRoot
       Me.mobjTrustList = New Data.HardDrive.TextFile(Me.mstrGAC & "ValreRa.NetzFrame.Netz.App.ini")
-      Me.mobjAlgo = New AlgorithmForText
+      Me.mobjAlgo = New Symmetric.AlgorithmForText
     Catch ex As Exception
       Me.RaiseException(ex)
     End Try

@@ -4,7 +4,7 @@
 // - "assoc .ext=FileType" and "ftype FileType=command "%1"" set a file association where Windows
 //   keeps it, in the registry under HKEY_CLASSES_ROOT (Mono keeps a registry); with no "=" they print it.
 // - A line that names a file opens it: a program (.exe) is started with the rest of the line as its
-//   arguments; any other file with the program that its extension is associated with, the command of
+//   arguments (a console program is waited for, a Windows program is not); any other file with the program that its extension is associated with, the command of
 //   HKCR\<.ext> -> HKCR\<FileType>\shell\open\command, its %1 replaced by the file (with backslashes)
 //   and %* by the rest.
 //   As on Windows, the program is started detached (no console, not waited for).
@@ -45,7 +45,7 @@ static class Cmd
         {
             string args = file == line.Trim('"') ? "" : rest;
             if (Path.GetExtension(file).ToLowerInvariant() == ".exe")
-                return Detach(Quote(file) + " " + args);
+                return WindowsProgram(file) ? Detach(Quote(file) + " " + args) : Wait(file, args);
             string command = Association(Path.GetExtension(file));
             if (command == null)
             {
@@ -65,6 +65,25 @@ static class Cmd
         Console.Error.WriteLine("'" + words[0] + "' is not recognized as an internal or external command,");
         Console.Error.WriteLine("operable program or batch file.");
         return 1;
+    }
+
+    // A console program runs in this shell's console and is waited for.
+    static int Wait(string file, string args)
+    {
+        Process p = Process.Start(new ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, Quote(file) + " " + args) { UseShellExecute = false });
+        p.WaitForExit();
+        return p.ExitCode;
+    }
+
+    // The subsystem of the program's PE header: 2 is a Windows (GUI) program, 3 a console one.
+    static bool WindowsProgram(string file)
+    {
+        using (BinaryReader r = new BinaryReader(File.OpenRead(file)))
+        {
+            r.BaseStream.Position = 0x3C;
+            r.BaseStream.Position = r.ReadInt32() + 4 + 20 + 68;
+            return r.ReadUInt16() == 2;
+        }
     }
 
     // assoc .ext[=FileType] and ftype FileType[=command]: the (default) value of HKCR\.ext or of
