@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Syztem
+Imports ValreRa.NetzFrame.Syztem
 
 Namespace LanraTra.FilezWriter.Desk
     <Serializable()> Public Class MessageCatcher

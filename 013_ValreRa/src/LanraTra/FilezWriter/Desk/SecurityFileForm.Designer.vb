@@ -1,12 +1,12 @@
 Option Strict On
 Option Explicit On 
 
-Imports ValreRa.LanraTra.Desk.Controls4
-Imports ValreRa.LanraTra.Desk.Controls1
+Imports ValreRa.NetzFrame.Desk.Controls4
+Imports ValreRa.NetzFrame.Desk.Controls1
 
 Namespace LanraTra.FilezWriter.Desk
     Partial Class SecurityFileForm
-        Inherits ValreRa.LanraTra.Desk.OCADocStateMDIChild
+        Inherits ValreRa.NetzFrame.Desk.OCADocStateMDIChild
 
         'Form overrides dispose to clean up the component list.
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -20,8 +20,8 @@ Namespace LanraTra.FilezWriter.Desk
 
         Friend WithEvents OcaButtons1 As OCAButtons
         Friend WithEvents EditRichTextBox1 As EditRichTextBox
-        Friend WithEvents BoxedButton1 As ValreRa.LanraTra.Desk.Controls4.BoxedButton
-        Friend WithEvents BoxedTextBox1 As ValreRa.LanraTra.Desk.Controls4.BoxedTextBox
+        Friend WithEvents BoxedButton1 As ValreRa.NetzFrame.Desk.Controls4.BoxedButton
+        Friend WithEvents BoxedTextBox1 As ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox
 
         'Required by the Windows Form Designer
         Private components As System.ComponentModel.IContainer
@@ -31,10 +31,10 @@ Namespace LanraTra.FilezWriter.Desk
         'Do not modify it using the code editor.
         <System.Diagnostics.DebuggerStepThrough()> _
         Private Sub InitializeComponent()
-            Me.OcaButtons1 = New ValreRa.LanraTra.Desk.Controls1.OCAButtons()
-            Me.EditRichTextBox1 = New ValreRa.LanraTra.Desk.Controls1.EditRichTextBox()
-            Me.BoxedButton1 = New ValreRa.LanraTra.Desk.Controls4.BoxedButton()
-            Me.BoxedTextBox1 = New ValreRa.LanraTra.Desk.Controls4.BoxedTextBox()
+            Me.OcaButtons1 = New ValreRa.NetzFrame.Desk.Controls1.OCAButtons()
+            Me.EditRichTextBox1 = New ValreRa.NetzFrame.Desk.Controls1.EditRichTextBox()
+            Me.BoxedButton1 = New ValreRa.NetzFrame.Desk.Controls4.BoxedButton()
+            Me.BoxedTextBox1 = New ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox()
             Me.SuspendLayout()
             '
             'OcaButtons1

@@ -5,11 +5,11 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.ComponentModel
 
-Imports ValreRa.LanraTra.Desk
-Imports ValreRa.LanraTra.Desk.Controls1
-Imports ValreRa.LanraTra.Syztem
-Imports ValreRa.LanraTra.Data.HardDrive
-Imports ValreRa.LanraTra.Security.Encryption.Symmetric
+Imports ValreRa.NetzFrame.Desk
+Imports ValreRa.NetzFrame.Desk.Controls1
+Imports ValreRa.NetzFrame.Syztem
+Imports ValreRa.NetzFrame.Data.HardDrive
+Imports ValreRa.NetzFrame.Security.Encryption.Symmetric
 
 Namespace LanraTra.FilezWriter.Desk
     <Serializable()> Public Class SecurityFileForm
@@ -234,7 +234,7 @@ Namespace LanraTra.FilezWriter.Desk
 
                 If Me.Doc.FileOrPathFileName(False) IsNot Nothing Then
                     If CheckDoc() Then
-                        Process.Start(Me.Doc.FileOrPathFileName(False))
+                        Diagnostics.Process.Start(Me.Doc.FileOrPathFileName(False))
                     End If
                 End If
             Catch Ex As Exception
