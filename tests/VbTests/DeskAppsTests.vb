@@ -29,7 +29,7 @@ Public Class DeskAppsTests
         Using P As Diagnostics.Process = Diagnostics.Process.Start(Info)
             Dim Found As String = P.StandardOutput.ReadToEnd()
             P.WaitForExit()
-            Return Found.Trim()
+            Return If(Found.Trim() = "", Nothing, Found.Trim())
         End Using
     End Function
 
@@ -106,6 +106,186 @@ Public Class DeskAppsTests
     End Sub
 
 #End Region
+
+#Region " Job 4: the Fusion installer loads the folder into the GAC and copies its files; Unload takes them out "
+
+    <Fact>
+    Public Sub FusionInstaller_LoadsAndUnloads()
+        Dim Bin As String = ValreRa.NetzFrame.Assembly.Local.Location.Replace("\", "/")
+        Dim Windir As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.windir")
+        Dim OldDir As String = Directory.GetCurrentDirectory()
+        Dim Cache As String = Path.Combine(Windir, "assembly/GAC_MSIL")
+        Dim Loaded As Boolean, Unloaded As Boolean
+        Using Gac As New GacRoot
+            Try
+                System.Environment.SetEnvironmentVariable("windir", Windir)
+                Directory.SetCurrentDirectory(Bin)
+                Ui.RunProgram(AddressOf ValreRa.NetzFrame.Fusion.Desk.Form.Main,
+                    Sub()
+                        Dim Fusion As Form = Ui.WaitForForm(GetType(ValreRa.NetzFrame.Fusion.Desk.Form))
+                        Dim Action As Button = Ui.Find(Of Button)(Fusion)
+                        If Action.Text = "&Unload" Then Action.PerformClick()
+                        Assert.Equal("&Load", Action.Text)
+                        Action.PerformClick()
+                        Loaded = Directory.GetFiles(Path.Combine(Cache, "ValreRa.NetzFrame.Syztem"), "ValreRa.NetzFrame.Syztem.dll", SearchOption.AllDirectories).Length = 1 AndAlso
+                            Not Directory.Exists(Path.Combine(Cache, "ValreRa.NetzFrame.Fusion.Desk")) AndAlso
+                            New String() {"caspol.exe", "WebBrowser.Background.gif", "WebBrowser.Error.gif", "ValreRa.NetzFrame.Data.base.ini", "ValreRa.NetzFrame.Registration.ini"}.All(Function(f) File.Exists(GacRoot.Folder & f))
+                        Assert.Equal("&Unload", Action.Text)
+                        Action.PerformClick()
+                        Unloaded = Not Directory.Exists(Path.Combine(Cache, "ValreRa.NetzFrame.Syztem")) AndAlso Not File.Exists(GacRoot.Folder & "caspol.exe") AndAlso
+                            Not File.Exists(GacRoot.Folder & "WebBrowser.Error.gif") AndAlso File.Exists(GacRoot.Folder & "ValreRa.NetzFrame.Registration.ini")
+                    End Sub)
+            Finally
+                Directory.SetCurrentDirectory(OldDir)
+                System.Environment.SetEnvironmentVariable("windir", Nothing)
+                If Directory.Exists(Windir) Then Directory.Delete(Windir, True)
+                DeleteSetting("ValreRa.NetzFrame.Fusion.Desk")
+            End Try
+        End Using
+        Assert.True(Loaded)
+        Assert.True(Unloaded)
+    End Sub
+
+#End Region
+
+#Region " Jobs 5 and 8: WebzDesk loads the desk that a .wdzk names; the licence check stays in force "
+
+    ''' <summary>A desk whose licence key is not its assembly's.</summary>
+    Public Class KeyedDesk : Inherits ValreRa.NetzFrame.Desk.SDIForm
+        Public Sub New()
+            MyBase.New(ValreRa.NetzFrame.Assembly.Local.Location)
+            DeveloperInfo = New WebzDesk.DeveloperInfo With {.LicenseKey = ValreRa.NetzFrame.Security.Encryption.AlgorithmForText.Encrypt("0000000000000000")}
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub WebzDesk_DownloadsTheDeskItNamesAndItsLicenceCheckRefusesIt()
+        Using Gac As New GacRoot, Server As New DeskServer(Path.GetDirectoryName(Program("046_ValreRaAlbeMexDeveloperSamplesDe", "ValreRa.AlbeMex.Developer.Samples.Desk.dll")))
+            File.Copy(ValreRa.NetzFrame.Assembly.Local.Location & "caspol.exe", GacRoot.Folder & "caspol.exe")
+            Dim Desk As String = Path.Combine(Path.GetDirectoryName(Program("030_ValreRaNetzFrameWebzDesk", "x")), "samples.wdzk")
+            File.WriteAllText(Desk, "[Assembly]" & vbCrLf & "Type=ValreRa.AlbeMex.Developer.Samples.Desk.Form" & vbCrLf & "DomainHost=www.devsamples.example" & vbCrLf & "Name=ValreRa.AlbeMex.Developer.Samples.Desk.dll" & vbCrLf & "Interface=3" & vbCrLf)
+            Using P As Diagnostics.Process = Start(Program("030_ValreRaNetzFrameWebzDesk", "ValreRa.NetzFrame.WebzDesk.exe"), "samples.wdzk", Server.Address)
+                Try
+                    ' The desk has no licence key: WebzDesk says so instead of running it.
+                    Dim Window As String = Ui.WaitFor(Function() Windows("^WebzDesk Error$"), 60000)
+                    Diagnostics.Process.Start("xdotool", "windowkill " & Window.Split(vbLf(0))(0)).WaitForExit()
+                Finally
+                    If Not P.HasExited Then P.Kill()
+                    File.Delete(Desk)
+                End Try
+            End Using
+            Assert.Equal("http://www.devsamples.example/ValreRa.AlbeMex.Developer.Samples.Desk.dll", Server.Requests.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Netz_LoadsOnlyADeskWhoseLicenceKeyIsItsOwn()
+        Using Gac As New GacRoot, Server As New DeskServer(ValreRa.NetzFrame.Assembly.Local.Location)
+            File.Copy(ValreRa.NetzFrame.Assembly.Local.Location & "caspol.exe", GacRoot.Folder & "caspol.exe")
+            Dim Messages As New List(Of String)
+            Dim Loaded As New List(Of Object)
+            Ui.Run(Sub()
+                       For Each DeskType As String In {"ValreRa.AlbeMex.Developer.Samples.Desk.Form|ValreRa.AlbeMex.Developer.Samples.Desk.dll", GetType(KeyedDesk).FullName & "|ValreRa.Tests.VB.dll"}
+                           Dim App As New ValreRa.NetzFrame.Netz.App
+                           AddHandler App.ExceptionMessage, Sub(Message, Kind) Messages.Add(Kind.ToString & ": " & Message)
+                           App.Open(DeskType.Split("|"c)(0), "desks.example", DeskType.Split("|"c)(1))
+                           Loaded.Add(CType(App, ValreRa.NetzFrame.Netz.aSDIForm).Load())
+                       Next
+                   End Sub)
+            Assert.Equal(New Object() {Nothing, Nothing}, Loaded.ToArray())
+            Assert.Equal(New String() {"ReviewRequired: Form license key not included."}, Messages.ToArray())
+            Assert.Equal(2, Server.Requests.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeveloperSamples_BrowserGoesToTheSamplesPage()
+        Using Server As New PageServer("<html><head><title>Developer samples</title></head><body><p>Sample 1: a query.</p></body></html>")
+            Dim strShown As String = Nothing
+            Ui.Run(Sub()
+                       Dim Samples As New ValreRa.AlbeMex.Developer.Samples.Desk.Form
+                       Ui.ShowAndActivate(Samples)
+                       Ui.WaitFor(Function() Ui.Shown(Samples).Contains("Sample 1"))
+                       strShown = Ui.Shown(Samples)
+                       Samples.Close()
+                   End Sub)
+            Assert.Contains("Developer samples", strShown)
+            Assert.Equal("http://www.devsamples.example/Developer_samples.htm", Server.Requests.Single())
+        End Using
+    End Sub
+
+#End Region
+
+#Region " Job 10: the WebzDesk resource-file editor writes the file that WebzDesk reads "
+
+    <Fact>
+    Public Sub WebzDeskFileEditor_SavesTheDeskFile()
+        Dim Desk As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.editor.wdzk")
+        File.WriteAllText(Desk, "[Assembly]" & vbCrLf & "Type=Old.Type" & vbCrLf)
+        Ui.Run(Sub()
+                   Dim Editor As New ValreRa.NetzFrame.FilezWriter.Desk.WebzDeskFileForm(ValreRa.NetzFrame.Assembly.Local.Location, Desk)
+                   Ui.ShowAndActivate(Editor)
+                   Dim Boxes As ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox() = {1, 2, 3}.Select(Function(i) CType(Editor.GetType().GetField("_BoxedTextBox" & i, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Editor), ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)).ToArray()
+                   Assert.Equal("Old.Type", Boxes(0).Text)
+                   Boxes(0).Text = "ValreRa.AlbeMex.Developer.Samples.Desk.Form"
+                   Boxes(1).Text = "www.devsamples.example"
+                   Boxes(2).Text = "ValreRa.AlbeMex.Developer.Samples.Desk.dll"
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedComboBox)(Editor).Text = "SDIForm"
+                   Ui.Find(Of Button)(Editor, Function(b) b.Text = "&OK").PerformClick()
+               End Sub)
+        Dim Config As ValreRa.NetzFrame.Data.HardDrive.WebzDeskConfig = New ValreRa.NetzFrame.Data.HardDrive.WebzDeskInitZFile(Desk)
+        Config.Open(ValreRa.NetzFrame.Data.HardDrive.FileOpenMode.Read)
+        Assert.Equal("ValreRa.AlbeMex.Developer.Samples.Desk.Form|www.devsamples.example|ValreRa.AlbeMex.Developer.Samples.Desk.dll|3", String.Join("|", Config.Type, Config.DomainHost, Config.Name, Config.Interface))
+    End Sub
+
+#End Region
+
+End Class
+
+''' <summary>
+''' A web proxy on loopback that serves the files of a folder by name, as the hosts that WebzDesk
+''' loads desks from, and records the addresses asked for.
+''' </summary>
+Friend Class DeskServer
+    Implements IDisposable
+
+    Public ReadOnly Requests As New Collections.Concurrent.ConcurrentQueue(Of String)
+    Public ReadOnly Address As String
+    Private ReadOnly mobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+    Private ReadOnly mobjOldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+
+    Public Sub New(ByVal Folder As String)
+        mobjListener.Start()
+        Address = "http://127.0.0.1:" & CType(mobjListener.LocalEndpoint, Net.IPEndPoint).Port.ToString()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(Address)
+        Dim Thread As New Threading.Thread(Sub()
+                                               Try
+                                                   Do
+                                                       Using Client As Net.Sockets.TcpClient = mobjListener.AcceptTcpClient(), Stream As Net.Sockets.NetworkStream = Client.GetStream()
+                                                           Dim Reader As New IO.StreamReader(Stream)
+                                                           Dim Url As String = Reader.ReadLine().Split(" "c)(1)
+                                                           Requests.Enqueue(Url)
+                                                           Do While Reader.ReadLine() <> ""
+                                                           Loop
+                                                           Dim FileName As String = Path.Combine(Folder, Url.Substring(Url.LastIndexOf("/"c) + 1))
+                                                           Dim Body As Byte() = If(File.Exists(FileName), File.ReadAllBytes(FileName), New Byte() {})
+                                                           Dim Head As Byte() = Text.Encoding.ASCII.GetBytes(If(File.Exists(FileName), "HTTP/1.0 200 OK", "HTTP/1.0 404 Not Found") & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf)
+                                                           Stream.Write(Head, 0, Head.Length)
+                                                           Stream.Write(Body, 0, Body.Length)
+                                                       End Using
+                                                   Loop
+                                               Catch ex As Exception
+                                                   ' The listener was stopped.
+                                               End Try
+                                           End Sub)
+        Thread.IsBackground = True
+        Thread.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjListener.Stop()
+        Net.WebRequest.DefaultWebProxy = mobjOldProxy
+    End Sub
 
 End Class
 
