@@ -172,6 +172,11 @@ Public Class RemotingTests
     End Sub
 
     <Fact> Public Sub EncryptedHttpChannelAnswersOnlyTheKeyItWasOpenedWith()
+        ' A channel that another test left registered in this process would carry the calls in
+        ' place of the encrypted one.
+        For Each lobjChannel In Runtime.Remoting.Channels.ChannelServices.RegisteredChannels
+            Runtime.Remoting.Channels.ChannelServices.UnregisterChannel(lobjChannel)
+        Next
         Dim lstrFolder As String = NewFolder()
         Dim lobjKeys As New Symmetric.KeyFileGenerator
         lobjKeys.Create(AlgorithmType.TripleDes, 128, lstrFolder & "server.dat")
