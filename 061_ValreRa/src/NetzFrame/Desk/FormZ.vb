@@ -195,6 +195,19 @@ Namespace ValreRa.NetzFrame.Desk
             End Set
         End Property
 
+        ''' <summary>
+        ''' The keys of the C# frame and its child windows (MdIframe, MdIclient), as the desk
+        ''' controls have them: Key joins Name, Id and Tag with no separator.
+        ''' </summary>
+        Public Property Guid() As String = String.Empty
+        Public Property Id() As UInteger
+
+        Public ReadOnly Property Key() As String
+            Get
+                Return Name & Id & If(Tag Is Nothing, "", Tag.ToString)
+            End Get
+        End Property
+
         Public Property HelpID() As Int16
             Get
                 Return mintHelpID

@@ -11,7 +11,7 @@ namespace ValreRa.NetzFrame.Desk
   /// so forms not derived from it cannot be shown there.
   /// </summary>
   [Serializable]
-  public class MdIclient : FormZ, IMessage
+  public class MdIclient : FormZ, IMessage, IClosing
   {
     private MessageBar messageBar1;
 
@@ -20,6 +20,21 @@ namespace ValreRa.NetzFrame.Desk
     protected MdIclient()
     {
       InitializeComponent();
+    }
+    /// <summary>
+    /// FormZ calls this on the first activation; a child window needs nothing more then.
+    /// </summary>
+    protected override void ImLoaded()
+    {
+    }
+    /// <summary>
+    /// True once the window has begun to close, so the store's worker threads leave it alone.
+    /// </summary>
+    public bool IsClosing { get; private set; }
+    protected override void OnFormClosing(FormClosingEventArgs e)
+    {
+      base.OnFormClosing(e);
+      IsClosing = !e.Cancel;
     }
     //***************************************
     public string Message

@@ -7,11 +7,12 @@ using System.Linq;
 using System.Windows.Forms;
 using ValreRa.NetzFrame.Desk.Controls;
 using ValreRa.NetzFrame.Syztem;
+using IControl = ValreRa.NetzFrame.Desk.Controls.IControl;
 
 namespace ValreRa.NetzFrame.Desk
 {
     [Serializable]
-    public class MdIframe : FormZ, IFrame, IControl, IKey, IId, IName, ITag
+    public class MdIframe : FormZ, IFrame, IControl, IKey, IId, IName, ITag, IClosing
     {
         #region Fields (1)
 
@@ -31,6 +32,24 @@ namespace ValreRa.NetzFrame.Desk
             // Set before Store.Open so the frame is reachable while Store registers it.
             mMe = this;
             Store.Open(this);
+        }
+
+        /// <summary>
+        /// FormZ calls this on the first activation; the frame needs nothing more then.
+        /// </summary>
+        protected override void ImLoaded()
+        {
+        }
+
+        /// <summary>
+        /// True once the frame has begun to close, so the store's worker threads leave it alone.
+        /// </summary>
+        public bool IsClosing { get; private set; }
+
+        protected override void OnFormClosing(FormClosingEventArgs e)
+        {
+            base.OnFormClosing(e);
+            IsClosing = !e.Cancel;
         }
 
         #endregion Constructors 

@@ -11,7 +11,7 @@ namespace ValreRa.NetzFrame.Desk
   {
     #region Fields (2) 
 
-    private BoxedRichTextBox boxedRichTextBox1;
+    private BoxedRichTextHtmlBox boxedRichTextBox1;
     private System.ComponentModel.IContainer components = null;
 
     #endregion Fields 
@@ -84,7 +84,7 @@ namespace ValreRa.NetzFrame.Desk
     /// </summary>
     private void InitializeComponent()
     {
-      boxedRichTextBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedRichTextBox();
+      boxedRichTextBox1 = new ValreRa.NetzFrame.Desk.Controls.BoxedRichTextHtmlBox();
       this.SuspendLayout();
       // 
       // boxedRichTextBox1
@@ -126,7 +126,7 @@ namespace ValreRa.NetzFrame.Desk
     /// The setter swaps only the field, not the control on the form, so later Text calls reach a
     /// box that is not shown.
     /// </summary>
-    BoxedRichTextBox Brt { get{ return boxedRichTextBox1;}  set{boxedRichTextBox1=value;} }
+    BoxedRichTextHtmlBox Brt { get{ return boxedRichTextBox1;}  set{boxedRichTextBox1=value;} }
 
     #endregion Properties 
   }

@@ -141,6 +141,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 if (lWaitHandle != null)
                     lWaitHandle.Dispose();
             }
+            // Mono aborts the workers that Stop left parked when the process ends: no error.
+            catch (ThreadAbortException)
+            {
+            }
             catch (Exception e)
             {
                 Debug.WriteLine("Looper() exception: " + e.Message);

@@ -9,7 +9,7 @@ using GroupBox = System.Windows.Forms.GroupBox;
 
 namespace ValreRa.NetzFrame.Desk.Controls
 {
-    public class SearchRichTextBox : UserControlZ, IEditControl, IText
+    public class SearchRichTextBox : UserControlZ, IEditControl, IText, ILines
     {
         public event CancelEventHandler Validating;
         public event EventHandler Validated;
