@@ -163,5 +163,36 @@ namespace ValreRa.Tests
             string file = Directory.GetFiles(Path.Combine(drive, "NetzFolder"), "*.ini").Single(f => File.ReadAllText(f).Contains(database));
             Assert.Contains("boxedTextBox44Password=" + System.Environment.NewLine, File.ReadAllText(file));
         }
+
+        /// <summary>
+        /// The pick lists take the rows that the queue hands back from a procedure: one row goes out
+        /// column by column through GotData, several rows through GotDatas and mark the caption; a
+        /// pop list shows the display column and gives back the id of the row shown.
+        /// </summary>
+        [Fact]
+        public void PickListsDistributeTheRowsOfAProcedure()
+        {
+            var rows = new DataTable();
+            rows.Columns.Add("Id", typeof(long));
+            rows.Columns.Add("Name");
+            rows.Rows.Add(7L, "Ann");
+            var pick = new DBpick { Caption = "Person" };
+            var got = new System.Collections.Generic.List<string>();
+            pick.GotData += (column, text) => got.Add(column + "=" + text);
+            pick.GotDatas += (column, text) => got.Add(column + ":" + text);
+            pick.PickData = new DataTableSprocOutputs(rows, null, 0);
+            Assert.Equal(new[] { "0=7", "1=Ann" }, got);
+            Assert.Equal("Person", pick.Caption);
+            rows.Rows.Add(8L, "Bob");
+            got.Clear();
+            pick.PickData = new DataTableSprocOutputs(rows, null, 0);
+            Assert.Equal(new[] { "0:7", "1:Ann", "0:8", "1:Bob" }, got);
+            Assert.Equal("Person *", pick.Caption);
+
+            var pop = new DBpop { UseDataId = true };
+            pop.SelectData = new DataTableSprocOutputs(rows, null, 0);
+            Assert.Equal(new object[] { "Ann", "Bob" }, pop.Items.Cast<object>());
+            Assert.Equal("7", pop.Text);
+        }
     }
 }
