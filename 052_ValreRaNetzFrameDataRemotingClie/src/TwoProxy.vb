@@ -497,12 +497,12 @@ Public Sub SetStatus()
 	Try
 		' The host is checked before the port. For example, host "x" with port 0 gives Off and
 		' raises P1TurnedOff, while host "" gives NotConfigured whatever the port. Onn raises
-		' no event of its own.
+		' no event of its own, and a proxy that is connected stays so.
 		If Proxy1_DomainHost = "-1" Or Proxy1_DomainHost = "" Then
 		    menuP1Status = Status.NotConfigured
 		    RaiseEvent P1NotConfigured()
            ElseIf (Proxy1_ChannelPort > 0) Then
-		    menuP1Status = Status.Onn
+		    If menuP1Status <> Status.Connected Then menuP1Status = Status.Onn
 		ElseIf (Proxy1_ChannelPort = 0) Then
 		    menuP1Status = Status.Off
 		    RaiseEvent P1TurnedOff()
@@ -514,7 +514,7 @@ Public Sub SetStatus()
 		    menuP2Status = Status.NotConfigured
 		    RaiseEvent P2NotConfigured()
            ElseIf (Proxy2_ChannelPort > 0) Then
-		    menuP2Status = Status.Onn
+		    If menuP2Status <> Status.Connected Then menuP2Status = Status.Onn
 		ElseIf (Proxy2_ChannelPort = 0) Then
 		    menuP2Status = Status.Off
 		    RaiseEvent P2TurnedOff()

@@ -76,6 +76,7 @@ Public Class PayDeskTests
     ''' Fills the purchase form of PayDesk as a buyer does (the card passes 022's checks).
     ''' </summary>
     Friend Shared Sub FillPurchase(ByVal Pay As CreditCardPaymentControl, ByVal PromoCode As String, Optional ByVal CardNumber As String = "4111-1111-1111-1111")
+        Ui.Find(Of CheckBox)(Pay).Focus() : Application.DoEvents()
         Enter(Ui.Find(Of ProductTypeComboBox)(Pay), "AlbeMex")
         Enter(Box(Pay, "Quantity"), "2")
         Enter(Box(Pay, "Promo Code"), PromoCode)
