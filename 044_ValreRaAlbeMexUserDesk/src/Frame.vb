@@ -175,6 +175,10 @@ Public Class Frame
         RaiseException(Message, ExceptionType)
     End Sub
 
+    Private Sub mobjProxy_ExceptionMessages(ByVal ErrorMessages As System.Collections.Specialized.StringCollection) Handles mobjProxy.ExceptionMessages
+        RaiseException(ErrorMessages)
+    End Sub
+
 #End Region
 
 End Class

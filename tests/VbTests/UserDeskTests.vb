@@ -1,0 +1,69 @@
+Imports System.Windows.Forms
+Imports ValreRa.AlbeMex.User.Desk
+
+' Job 11, the AlbeMex User Desk (044 Main runs its Frame): the channel to the AlbeMex server is
+' chosen and tested (036 WWDChannelsControl), then a query or stored procedure runs with a chosen
+' return type (036 DataReturnTypeComboBox) through 005's proxy.
+
+Public Class UserDeskTests
+
+    <Fact>
+    Public Sub UserDesk_AFailedChannelTestIsReportedAndTurnsToTheOtherChannel()
+        ' A port where nothing listens; the port boxes take numbers up to 32767.
+        Dim intPort As Integer = 20000
+        Do While Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpListeners().Any(Function(e) e.Port = intPort)
+            intPort += 1
+        Loop
+        Dim Errors As New List(Of String)
+        Dim strButton As String = Nothing, blnHTTP As Boolean
+        Ui.RunProgram(Sub() GetType(Frame).Assembly.EntryPoint.Invoke(Nothing, Nothing),
+            Sub()
+                Dim Desk As Form = Ui.WaitForForm(GetType(Frame))
+                Dim Port As TextBox = Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "HTTPS Port")
+                ' Loaded once the state has set the ports.
+                Ui.WaitFor(Function() Port.Text <> "")
+                Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "AlbeMex Domain Host").Text = "localhost"
+                Port.Focus()
+                Port.Text = intPort.ToString()
+                Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTPS").Checked = True
+                Using New ErrorCatcher(Errors)
+                    Dim Test As Button = Ui.Find(Of Button)(Desk, Function(b) b.Text = "&Test")
+                    Test.Focus()
+                    Test.PerformClick()
+                    Application.DoEvents()
+                End Using
+                strButton = Ui.Find(Of Button)(Desk, Function(b) b.Parent.Text = "Use Channel").Text
+                blnHTTP = Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTP").Checked
+            End Sub)
+        Assert.Equal("&Failed", strButton)
+        Assert.True(blnHTTP)
+        Assert.NotEmpty(Errors)
+    End Sub
+
+End Class
+
+''' <summary>
+''' While it lives, closes each error window that a desk shows (modal) and keeps its text.
+''' </summary>
+Friend Class ErrorCatcher
+    Implements IDisposable
+
+    Private WithEvents mobjTimer As New Timer With {.Interval = 100, .Enabled = True}
+    Private ReadOnly mobjErrors As List(Of String)
+
+    Public Sub New(ByVal Errors As List(Of String))
+        mobjErrors = Errors
+    End Sub
+
+    Private Sub mobjTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mobjTimer.Tick
+        For Each Shown As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ValreRa.NetzFrame.Desk.ErrorForm AndAlso f.Visible).ToArray()
+            mobjErrors.Add(Ui.Find(Of RichTextBox)(Shown).Text)
+            Shown.Close()
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjTimer.Dispose()
+    End Sub
+
+End Class
