@@ -246,6 +246,9 @@ Friend Module Ui
     Public Sub RunProgram(ByVal Main As Action, ByVal Steps As Action)
         Dim Failure As Exception = Nothing
         Run(Sub()
+                ' Mono drops a timer started on a thread that has no message queue yet; a window
+                ' handle gives the thread its queue.
+                Dim hndQueue As IntPtr = New Control().Handle
                 Dim Timer As New Timer With {.Interval = 50}
                 AddHandler Timer.Tick, Sub()
                                            Timer.Stop()
