@@ -37,6 +37,7 @@ Public Class MediaDeskTests
             Assert.Equal({"[$#Media_Desk#!]", "Title=Tour", "RemoteDomainHost=" & Host, "[Tour]", "Intro.mp3=Normal;Network"}, IO.File.ReadAllLines(IO.Path.Combine(strDir, "New-Media-Desk-Resource-Locator.dzrl")))
         Finally
             IO.Directory.SetCurrentDirectory(strOld)
+            IO.Directory.Delete(strDir, True)
         End Try
     End Sub
 
@@ -63,6 +64,7 @@ Public Class MediaDeskTests
             End Using
             Assert.Equal({"http://" & Host & "/Help.12.wmv"}, Server.Requests.ToArray())
         End Using
+        IO.Directory.Delete(strDir, True)
     End Sub
 
     Private Shared Sub Click(ByVal Form As Form, ByVal Text As String)
