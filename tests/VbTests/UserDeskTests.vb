@@ -16,25 +16,27 @@ Public Class UserDeskTests
         Loop
         Dim Errors As New List(Of String)
         Dim strButton As String = Nothing, blnHTTP As Boolean
-        Ui.RunProgram(Sub() GetType(Frame).Assembly.EntryPoint.Invoke(Nothing, Nothing),
-            Sub()
-                Dim Desk As Form = Ui.WaitForForm(GetType(Frame))
-                Dim Port As TextBox = Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "HTTPS Port")
-                ' Loaded once the state has set the ports.
-                Ui.WaitFor(Function() Port.Text <> "")
-                Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "AlbeMex Domain Host").Text = "localhost"
-                Port.Focus()
-                Port.Text = intPort.ToString()
-                Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTPS").Checked = True
-                Using New ErrorCatcher(Errors)
-                    Dim Test As Button = Ui.Find(Of Button)(Desk, Function(b) b.Text = "&Test")
-                    Test.Focus()
-                    Test.PerformClick()
-                    Application.DoEvents()
-                End Using
-                strButton = Ui.Find(Of Button)(Desk, Function(b) b.Parent.Text = "Use Channel").Text
-                blnHTTP = Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTP").Checked
-            End Sub)
+        Using New ChannelsOfTheTest
+            Ui.RunProgram(Sub() GetType(Frame).Assembly.EntryPoint.Invoke(Nothing, Nothing),
+                Sub()
+                    Dim Desk As Form = Ui.WaitForForm(GetType(Frame))
+                    Dim Port As TextBox = Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "HTTPS Port")
+                    ' Loaded once the state has set the ports.
+                    Ui.WaitFor(Function() Port.Text <> "")
+                    Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "AlbeMex Domain Host").Text = "localhost"
+                    Port.Focus()
+                    Port.Text = intPort.ToString()
+                    Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTPS").Checked = True
+                    Using New ErrorCatcher(Errors)
+                        Dim Test As Button = Ui.Find(Of Button)(Desk, Function(b) b.Text = "&Test")
+                        Test.Focus()
+                        Test.PerformClick()
+                        Application.DoEvents()
+                    End Using
+                    strButton = Ui.Find(Of Button)(Desk, Function(b) b.Parent.Text = "Use Channel").Text
+                    blnHTTP = Ui.Find(Of RadioButton)(Desk, Function(r) r.Text = "HTTP").Checked
+                End Sub)
+        End Using
         Assert.Equal("&Failed", strButton)
         Assert.True(blnHTTP)
         Assert.NotEmpty(Errors)
@@ -64,6 +66,23 @@ Friend Class ErrorCatcher
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mobjTimer.Dispose()
+    End Sub
+
+End Class
+
+''' <summary>
+''' Takes out the remoting channels that the desk registered while it lives, so that they serve
+''' no later test.
+''' </summary>
+Friend Class ChannelsOfTheTest
+    Implements IDisposable
+
+    Private ReadOnly mobjBefore As Runtime.Remoting.Channels.IChannel() = Runtime.Remoting.Channels.ChannelServices.RegisteredChannels
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Channel As Runtime.Remoting.Channels.IChannel In Runtime.Remoting.Channels.ChannelServices.RegisteredChannels.Except(mobjBefore).ToArray()
+            Runtime.Remoting.Channels.ChannelServices.UnregisterChannel(Channel)
+        Next
     End Sub
 
 End Class
