@@ -27,6 +27,34 @@ Public MustInherit Class Base
     End Sub
 
 
+    Private ReadOnly Property CanConnectWWDKey(ByVal WWDKey As String) As Boolean Implements ValreRa.AlbeMex.Interface.AlbeMex.CanConnect
+        Get
+            Try
+                If Enabled Then
+                    Return mobjKeyedServer.CanConnect(WWDKey)
+                Else
+                    RaiseException("Server." & "Base" & " not Enabled.", ExceptionType.Server)
+                End If
+            Catch ex As Exception
+                RaiseException(ex)
+            End Try
+        End Get
+    End Property
+
+    Private ReadOnly Property CanConnectWWDKeyPing(ByVal WWDKey As String, ByVal Ping As Boolean) As Ping Implements ValreRa.AlbeMex.Interface.AlbeMex.CanConnect
+        Get
+            Try
+                If Enabled Then
+                    Return mobjKeyedServer.CanConnect(WWDKey, Ping)
+                Else
+                    RaiseException("Server." & "Base" & " not Enabled.", ExceptionType.Server)
+                End If
+            Catch ex As Exception
+                RaiseException(ex)
+            End Try
+        End Get
+    End Property
+
     Private Function ExecuteForSproc(ByVal StoredProcedure As StoredProcedure, ByVal WWDKey As String, ByVal PrintMessageWrapper As PrintMessageWrapper) As StoredProcedureReturns Implements ValreRa.AlbeMex.Interface.AlbeMex.Execute
         Try
             If Enabled Then

@@ -13,6 +13,12 @@ Imports ValreRa.NetzFrame.Assembly
     WWDHostNotAvailable
     ' The name that the admin client gives to a host that refuses its connection.
     WWDServerOffline = WWDHostNotAvailable
+    ' The names that the data server (004) gives: a key with no settings file is a wrong key, an
+    ' inactive one a wrong pin.
+    NoError = None
+    WrongIDKey = NoWWDFileFound
+    WrongPin = NoWWDKeyFound
+    WWDUnavailable = WWDHostNotAvailable
 End Enum
 
 <Serializable()> Public Structure DBConnectConfigReturn

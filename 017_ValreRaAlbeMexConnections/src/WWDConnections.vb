@@ -7,6 +7,10 @@ Imports ValreRa.NetzFrame.Assembly
     Null
     Read_Write
     Read_Only
+    ' The names that the server (031) gives: connections kept here may be written, those that
+    ' come by WWD key are read-only.
+    Local = Read_Write
+    WWDKey = Read_Only
 End Enum
 
 <Serializable()> Public Class WWDConnections

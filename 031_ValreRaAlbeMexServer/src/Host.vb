@@ -307,6 +307,40 @@ Public NotInheritable Class Host
 
     End Property
 
+    '########################################################
+
+    ' Class property
+    ' 
+    ' = What the administrator desk reads of the server in one call.
+
+    '########################################################
+    Private ReadOnly Property ServerInfo() As ServerInfo Implements WWD_Administration.ServerInfo
+
+        Get
+
+            Dim objServerInfo As New ServerInfo
+
+            Try
+
+                objServerInfo.MachineDomainName = sobjState.Str("Server", "MachineDomainName", "-1", True)
+                objServerInfo.StateFromServer = sobjState
+                objServerInfo.WWDConnections = Me.WWDConnections
+                objServerInfo.HTTPChannelIsOpen = sbooHTTPChannelIsOpen
+                objServerInfo.HTTPChannelPort = sintHTTPChannelPort
+                objServerInfo.OK = True
+
+            Catch ex As Exception
+
+                DirectCast(Me, WWD_Administration).RaiseException(ex)
+
+            End Try
+
+            Return objServerInfo
+
+        End Get
+
+    End Property
+
     Private Function Update_WWDConnections(ByVal WWDConnections As WWDConnections, _
                                            Optional ByVal FromRemote As Boolean = True) As BoolMessage _
                                            Implements WWD_Administration.Update_WWDConnections
@@ -504,6 +538,9 @@ Public NotInheritable Class Host
                     End If
 
                     sbooHTTPChannelIsOpen = bmOpen.Succeeded
+
+                    ' The Stub answers once its channel is open, as KeepSSLAlive enables the SSL Stub.
+                    If sbooHTTPChannelIsOpen Then Call New Stub().Enable(32766)
 
                     If Not sbooHTTPChannelIsOpen Then DirectCast(Me, WWD_Administration).RaiseException(bmOpen.Message)
 

@@ -20,14 +20,14 @@ Public Class KeepSSLAlive
   ''' 60000 ms, so one Enable call per minute while enabled.
   ''' </summary>
   Private WithEvents mobjTimer As New Timers.Timer(60000)
-  Private WithEvents mobjSSLAdminClientProxy As Admin.Client.Proxy
+  Private WithEvents mobjSSLAdminClientProxy As SSL.Admin.Client.Proxy
 #End Region
 
 #Region "Methods"
   Public Function Open(ByVal HTTPSPort As Short, ByVal DomainHost As String) As BoolMessage
 
     Try
-      mobjSSLAdminClientProxy = New Admin.Client.Proxy
+      mobjSSLAdminClientProxy = New SSL.Admin.Client.Proxy
       mobjSSLAdminClientProxy.Configure(DomainHost, HTTPSPort)
       mobjSSLAdminClientProxy.Open()
 

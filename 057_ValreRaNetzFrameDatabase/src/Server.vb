@@ -62,6 +62,9 @@ Namespace ValreRa.NetzFrame.Data.base
         Public Sub New(ByVal DBConnectConfig As DBConnectConfig)
             Try
                 mobjDBConnectConfig = DBConnectConfig
+                ' Its callers (the AlbeMex host and data server) hand on a config whose password is
+                ' encrypted in memory.
+                mobjDBConnectConfig.DeCryptPasswordInMemory()
 
                 ' The INI file is opened read-only. Every Connection built later reads from this
                 ' object.
@@ -78,6 +81,7 @@ Namespace ValreRa.NetzFrame.Data.base
         ByVal IniAvaliableConnections As InitZFile)
             Try
                 mobjDBConnectConfig = DBConnectConfig
+                mobjDBConnectConfig.DeCryptPasswordInMemory()
                 mobjConnections = IniAvaliableConnections
             Catch ex As Exception
                 RaiseException(ex)

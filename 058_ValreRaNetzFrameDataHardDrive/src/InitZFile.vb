@@ -31,7 +31,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
 
         Private mstrFileOrPathFileName As String
         ''' <summary>
-        ''' Section name to an OrderedDictionary of element name to value, both in file order.
+        ''' Section name to an OrderedDictionary of element name to value, both in file order. Each
+        ''' section compares with a comparer of its own: Mono's SOAP formatter, which remoting uses to
+        ''' send settings files, cannot rebuild nested dictionaries that share one.
         ''' </summary>
         Private mobjSections As New OrderedDictionary(StringComparer.OrdinalIgnoreCase)
 
@@ -75,7 +77,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 lstrLine = lstrLine.Trim
                 If lstrLine.StartsWith("[") AndAlso lstrLine.EndsWith("]") Then
                     lstrSection = lstrLine.Substring(1, lstrLine.Length - 2).Trim
-                    If Section(lstrSection) Is Nothing Then mobjSections.Add(lstrSection, New OrderedDictionary(StringComparer.OrdinalIgnoreCase))
+                    If Section(lstrSection) Is Nothing Then mobjSections.Add(lstrSection, New OrderedDictionary(StringComparer.Create(Globalization.CultureInfo.InvariantCulture, True)))
                 ElseIf lstrLine.IndexOf("="c) > 0 Then
                     Value(lstrSection, lstrLine.Substring(0, lstrLine.IndexOf("="c)).Trim) = lstrLine.Substring(lstrLine.IndexOf("="c) + 1).Trim
                 End If
@@ -115,7 +117,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return CStr(Me.Section(Section)(Element))
             End Get
             Set(ByVal Value As String)
-                If Me.Section(Section) Is Nothing Then mobjSections.Add(Section, New OrderedDictionary(StringComparer.OrdinalIgnoreCase))
+                If Me.Section(Section) Is Nothing Then mobjSections.Add(Section, New OrderedDictionary(StringComparer.Create(Globalization.CultureInfo.InvariantCulture, True)))
                 Me.Section(Section)(Element) = Value
             End Set
         End Property
@@ -277,10 +279,16 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             End Get
         End Property
 
+        ''' <summary>
+        ''' The section's lines as Element=Value (the form its callers split), empty when the section
+        ''' is not there.
+        ''' </summary>
         Public Function SectionArray(ByVal Section As String, ByVal Sort As Boolean) As String()
-            Dim larrNames As String() = ElementList(Section)
-            If Sort Then Array.Sort(larrNames)
-            Return larrNames
+            Dim lcolLines As StringCollection = SectionCollection(Section)
+            Dim larrLines(If(lcolLines Is Nothing, 0, lcolLines.Count) - 1) As String
+            If lcolLines IsNot Nothing Then lcolLines.CopyTo(larrLines, 0)
+            If Sort Then Array.Sort(larrLines)
+            Return larrLines
         End Function
 
         ''' <summary>

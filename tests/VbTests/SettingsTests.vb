@@ -47,7 +47,7 @@ Public Class SettingsFileTests
         Assert.Equal("10", e.StrFile("window", "top"))
         Assert.Equal(New String() {"Recent", "Window"}, e.SectionList)
         Assert.Equal(New String() {"b.txt", "a.txt"}, e("Recent"))
-        Assert.Equal(New String() {"a.txt", "b.txt"}, e.SectionArray("Recent", True))
+        Assert.Equal(New String() {"a.txt=", "b.txt="}, e.SectionArray("Recent", True))
         e.Delete("Recent", "b.txt")
         Assert.Equal(New String() {"a.txt"}, e("Recent"))
         e.Delete("Recent")

@@ -40,6 +40,8 @@ Namespace Channel
             Dim lobjResult As New MemoryStream
             Dim lobjCrypto As New CryptoStream(Encrypted, lobjAlgorithm.CreateDecryptor, CryptoStreamMode.Read)
             lobjCrypto.CopyTo(lobjResult)
+            ' Closing the stream read gives its connection back (an HTTP client holds two a host).
+            Encrypted.Close()
             lobjResult.Position = 0
             Return lobjResult
         End Function
