@@ -6,13 +6,13 @@ Imports ValreRa.NetzFrame.Data.Com
 ''' <summary>
 ''' AlbeMex Stub for Server Manager
 ''' </summary>
-Public NotInheritable Class Stub : Inherits Server.SSL.Base
+Public NotInheritable Class Stub : Inherits Server.Base
 	Implements ValreRa.AlbeMex.Admin.[Interface].WWD_SSLServer_Administration
 
 	''' <summary>
 	''' Returns True to indicate that this WorldWide Server can be connected to remote Servers.
 	''' </summary>
-	Public Overrides ReadOnly Property CanConnect() As Boolean
+	Public Overrides ReadOnly Property CanConnect() As Boolean Implements ValreRa.AlbeMex.Admin.[Interface].WWD_SSLServer_Administration.CanConnect
 		Get
 			Return True
 		End Get
@@ -22,7 +22,7 @@ Public NotInheritable Class Stub : Inherits Server.SSL.Base
 	''' Enables or disables remote access to the server:
 	''' Enables by entering Key 32766 and disables with any other number.
 	''' </summary>
-	Public Overrides Function [Enable](Port As Short) As BoolMessage Implements [Interface].WWD_SSLServer_Administration.Enable
+	Public Overrides Function [Enable](Port As Short) As BoolMessage Implements ValreRa.AlbeMex.Admin.[Interface].WWD_SSLServer_Administration.Enable
 		Dim result As New BoolMessage
 
 		Try
@@ -51,7 +51,7 @@ Public NotInheritable Class Stub : Inherits Server.SSL.Base
 	''' <summary>
 	''' Returns whether or not the current Server can be accessed by other Servers.
 	''' </summary>
-	Private ReadOnly Property WWD_SSLServer_Administration_Enabled() As BoolMessage Implements [Interface].WWD_SSLServer_Administration.Enabled
+	Private ReadOnly Property WWD_SSLServer_Administration_Enabled() As BoolMessage Implements ValreRa.AlbeMex.Admin.[Interface].WWD_SSLServer_Administration.Enabled
 		Get
 			Dim result As New BoolMessage
 

@@ -25,7 +25,7 @@ Public NotInheritable Class ServiceManagerForm
 #Region "My Variables"
     Private mobjState As ValreRa.NetzFrame.Data.HardDrive.State
     Private WithEvents mobjProcess As ValreRa.NetzFrame.Syztem.Process
-    Private WithEvents mobjKeyFileGen As KeyFileGenerator
+    Private WithEvents mobjKeyFileGen As Symmetric.KeyFileGenerator
 #End Region
 
 #Region "Main"

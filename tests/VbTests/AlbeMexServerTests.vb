@@ -1,4 +1,5 @@
 Imports System.Data
+Imports System.Windows.Forms
 Imports System.Data.OleDb
 Imports System.IO
 Imports System.Net
@@ -153,11 +154,12 @@ Public Class AlbeMexService
         If mbooMadeGAC Then Directory.Delete("/windows", True)
         If Directory.Exists(mstrRegistry) Then Directory.Delete(mstrRegistry, True)
         If Directory.Exists(mstrRegistry & ".before") Then Directory.Move(mstrRegistry & ".before", mstrRegistry)
+        Directory.Delete(Location, True)
     End Sub
 
 End Class
 
-Public Class AlbeMexServerTests
+<Trait("Run", "NetworkNamespace")> Public Class AlbeMexServerTests
 
     <Fact> Public Sub ServiceListensOnItsAdministrationPortAndStops()
         Using lobjService As New AlbeMexService
@@ -224,6 +226,72 @@ Public Class AlbeMexServerTests
             Assert.False(AlbeMexService.Listening(AlbeMexService.HTTPPort))
             Assert.False(lobjService.Client(New List(Of String)).CanConnect(AlbeMexService.Key))
         End Using
+    End Sub
+
+End Class
+
+''' <summary>
+''' The AlbeMex managers as programs, in windows under the X display: the service manager's EULA
+''' gate, key file and bind address, and the SSL server manager's virtual directory, as far as this
+''' machine (no IIS, no Windows paths) lets them go.
+''' </summary>
+Public Class AlbeMexManagerTests
+
+    Private Shared ReadOnly mstrLocation As String = ValreRa.NetzFrame.Assembly.Local.Location
+
+    Private Shared Sub Click(ByVal Button As Button)
+        GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Button, {EventArgs.Empty})
+    End Sub
+
+    <Fact> Public Sub ServiceManagerOpensManageAfterTheEulaMakesAKeyFileAndSavesTheBindAddress()
+        File.Delete(mstrLocation & "ValreRa.AlbeMex.128.dat")
+        Dim lstrBindTo As String = Nothing, lbooBefore, lbooAfter As Boolean
+        Ui.RunProgram(AddressOf ValreRa.AlbeMex.Server.Manager.ServiceManagerForm.Main,
+            Sub()
+                Dim lobjForm As Form = Ui.WaitForForm(GetType(ValreRa.AlbeMex.Server.Manager.ServiceManagerForm))
+                Dim lobjManage As TabPage = Ui.Find(Of TabPage)(lobjForm, Function(Page) Page.Name = "TabPage2")
+                lbooBefore = lobjManage.Enabled
+                Ui.Find(Of CheckBox)(lobjForm, Function(Box) Box.Text = "I Agree to EULA").Checked = True
+                lbooAfter = lobjManage.Enabled
+
+                ' Create New Key File; its Save As dialog is cancelled.
+                Dim lobjCancel As New Timer With {.Interval = 200}
+                AddHandler lobjCancel.Tick, Sub()
+                                                For Each lobjOpen As Form In Application.OpenForms.Cast(Of Form).Where(Function(Open) Open IsNot lobjForm).ToArray
+                                                    lobjCancel.Stop()
+                                                    lobjOpen.DialogResult = DialogResult.Cancel
+                                                Next
+                                            End Sub
+                lobjCancel.Start()
+                Click(Ui.Find(Of Button)(lobjForm, Function(Button) Button.Text = "Create New Key File"))
+
+                Dim lobjBindTo As ValreRa.NetzFrame.Desk.Controls1.IPsComboBox = Ui.Find(Of ValreRa.NetzFrame.Desk.Controls1.IPsComboBox)(lobjForm)
+                lobjBindTo.Text = "not an address"
+                lobjForm.ValidateChildren()
+                lstrBindTo = New ValreRa.NetzFrame.Data.HardDrive.State(mstrLocation).Str("ServerChannelConfig", "BindToIP", "-1")
+                lobjBindTo.Text = "127.0.0.1"
+                lobjForm.ValidateChildren()
+            End Sub)
+        Assert.False(lbooBefore)
+        Assert.True(lbooAfter)
+        Assert.Equal(16, File.ReadAllBytes(mstrLocation & "ValreRa.AlbeMex.128.dat").Length)
+        Assert.NotEqual("not an address", lstrBindTo)
+        Assert.Equal("127.0.0.1", New ValreRa.NetzFrame.Data.HardDrive.State(mstrLocation).Str("ServerChannelConfig", "BindToIP", "-1"))
+    End Sub
+
+    <Fact> Public Sub SSLServerManagerLeavesItsFilesInBinWhenTheVirtualDirectoryCannotBeMade()
+        Dim lstrButton As String = Nothing
+        Ui.RunProgram(AddressOf ValreRa.AlbeMex.Server.SSL.ServerManagerForm.Main,
+            Sub()
+                Dim lobjForm As Form = Ui.WaitForForm(GetType(ValreRa.AlbeMex.Server.SSL.ServerManagerForm))
+                Dim lobjCreate As Button = Ui.Find(Of Button)(lobjForm, Function(Button) Button.Text = "Create Virtual Directory")
+                Click(lobjCreate)
+                lstrButton = lobjCreate.Text
+            End Sub)
+        Assert.Equal("Create Failed", lstrButton)
+        For Each lstrFile As String In New String() {"default.htm", "web.config", "WebBrowser.Background.gif", "AlbeMexLogo.jpg"}
+            Assert.True(File.Exists(mstrLocation & lstrFile), lstrFile)
+        Next
     End Sub
 
 End Class
