@@ -19,6 +19,12 @@ Imports ValreRa.NetzFrame.Assembly
     WrongIDKey = NoWWDFileFound
     WrongPin = NoWWDKeyFound
     WWDUnavailable = WWDHostNotAvailable
+    ' The names that the admin desk and its controls give to a key that is not active and to a key
+    ' with no settings file.
+    NoWWDKey = NoWWDKeyFound
+    WrongKey = NoWWDKeyFound
+    NoINIFile = NoWWDFileFound
+    InvalidKey = NoWWDFileFound
 End Enum
 
 <Serializable()> Public Structure DBConnectConfigReturn
