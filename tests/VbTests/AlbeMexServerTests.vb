@@ -196,6 +196,19 @@ End Class
         End Using
     End Sub
 
+    ''' <summary>The SSL Stub as IIS hosts it: it answers once the service's code enables it.</summary>
+    <Fact> Public Sub SSLStubAnswersOnlyWhileEnabled()
+        Using lobjService As New AlbeMexService
+            Dim lobjStub As New ValreRa.AlbeMex.Server.SSL.Stub
+            Dim lobjServer As ValreRa.AlbeMex.Interface.AlbeMex = lobjStub
+            Assert.False(lobjStub.Enable(0).Succeeded)
+            Assert.Null(lobjServer.ExecuteForDataTable("SELECT 42", AlbeMexService.Key))
+            Assert.Contains("This AlbeMex channel has not been opened by the Administrator.", lobjService.Admin().Messages.Messages.Cast(Of String))
+            Assert.True(lobjStub.Enable(32766).Succeeded)
+            Assert.Equal(42L, CLng(lobjServer.ExecuteForDataTable("SELECT 42", AlbeMexService.Key).Rows(0)(0)))
+        End Using
+    End Sub
+
     <Fact> Public Sub AWrongKeyIsLoggedAndADisabledConnectionAnswersNothing()
         Using lobjService As New AlbeMexService(0, False)
             Dim lobjAdmin As WWD_Administration = lobjService.Admin()
