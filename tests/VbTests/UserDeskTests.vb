@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Windows.Forms
 Imports ValreRa.AlbeMex.User.Desk
 
@@ -6,6 +7,56 @@ Imports ValreRa.AlbeMex.User.Desk
 ' return type (036 DataReturnTypeComboBox) through 005's proxy.
 
 Public Class UserDeskTests
+
+    ''' <summary>
+    ''' Against the AlbeMex service: the HTTP channel test reaches the key's database, then a query
+    ''' runs for a scalar value and for a data table.
+    ''' </summary>
+    <Fact, Trait("Run", "NetworkNamespace")>
+    Public Sub UserDesk_RunsAQueryOnTheKeysDatabaseForTheChosenReturnType()
+        Dim Errors As New List(Of String)
+        Dim strButton As String = Nothing, strScalar As String = Nothing, objTable As DataTable = Nothing
+        Using Server As New AlbeMexService(), Channels As New ChannelsOfTheTest
+            ' The administrator opens the server's HTTP channel for the users.
+            Assert.True(Server.Admin().OpenHTTPChannel(AlbeMexService.HTTPPort).Succeeded)
+            Ui.RunProgram(Sub() GetType(Frame).Assembly.EntryPoint.Invoke(Nothing, Nothing),
+                Sub()
+                    Dim Desk As Form = Ui.WaitForForm(GetType(Frame))
+                    Dim Port As TextBox = Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "HTTP Port")
+                    Ui.WaitFor(Function() Port.Text <> "")
+                    Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "AlbeMex Domain Host").Text = "127.0.0.1"
+                    Ui.Find(Of TextBox)(Desk, Function(t) t.Parent.Text = "AlbeMex Key").Text = AlbeMexService.Key
+                    Port.Focus()
+                    Port.Text = AlbeMexService.HTTPPort.ToString()
+                    Dim Query As TextBox = Ui.Find(Of TextBox)(Desk, Function(t) t.Parent Is Desk)
+                    Dim ReturnType As ComboBox = Ui.Find(Of ValreRa.AlbeMex.User.Desk.Controls.DataReturnTypeComboBox)(Desk)
+                    Dim Grid As DataGrid = Ui.Find(Of DataGrid)(Desk, Function(g) g.ReadOnly)
+                    Using New ErrorCatcher(Errors)
+                        Click(Desk, "&Test")
+                        strButton = Ui.Find(Of Button)(Desk, Function(b) b.Parent.Text = "Use Channel").Text
+                        Query.Text = "SELECT 6 * 7"
+                        ReturnType.SelectedItem = "Scalar Value"
+                        Click(Desk, "&Execute")
+                        strScalar = Grid.CaptionText
+                        Query.Text = "SELECT 'a' AS Name UNION SELECT 'b'"
+                        ReturnType.SelectedItem = "Data Table"
+                        Click(Desk, "&Execute")
+                        objTable = TryCast(Grid.DataSource, DataTable)
+                    End Using
+                End Sub)
+        End Using
+        Assert.Empty(Errors)
+        Assert.Equal("&Succeeded", strButton)
+        Assert.Equal("42", strScalar)
+        Assert.Equal({"a", "b"}, objTable.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).ToArray())
+    End Sub
+
+    Private Shared Sub Click(ByVal Form As Form, ByVal Text As String)
+        Dim Button As Button = Ui.Find(Of Button)(Form, Function(b) b.Text = Text)
+        Button.Focus()
+        Button.PerformClick()
+        Application.DoEvents()
+    End Sub
 
     <Fact>
     Public Sub UserDesk_AFailedChannelTestIsReportedAndTurnsToTheOtherChannel()
