@@ -13,6 +13,12 @@ Imports ValreRa.NetzFrame.Assembly
     WWDHostNotAvailable
     ' The name that the admin client gives to a host that refuses its connection.
     WWDServerOffline = WWDHostNotAvailable
+    ' The names that the data server (004) gives: a key with no settings file is a wrong key, an
+    ' inactive one a wrong pin.
+    NoError = None
+    WrongIDKey = NoWWDFileFound
+    WrongPin = NoWWDKeyFound
+    WWDUnavailable = WWDHostNotAvailable
     ' The names that the admin desk and its controls give to a key that is not active and to a key
     ' with no settings file.
     NoWWDKey = NoWWDKeyFound
