@@ -32,10 +32,11 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         Private mstrFileOrPathFileName As String
         ''' <summary>
         ''' Section name to an OrderedDictionary of element name to value, both in file order. Each
-        ''' section compares with a comparer of its own: Mono's SOAP formatter, which remoting uses to
-        ''' send settings files, cannot rebuild nested dictionaries that share one.
+        ''' file and each section compares with a comparer of its own: Mono's SOAP formatter, which
+        ''' remoting uses to send settings files (several at once in the admin desk's ServerInfo),
+        ''' cannot rebuild dictionaries that share one.
         ''' </summary>
-        Private mobjSections As New OrderedDictionary(StringComparer.OrdinalIgnoreCase)
+        Private mobjSections As New OrderedDictionary(StringComparer.Create(Globalization.CultureInfo.InvariantCulture, True))
 
 #End Region
 

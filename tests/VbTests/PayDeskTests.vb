@@ -32,6 +32,11 @@ End Class
 Public Class PayDeskTests
 
     Friend Shared Function StartPayHost(ByRef Domain As AppDomain) As PayHostRunner
+        ' A channel that another test left registered in this process would carry the calls in
+        ' place of the one that PayDesk's proxy registers.
+        For Each objChannel In Runtime.Remoting.Channels.ChannelServices.RegisteredChannels
+            Runtime.Remoting.Channels.ChannelServices.UnregisterChannel(objChannel)
+        Next
         Domain = AppDomain.CreateDomain("PayDeskServer", Nothing, AppDomain.CurrentDomain.SetupInformation)
         Dim objHost As PayHostRunner = CType(Domain.CreateInstanceAndUnwrap(GetType(PayHostRunner).Assembly.FullName, GetType(PayHostRunner).FullName), PayHostRunner)
         objHost.Start()
