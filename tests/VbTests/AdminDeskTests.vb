@@ -128,7 +128,8 @@ Imports ValreRa.AlbeMex.Admin.Interface
 
     ''' <summary>
     ''' Registering the server and buying through the desk go to the vendor's host (its stand-in),
-    ''' which refuses both: the server stays on its trial.
+    ''' which refuses both: the server stays on its trial. PayDesk's privacy link opens the desk's
+    ''' privacy page.
     ''' </summary>
     <Fact>
     Public Sub AdminDesk_RegisterAndBuyAreRefusedByTheVendorAndTheTrialStays()
@@ -136,7 +137,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
             ServerMachine(Service.Admin())
             Dim objDomain As AppDomain = Nothing
             Dim objHost As PayHostRunner = PayDeskTests.StartPayHost(objDomain)
-            Dim strRegistration As String = Nothing, strPayDesk As String = Nothing, strTitle As String = Nothing
+            Dim strRegistration As String = Nothing, strPayDesk As String = Nothing, strTitle As String = Nothing, strPrivacy As String = Nothing
             Try
                 Ui.Run(Sub()
                            Dim Desk As Form = OpenAndConnect()
@@ -149,6 +150,14 @@ Imports ValreRa.AlbeMex.Admin.Interface
                            Dim PayDesk As Form = Desk.MdiChildren.OfType(Of ValreRa.PayDesk.User.Desk.MDIChild).Single()
                            strPayDesk = PayDesk.Text
                            Dim Pay As ValreRa.PayDesk.User.Desk.Controls.CreditCardPaymentControl = Ui.Find(Of ValreRa.PayDesk.User.Desk.Controls.CreditCardPaymentControl)(PayDesk)
+                           Using Page As New PageServer("<html><head><title>Privacy policy</title></head><body><p>Nothing is kept.</p></body></html>")
+                               Dim Link As LinkLabel = Ui.Find(Of LinkLabel)(Pay, Function(l) l.Text = "Privacy Policy")
+                               GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Link, {New LinkLabelLinkClickedEventArgs(Link.Links(0))})
+                               Dim Privacy As Form = Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.AlbeMex.Server.Admin.Desk.PrivacyPolicyForm).FirstOrDefault())
+                               Ui.WaitFor(Function() Ui.Shown(Privacy).Contains("Nothing is kept."))
+                               strPrivacy = Page.Requests.Single()
+                           End Using
+                           PayDesk.Activate() : Pump()
                            PayDeskTests.FillPurchase(Pay, "")
                            Ui.Find(Of Button)(Pay).PerformClick()
                            Ui.WaitFor(Function() Errors(Desk).Contains("Credit card charge failure."))
@@ -159,6 +168,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
                 Assert.Equal("Registration Status : Failed", strRegistration)
                 Assert.Contains(astrReceived, Function(r) r.StartsWith("RegisterSoftware @pComputerMachineDomainName=server.example @pPKey= @pRegistrationEmailAddress=admin@example.com @pSoftware=ServerWWD "))
                 Assert.Equal("PayDesk", strPayDesk)
+                Assert.Equal("http://docs.example/privacy/Privacy.Policy.htm", strPrivacy)
                 Assert.Contains("@pComputerMachineDomainName=server.example", astrReceived.Single(Function(r) r.StartsWith("CreditCardPayment ")))
                 Assert.Matches("^AlbeMex : Administrator \[ 120 Day Trial Server - 1[12][0-9] Days Left \]$", strTitle)
             Finally
