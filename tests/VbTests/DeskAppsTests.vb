@@ -244,47 +244,16 @@ End Class
 
 ''' <summary>
 ''' A web proxy on loopback that serves the files of a folder by name, as the hosts that WebzDesk
-''' loads desks from, and records the addresses asked for.
+''' loads desks from.
 ''' </summary>
 Friend Class DeskServer
-    Implements IDisposable
-
-    Public ReadOnly Requests As New Collections.Concurrent.ConcurrentQueue(Of String)
-    Public ReadOnly Address As String
-    Private ReadOnly mobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-    Private ReadOnly mobjOldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
+    Inherits PageServer
 
     Public Sub New(ByVal Folder As String)
-        mobjListener.Start()
-        Address = "http://127.0.0.1:" & CType(mobjListener.LocalEndpoint, Net.IPEndPoint).Port.ToString()
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(Address)
-        Dim Thread As New Threading.Thread(Sub()
-                                               Try
-                                                   Do
-                                                       Using Client As Net.Sockets.TcpClient = mobjListener.AcceptTcpClient(), Stream As Net.Sockets.NetworkStream = Client.GetStream()
-                                                           Dim Reader As New IO.StreamReader(Stream)
-                                                           Dim Url As String = Reader.ReadLine().Split(" "c)(1)
-                                                           Requests.Enqueue(Url)
-                                                           Do While Reader.ReadLine() <> ""
-                                                           Loop
-                                                           Dim FileName As String = Path.Combine(Folder, Url.Substring(Url.LastIndexOf("/"c) + 1))
-                                                           Dim Body As Byte() = If(File.Exists(FileName), File.ReadAllBytes(FileName), New Byte() {})
-                                                           Dim Head As Byte() = Text.Encoding.ASCII.GetBytes(If(File.Exists(FileName), "HTTP/1.0 200 OK", "HTTP/1.0 404 Not Found") & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf)
-                                                           Stream.Write(Head, 0, Head.Length)
-                                                           Stream.Write(Body, 0, Body.Length)
-                                                       End Using
-                                                   Loop
-                                               Catch ex As Exception
-                                                   ' The listener was stopped.
-                                               End Try
-                                           End Sub)
-        Thread.IsBackground = True
-        Thread.Start()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjListener.Stop()
-        Net.WebRequest.DefaultWebProxy = mobjOldProxy
+        MyBase.New(Function(Url)
+                       Dim FileName As String = Path.Combine(Folder, Url.Substring(Url.LastIndexOf("/"c) + 1))
+                       Return If(File.Exists(FileName), File.ReadAllBytes(FileName), Nothing)
+                   End Function)
     End Sub
 
 End Class

@@ -309,31 +309,40 @@ Friend Module Ui
 End Module
 
 ''' <summary>
-''' A web proxy on loopback that answers every page with the same HTML and records the addresses
-''' asked for; the process's default proxy points at it while it lives.
+''' A web proxy on loopback that answers each page with what the test gives for its address (every
+''' page the same HTML, or the files of a folder) and records the addresses asked for; the
+''' process's default proxy points at it while it lives.
 ''' </summary>
 Friend Class PageServer
     Implements IDisposable
 
     Public ReadOnly Requests As New Collections.Concurrent.ConcurrentQueue(Of String)
+    Public ReadOnly Address As String
     Private ReadOnly mobjListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
     Private ReadOnly mobjOldProxy As Net.IWebProxy = Net.WebRequest.DefaultWebProxy
 
     Public Sub New(ByVal Html As String)
+        Me.New(Function(Url) Text.Encoding.UTF8.GetBytes(Html))
+    End Sub
+
+    ''' <param name="Page">The body of the page at an address, or Nothing where there is none.</param>
+    Public Sub New(ByVal Page As Func(Of String, Byte()))
         mobjListener.Start()
-        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & CType(mobjListener.LocalEndpoint, Net.IPEndPoint).Port.ToString())
+        Address = "http://127.0.0.1:" & CType(mobjListener.LocalEndpoint, Net.IPEndPoint).Port.ToString()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy(Address)
         Dim Thread As New Threading.Thread(Sub()
                                                Try
                                                    Do
                                                        Using Client As Net.Sockets.TcpClient = mobjListener.AcceptTcpClient(), Stream As Net.Sockets.NetworkStream = Client.GetStream()
                                                            Dim Reader As New IO.StreamReader(Stream)
-                                                           Requests.Enqueue(Reader.ReadLine().Split(" "c)(1))
+                                                           Dim Url As String = Reader.ReadLine().Split(" "c)(1)
+                                                           Requests.Enqueue(Url)
                                                            Do While Reader.ReadLine() <> ""
                                                            Loop
-                                                           Dim abytBody As Byte() = Text.Encoding.UTF8.GetBytes(Html)
-                                                           Dim abytHead As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & "Content-Length: " & abytBody.Length & vbCrLf & vbCrLf)
+                                                           Dim abytBody As Byte() = Page(Url)
+                                                           Dim abytHead As Byte() = Text.Encoding.ASCII.GetBytes(If(abytBody Is Nothing, "HTTP/1.0 404 Not Found", "HTTP/1.0 200 OK") & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf & "Content-Length: " & If(abytBody, {}).Length & vbCrLf & vbCrLf)
                                                            Stream.Write(abytHead, 0, abytHead.Length)
-                                                           Stream.Write(abytBody, 0, abytBody.Length)
+                                                           If abytBody IsNot Nothing Then Stream.Write(abytBody, 0, abytBody.Length)
                                                        End Using
                                                    Loop
                                                Catch ex As Exception
