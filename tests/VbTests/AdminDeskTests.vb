@@ -69,7 +69,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
     <Fact>
     Public Sub AdminDesk_ConnectsAndAdministersTheServiceChannelsKeysMessagesAndSettings()
         Dim strErrors As String = Nothing
-        Using Service As New AlbeMexService
+        Using Service As New AlbeMexService, Channels As New ChannelsOfTheTest
             Dim objAdmin As WWD_Administration = Service.Admin()
             objAdmin.ReceivedWrongKey("NoSuchKey")
             Dim strTitle As String = Nothing, strKeys As String = Nothing, booOpen, booClosed As Boolean, strTest As String = Nothing
@@ -133,7 +133,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
     ''' </summary>
     <Fact>
     Public Sub AdminDesk_RegisterAndBuyAreRefusedByTheVendorAndTheTrialStays()
-        Using Service As New AlbeMexService
+        Using Service As New AlbeMexService, Channels As New ChannelsOfTheTest
             ServerMachine(Service.Admin())
             Dim objDomain As AppDomain = Nothing
             Dim objHost As PayHostRunner = PayDeskTests.StartPayHost(objDomain)
@@ -183,7 +183,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
     ''' </summary>
     <Fact>
     Public Sub AdminDesk_OnAnExpiredTrialClosesTheWWDMenuAndOffersRegistrationAndPurchase()
-        Using Service As New AlbeMexService(120 * 24)
+        Using Service As New AlbeMexService(120 * 24), Channels As New ChannelsOfTheTest
             ServerMachine(Service.Admin())
             Dim strTitle As String = Nothing, booMenu As Boolean = True, strChildren As String = Nothing
             Ui.Run(Sub()
