@@ -240,6 +240,46 @@ Public Class DeskAppsTests
 
 #End Region
 
+#Region " The security file editor keeps the private key for the file that it saved with it "
+
+    ''' <summary>A desk that opens the editors in its window, as the desks built on 061 do.</summary>
+    Private Class EditorHost : Inherits ValreRa.NetzFrame.Desk.DocStateMDIParent
+        Public Sub New()
+            MyBase.New(ValreRa.NetzFrame.Assembly.Local.Location)
+        End Sub
+        Public Function Open(ByVal Secret As String) As Form
+            Dim Editor As New ValreRa.LanraTra.FilezWriter.Desk.SecurityFileForm(ValreRa.NetzFrame.Assembly.Local.Location, Secret)
+            ShowChildForm(Editor, False)
+            Return Ui.WaitFor(Function() If(Editor.Visible, Editor, Nothing))
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub SecurityFileEditor_ReopensAFileSavedWithAPrivateKey()
+        Dim Secret As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.secret.dszf")
+        File.Delete(Secret)
+        ' A key of its own each run: the state that an earlier run saved holds another.
+        Dim Key As String = Guid.NewGuid().ToString("N")
+        Dim Reopened As String = Nothing
+        Ui.Run(Sub()
+                   Dim Host As New EditorHost
+                   Ui.ShowAndActivate(Host)
+                   Dim Editor As Form = Host.Open(Secret)
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)(Editor).Text = Key
+                   Ui.Find(Of RichTextBox)(Editor).Text = "Meet at six."
+                   Ui.Find(Of Button)(Editor, Function(b) b.Text = "&Apply").PerformClick()
+                   Host.Dispose()
+                   Host = New EditorHost
+                   Ui.ShowAndActivate(Host)
+                   Reopened = Ui.Find(Of RichTextBox)(Host.Open(Secret)).Text
+                   Host.Dispose()
+               End Sub)
+        Assert.Equal("Meet at six.", Reopened)
+        Assert.Contains("PrivateKey=True", File.ReadAllText(Secret))
+    End Sub
+
+#End Region
+
 End Class
 
 ''' <summary>

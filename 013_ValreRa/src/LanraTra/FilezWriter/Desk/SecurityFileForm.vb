@@ -188,15 +188,15 @@ Namespace LanraTra.FilezWriter.Desk
 
         Private mintAlgoRoute As Int16
 
-        Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub TextBox1_TextChanged(ByVal aText As String) Handles BoxedTextBox1.TextChanged
             Try
                 Me.RaiseMessage("", HorizontalAlignment.Center)
-                If CType(sender, TextBox).Text <> "" Then
+                If aText <> "" Then
                     Me.Doc.Bool("Security", "PrivateKey") = True
                 Else
                     Me.Doc.Bool("Security", "PrivateKey") = False
                 End If
-                Me.State("Client").Str("SecurityFileForm", "TextBox1_Text") = CType(sender, TextBox).Text
+                Me.State("Client").Str("SecurityFileForm", "TextBox1_Text") = aText
             Catch Ex As Exception
                 MyBase.RaiseException(Ex)
             End Try
