@@ -166,7 +166,7 @@ Namespace ValreRa.NetzFrame.Syztem
             End Try
         End Function
         ''' <summary>
-        ''' Trims the text, then replaces only the CRLF pair, so a lone CR or LF is left in place.
+        ''' Trims the text, then replaces each line end (CRLF, or LF as in Mono's stack traces).
         ''' For example, "a=b" becomes "a" &amp; consEQ_Replace &amp; "b". Callers pass only strings
         ''' that are not empty, since Trim on Nothing would throw.
         ''' </summary>
@@ -175,9 +175,9 @@ Namespace ValreRa.NetzFrame.Syztem
             Try
                 'TRIM...
                 aString = aString.Trim
-                'REPLACE CRLF...
-                If InStr(aString, vbCrLf) > 0 Then
-                    aString = aString.Replace(vbCrLf, consLF_Replace)
+                'REPLACE CRLF AND LF...
+                If InStr(aString, vbLf) > 0 Then
+                    aString = aString.Replace(vbCrLf, vbLf).Replace(vbLf, consLF_Replace)
                 End If
                 'REPLACE "="...
                 If InStr(aString, "=") > 0 Then

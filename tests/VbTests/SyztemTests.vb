@@ -24,12 +24,20 @@ Public Class XceptionTests
         Dim info As New DeveloperInfo
         info.CompanyName = "Example Co"
         info.ErrorReportMessage = "Please send [this]"
-        Xception.Handler(New InvalidOperationException("a=b"), info)
+        ' Thrown a call down, so that its stack trace has two frames, on lines of their own.
+        Dim fail As Action = Sub() Throw New InvalidOperationException("a=b")
+        Try
+            fail()
+        Catch ex As InvalidOperationException
+            Xception.Handler(ex, info)
+        End Try
         Dim lines As String() = File.ReadAllLines(ErrorReport.PathFileName)
+        Assert.Equal(4, lines.Length)
         Assert.Equal("[ErrorReport]", lines(0))
         Assert.Equal("CompanyName=Example Co", lines(1))
         Assert.StartsWith("ErrorReportMessage=Please send >^$#@BL_Replace&*()*<this>&#^!BR_Replace%*@!<", lines(2))
-        Assert.StartsWith("ErrorText=Message: a>((&^@EQ_Replace!^#$&))<b |", lines(3))
+        Assert.StartsWith("ErrorText=Source: ValreRa.Tests.VB | Message: a>((&^@EQ_Replace!^#$&))<b |", lines(3))
+        Assert.Contains("| Target Site: ", lines(3))
     End Sub
 
     <Fact> Public Sub MessageReportsNameTheirKind()
