@@ -859,9 +859,7 @@ Partial Public NotInheritable Class EmailMessage
       mstrUserName = pUserName
       mstrPassword = pPassword
       mbooPasswordIsEncrypted = encrypted
-      ' IIf evaluates both arguments, so Decrypt runs on the password even when it is not marked
-      ' encrypted.
-      Dim lampw As String = IIf(mbooPasswordIsEncrypted, Encryption.AlgorithmForText.Decrypt(mstrPassword, Nothing), mstrPassword)
+      Dim lampw As String = If(mbooPasswordIsEncrypted, Encryption.AlgorithmForText.Decrypt(mstrPassword, Nothing), mstrPassword)
       mobjCredentials = New Net.NetworkCredential(mstrUserName, lampw)
     End Sub
 

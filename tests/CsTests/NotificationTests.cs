@@ -58,6 +58,8 @@ namespace ValreRa.Tests
                     string verb = line.Split(' ')[0].ToUpperInvariant();
                     if (verb == "DATA") { data = new StringBuilder(); writer.WriteLine("354 end with <CRLF>.<CRLF>"); }
                     else if (verb == "QUIT") { writer.WriteLine("221 bye"); break; }
+                    else if (verb == "EHLO") writer.WriteLine("250-localhost\r\n250 AUTH PLAIN");
+                    else if (verb == "AUTH") writer.WriteLine("235 accepted");
                     else writer.WriteLine("250 ok");
                 }
             }
@@ -89,7 +91,7 @@ namespace ValreRa.Tests
                 var message = new EmailMessage("user@mail.example", "desk@mail.example") { Subject = "Prices", Body = "The list is attached.", Priority = MailPriority.High, Uid = 7 };
                 message.CCs = new[] { "office@mail.example" };
                 message.Attachmentz.Add(new EmailMessage.Attachment(folder + "prices.pdf", "prices.pdf"));
-                message.Logonn.AddServer(EmailMessage.Logon.ServerType.Smtp, "127.0.0.1", smtp.Port, false).AddCredentials("desk", "secret");
+                message.Logonn.AddServer(EmailMessage.Logon.ServerType.Smtp, "127.0.0.1", smtp.Port, false).AddCredentials("desk", "secret", false);
                 var messages = new EmailServerMessages();
                 messages.Add(message.Logonn.Key, message);
                 var sent = new List<long>();
@@ -100,6 +102,7 @@ namespace ValreRa.Tests
                 smtp.Wait();
 
                 Assert.Equal(new long[] { 7 }, sent);
+                Assert.Contains("AUTH PLAIN " + Convert.ToBase64String(Encoding.UTF8.GetBytes("\0desk\0secret")), smtp.Commands);
                 Assert.Contains(smtp.Commands, c => c.StartsWith("RCPT TO:") && c.Contains("<office@mail.example>"));
                 Assert.Contains("Subject: Prices", smtp.Message);
                 Assert.Contains("application/pdf; name=prices.pdf", smtp.Message);
