@@ -69,6 +69,9 @@ Public Class ReportForm
 
             Const strLineBreak As String = "-----------------------------------------------------------------------------------------------------------------------------"
 
+            ' Two reports in a row open two viewers for the one file, which the first takes away:
+            ' the second has nothing to show and closes.
+            If Not IO.File.Exists(FilePathName) Then Exit Function
             mobjIni = New InitZFile(FilePathName, False)
             mobjIni.Open(FileOpenMode.Read)
 

@@ -60,6 +60,23 @@ Public Class DeskAppsTests
 
 #Region " Job 15 and 16: Xception.Handler writes the report, cmd.exe opens it with the viewer "
 
+    ''' <summary>
+    ''' Two reports in a row (the SSL server manager's start raises two) open the viewer twice for
+    ''' the one file, and the first viewer takes it away before the second reads it.
+    ''' </summary>
+    <Fact>
+    Public Sub ErrorReport_ViewerOpenedForATakenReportClosesWithoutAReport()
+        Using Gac As New GacRoot
+            If File.Exists(ErrorReport.PathFileName) Then File.Delete(ErrorReport.PathFileName)
+            Using P As Diagnostics.Process = Start(Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe"), """" & ErrorReport.PathFileName & """")
+                Dim Closed As Boolean = P.WaitForExit(60000)
+                If Not Closed Then P.Kill()
+                Assert.True(Closed)
+            End Using
+            Assert.False(File.Exists(ErrorReport.PathFileName))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ErrorReport_OpensInTheViewerByItsAssociation()
         Dim Viewer As String = Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe")
