@@ -62,13 +62,14 @@ Public Class DeskAppsTests
 
     ''' <summary>
     ''' Two reports in a row (the SSL server manager's start raises two) open the viewer twice for
-    ''' the one file, and the first viewer takes it away before the second reads it.
+    ''' the one file, and the first viewer takes it away before the second reads it. cmd.exe names
+    ''' the file with backslashes.
     ''' </summary>
     <Fact>
     Public Sub ErrorReport_ViewerOpenedForATakenReportClosesWithoutAReport()
         Using Gac As New GacRoot
             If File.Exists(ErrorReport.PathFileName) Then File.Delete(ErrorReport.PathFileName)
-            Using P As Diagnostics.Process = Start(Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe"), """" & ErrorReport.PathFileName & """")
+            Using P As Diagnostics.Process = Start(Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe"), """" & ErrorReport.PathFileName.Replace("/"c, "\"c) & """")
                 Dim Closed As Boolean = P.WaitForExit(60000)
                 If Not Closed Then P.Kill()
                 Assert.True(Closed)
