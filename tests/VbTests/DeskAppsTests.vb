@@ -60,6 +60,24 @@ Public Class DeskAppsTests
 
 #Region " Job 15 and 16: Xception.Handler writes the report, cmd.exe opens it with the viewer "
 
+    ''' <summary>
+    ''' Two reports in a row (the SSL server manager's start raises two) open the viewer twice for
+    ''' the one file, and the first viewer takes it away before the second reads it. cmd.exe names
+    ''' the file with backslashes.
+    ''' </summary>
+    <Fact>
+    Public Sub ErrorReport_ViewerOpenedForATakenReportClosesWithoutAReport()
+        Using Gac As New GacRoot
+            If File.Exists(ErrorReport.PathFileName) Then File.Delete(ErrorReport.PathFileName)
+            Using P As Diagnostics.Process = Start(Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe"), """" & ErrorReport.PathFileName.Replace("/"c, "\"c) & """")
+                Dim Closed As Boolean = P.WaitForExit(60000)
+                If Not Closed Then P.Kill()
+                Assert.True(Closed)
+            End Using
+            Assert.False(File.Exists(ErrorReport.PathFileName))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ErrorReport_OpensInTheViewerByItsAssociation()
         Dim Viewer As String = Program("021_ValreRaNetzFrameSyztemError", "ValreRa.NetzFrame.Syztem.Error.exe")
@@ -236,6 +254,46 @@ Public Class DeskAppsTests
         Dim Config As ValreRa.NetzFrame.Data.HardDrive.WebzDeskConfig = New ValreRa.NetzFrame.Data.HardDrive.WebzDeskInitZFile(Desk)
         Config.Open(ValreRa.NetzFrame.Data.HardDrive.FileOpenMode.Read)
         Assert.Equal("ValreRa.AlbeMex.Developer.Samples.Desk.Form|www.devsamples.example|ValreRa.AlbeMex.Developer.Samples.Desk.dll|3", String.Join("|", Config.Type, Config.DomainHost, Config.Name, Config.Interface))
+    End Sub
+
+#End Region
+
+#Region " The security file editor keeps the private key for the file that it saved with it "
+
+    ''' <summary>A desk that opens the editors in its window, as the desks built on 061 do.</summary>
+    Private Class EditorHost : Inherits ValreRa.NetzFrame.Desk.DocStateMDIParent
+        Public Sub New()
+            MyBase.New(ValreRa.NetzFrame.Assembly.Local.Location)
+        End Sub
+        Public Function Open(ByVal Secret As String) As Form
+            Dim Editor As New ValreRa.LanraTra.FilezWriter.Desk.SecurityFileForm(ValreRa.NetzFrame.Assembly.Local.Location, Secret)
+            ShowChildForm(Editor, False)
+            Return Ui.WaitFor(Function() If(Editor.Visible, Editor, Nothing))
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub SecurityFileEditor_ReopensAFileSavedWithAPrivateKey()
+        Dim Secret As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.secret.dszf")
+        File.Delete(Secret)
+        ' A key of its own each run: the state that an earlier run saved holds another.
+        Dim Key As String = Guid.NewGuid().ToString("N")
+        Dim Reopened As String = Nothing
+        Ui.Run(Sub()
+                   Dim Host As New EditorHost
+                   Ui.ShowAndActivate(Host)
+                   Dim Editor As Form = Host.Open(Secret)
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)(Editor).Text = Key
+                   Ui.Find(Of RichTextBox)(Editor).Text = "Meet at six."
+                   Ui.Find(Of Button)(Editor, Function(b) b.Text = "&Apply").PerformClick()
+                   Host.Dispose()
+                   Host = New EditorHost
+                   Ui.ShowAndActivate(Host)
+                   Reopened = Ui.Find(Of RichTextBox)(Host.Open(Secret)).Text
+                   Host.Dispose()
+               End Sub)
+        Assert.Equal("Meet at six.", Reopened)
+        Assert.Contains("PrivateKey=True", File.ReadAllText(Secret))
     End Sub
 
 #End Region
