@@ -8,8 +8,8 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         Open = 0
         'Open or Create Specified file if ther not already is one
         OpenOrCreateAndOpen = 1
-        'The modes that callers name: OpenOrCreate and Append make a missing file as
-        'OpenOrCreateAndOpen does; the others open an existing file.
+        'The modes that callers name: OpenOrCreate, Append and OpenRandomAccess make a missing
+        'file as OpenOrCreateAndOpen does; the others open an existing file.
         Read = 2
         Append = 3
         ReadWrite = 4

@@ -67,7 +67,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             mobjSections.Clear()
             If Not IO.File.Exists(mstrFileOrPathFileName) Then
                 Select Case aFileOpenMode
-                    Case FileOpenMode.OpenOrCreateAndOpen, FileOpenMode.OpenOrCreate, FileOpenMode.Append
+                    Case FileOpenMode.OpenOrCreateAndOpen, FileOpenMode.OpenOrCreate, FileOpenMode.Append, FileOpenMode.OpenRandomAccess
                         IO.File.WriteAllText(mstrFileOrPathFileName, "")
                     Case Else
                         Throw New IO.FileNotFoundException("Settings file not found.", mstrFileOrPathFileName)

@@ -67,6 +67,22 @@ Public Class MediaDeskTests
         IO.Directory.Delete(strDir, True)
     End Sub
 
+    ''' <summary>
+    ''' Help writes a topic's locator beside its caller, with the caller's folder as its Location,
+    ''' where Media Desk looks for a local copy first.
+    ''' </summary>
+    <Fact>
+    Public Sub Help_WritesATopicsLocatorWithItsLocation()
+        Dim strDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "MediaDesk." & Guid.NewGuid().ToString("N"))).FullName & "/"
+        Dim objHelp As New ValreRa.NetzFrame.Help.Media(strDir)
+        ' Opening the written locator needs a .dzrl association, which this machine lacks.
+        AddHandler objHelp.Exception, Sub(Ex) Return
+        DirectCast(objHelp, ValreRa.NetzFrame.Help.Media.Setup).Configure("Prod", "Dev", Host)
+        DirectCast(objHelp, ValreRa.NetzFrame.Help.Media.Show).Media(12, "Topic")
+        Assert.Contains("Location=" & strDir, IO.File.ReadAllLines(strDir & "Prod.Dev.Help.12.dzrl"))
+        IO.Directory.Delete(strDir, True)
+    End Sub
+
     Private Shared Sub Click(ByVal Form As Form, ByVal Text As String)
         Ui.Find(Of Button)(Form, Function(b) b.Text = Text).PerformClick()
         Application.DoEvents()
