@@ -5,7 +5,7 @@ Imports ValreRa.NetzFrame.Syztem
 ''' text. An empty text raises neither and asks for one.
 ''' </summary>
 <Serializable()> Public Class AddFindTextbox
-    Inherits UserControlZ
+    Inherits StateUserControlZ
 
     Public Event Add_Click(ByVal Text As String)
     Public Event Find_Click(ByVal Text As String)
@@ -43,8 +43,5 @@ Imports ValreRa.NetzFrame.Syztem
     End Sub
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         If Me.TextBox1.Text.Trim = "" Then RaiseMessage("Type a key.") Else RaiseEvent Find_Click(Me.TextBox1.Text.Trim)
-    End Sub
-    Private Sub MeException(ByVal Ex As Exception) Handles MyClass.Exception
-        Xception.Handler(Ex)
     End Sub
 End Class
