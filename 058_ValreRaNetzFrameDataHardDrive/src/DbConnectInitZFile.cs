@@ -317,14 +317,14 @@ namespace  ValreRa.NetzFrame.Data.HardDrive
 #region   "Interface DBConnectConfig"
 
 		// The VB contract of the same settings, which the VB desks, connections and server use.
-		// Its Password is the stored text as it stands in memory (see DeCryptPasswordInMemory).
+		// Its Password is the plain text, stored in the form that the in-memory flag says (see DeCryptPasswordInMemory).
 		private IDbConnectConfig Cc => this;
 		void DBConnectConfig.Open(FileOpenMode aFileOpenMode) => Cc.Open(aFileOpenMode);
 		string DBConnectConfig.FileOrPathFileName { get => Cc.FileOrPathFileName; set => Cc.FileOrPathFileName = value; }
 		string DBConnectConfig.Server { get => Cc.Server; set => Cc.Server = value; }
 		string DBConnectConfig.Database { get => Cc.Database; set => Cc.Database = value; }
 		string DBConnectConfig.UserName { get => Cc.UserName; set => Cc.UserName = value; }
-		string DBConnectConfig.Password { get => Cc[false]; set => Cc[false] = value; }
+		string DBConnectConfig.Password { get => Cc[!mbooPasswordIsDecrypted]; set => Cc[!mbooPasswordIsDecrypted] = value; }
 		bool DBConnectConfig.Enabled { get => Cc.Enabled; set => Cc.Enabled = value; }
 		ValreRa.NetzFrame.Data.@base.Objects.DatabaseProductType DBConnectConfig.DatabaseProduct_Type { get => Cc.DatabaseProductType; set => Cc.DatabaseProductType = value; }
 		ValreRa.NetzFrame.Data.@base.Objects.DataProviderType DBConnectConfig.DataProvider_Type { get => Cc.DataProviderType; set => Cc.DataProviderType = value; }

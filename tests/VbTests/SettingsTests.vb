@@ -143,14 +143,14 @@ Public Class WWDConnectionsTests
         lobjState.Str("ActiveWWDConnections", lstrKey) = "*"
 
         Dim c As New WWDConnections(mstrLocation, lobjState)
-        Dim lstrStored As String = c.Password(lstrKey)
-        Assert.NotEqual("pw", lstrStored)
+        Dim lobjStored As HardDrive.IDbConnectConfig = CType(c(lstrKey).DBConnectConfig, HardDrive.IDbConnectConfig)
+        Assert.NotEqual("pw", lobjStored.Password(False))
         c.DeCryptPasswordsInMemory()
         c.DeCryptPasswordsInMemory()
-        Assert.Equal("pw", c.Password(lstrKey))
+        Assert.Equal("pw", lobjStored.Password(False))
         c.EnCryptPasswordsInMemory()
-        Assert.Equal("pw", CType(c(lstrKey).DBConnectConfig, HardDrive.IDbConnectConfig).Password(True))
-        Assert.NotEqual("pw", c.Password(lstrKey))
+        Assert.Equal("pw", lobjStored.Password(True))
+        Assert.Equal("pw", c.Password(lstrKey))
         File.Delete(mstrLocation & lstrKey & ".wwd.ini")
     End Sub
 
