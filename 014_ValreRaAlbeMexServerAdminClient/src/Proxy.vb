@@ -274,6 +274,8 @@ Public Class Proxy
 
     Public Function TestDBConnection(ByVal DBConnectConfig As Disc.DBConnectConfig) _
         As Com.BoolMessages Implements ADMInterface.WWD_Administration.TestDBConnection
+        ' A class, unlike the BoolMessage the other calls return: made here for the failures below.
+        TestDBConnection = New Com.BoolMessages
         Try
             ' With no config, nothing is sent and the result carries the failure message instead.
             If Not DBConnectConfig Is Nothing Then
