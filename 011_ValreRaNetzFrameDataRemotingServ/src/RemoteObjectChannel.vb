@@ -84,7 +84,11 @@ Imports ValreRa.NetzFrame.Data.Remoting.Channel
 
         Try
 
-            Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(MarshalByRefObjectType, MarshalByRefObjectType.ToString & ".soap", Runtime.Remoting.WellKnownObjectMode.Singleton)
+            ' The type stays registered when the channel closes, and Mono refuses its URI a second
+            ' time (the .NET Framework replaces it): a channel opened again serves it as it was.
+            If Not Array.Exists(RemotingConfiguration.GetRegisteredWellKnownServiceTypes(), Function(e) e.ObjectUri = MarshalByRefObjectType.ToString & ".soap") Then
+                Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(MarshalByRefObjectType, MarshalByRefObjectType.ToString & ".soap", Runtime.Remoting.WellKnownObjectMode.Singleton)
+            End If
 
             Dim lstrMessage As String = "HTTP Channel has been created for : " + MarshalByRefObjectType.ToString() + " on port : " + mintHTTPChannelPort.ToString()
 
