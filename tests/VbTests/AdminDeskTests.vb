@@ -34,6 +34,13 @@ Imports ValreRa.AlbeMex.Admin.Interface
         Return String.Join("|", Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.ErrorForm).Select(Function(f) Ui.Find(Of TextBoxBase)(f)?.Text))
     End Function
 
+    ''' <summary>The error report that Xception.Handler last wrote (see ErrorReport), taken away.</summary>
+    Private Shared Function Reported() As String
+        If Not IO.File.Exists(ErrorReport.PathFileName) Then Return ""
+        Reported = ErrorReport.Read()
+        IO.File.Delete(ErrorReport.PathFileName)
+    End Function
+
     Private Shared Sub Press(ByVal Parent As Control, ByVal Text As String)
         Ui.Find(Of Button)(Parent, Function(b) b.Text.Replace("&", "") = Text.Replace("&", "")).PerformClick() : Pump()
     End Sub
@@ -72,11 +79,12 @@ Imports ValreRa.AlbeMex.Admin.Interface
         Using Service As New AlbeMexService
             Dim objAdmin As WWD_Administration = Service.Admin()
             objAdmin.ReceivedWrongKey("NoSuchKey")
-            Dim strTitle As String = Nothing, strKeys As String = Nothing, booOpen, booClosed As Boolean, strTest As String = Nothing
-            Dim strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing
+            Dim strTitle As String = Nothing, strKeys As String = Nothing, booOpen, booClosed, booReopened As Boolean, strTest As String = Nothing, strReport As String = Nothing
+            Dim strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing, strNoKey As String = Nothing
             Ui.Run(Sub()
                        Dim Desk As Form = OpenAndConnect()
                        strTitle = Desk.Text
+                       Reported()
 
                        Dim Connections As Form = Click(Desk, "Connections")
                        Dim Keys As CheckedListBox = Ui.Find(Of CheckedListBox)(Connections)
@@ -85,14 +93,25 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        Named(Of TextBox)(Channel, "TextBox1").Text = AlbeMexService.HTTPPort.ToString()
                        Press(Channel, "O&pen")
                        booOpen = AlbeMexService.Listening(AlbeMexService.HTTPPort)
+                       Dim Logon As Control = Ui.Find(Of ValreRa.NetzFrame.Desk.Controls1.DBLogon)(Connections)
+                       For Each strBox As String In {"TextBox1", "TextBox2", "TextBox3", "TextBox4"}
+                           Named(Of TextBox)(Logon, strBox).Text = "valrera"
+                       Next
+                       Press(Connections, "&Test Connection")
+                       strNoKey = Ui.Find(Of Button)(Logon).Text & ": " & Errors(Desk).TrimEnd()
+                       Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.ErrorForm).ToList().ForEach(Sub(f) f.Close()) : Pump()
                        Keys.SelectedIndex = 0
                        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Keys, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                       Named(Of TextBox)(Logon, "TextBox4").Text = "valrera"
                        Press(Connections, "&Test Connection")
                        strTest = Ui.Find(Of Button)(Connections, Function(b) b.Text = "Succeeded" OrElse b.Text = "Failed")?.Text
                        Keys.SetItemChecked(0, False) : Pump()
                        Press(Connections, "&Apply")
                        Press(Channel, "C&lose")
                        booClosed = Not AlbeMexService.Listening(AlbeMexService.HTTPPort)
+                       Press(Channel, "O&pen")
+                       booReopened = objAdmin.HTTPChannelIsOpen
+                       strReport = Reported()
 
                        Dim WrongKeys As Form = Click(Desk, "List")
                        Press(WrongKeys, "&Refresh")
@@ -115,9 +134,13 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Assert.Matches("^AlbeMex : Administrator \[ 120 Day Trial Server - 1[12][0-9] Days Left \]$", strTitle)
             Assert.Equal(AlbeMexService.Key, strKeys)
             Assert.True(booOpen)
+            Assert.Equal("Failed: AlbeMex Key required.", strNoKey)
             Assert.Equal("Succeeded", strTest)
             Assert.False(objAdmin.WWDConnection(AlbeMexService.Key).DBConnectConfig.Enabled)
+            Assert.Equal("valrera", objAdmin.WWDConnection(AlbeMexService.Key).DBConnectConfig.Password)
             Assert.True(booClosed)
+            Assert.True(booReopened)
+            Assert.True(strReport = "", strReport)
             Assert.Contains("Wrong Key Sent : NoSuchKey", strWrongKeys)
             Assert.Contains("No wrong AlbeMex Keys have been received.", strCleared)
             Assert.Contains("OK", strMessages)
