@@ -81,7 +81,9 @@ Namespace ValreRa.NetzFrame.Syztem
                     mobjProcess.StartInfo.RedirectStandardInput = True
                     mobjProcess.StartInfo.RedirectStandardOutput = True
                     If Not CallerLocation = "" Then
-                        mobjProcess.StartInfo.WorkingDirectory = CallerLocation
+                        ' In this platform's separators: MONO_IOMAP does not map the folder that
+                        ' the child starts in, and a child that cannot enter it ends at once.
+                        mobjProcess.StartInfo.WorkingDirectory = CallerLocation.Replace("\"c, IO.Path.DirectorySeparatorChar)
                     End If
                     'EVENTZ...
                     mobjProcess.EnableRaisingEvents = True
