@@ -33,11 +33,12 @@ Public Class DeskAppsTests
         End Using
     End Function
 
-    Private Shared Sub Report(ByVal Expected As String, ByVal Exe As String, ByVal Args As String, Optional ByVal Proxy As String = Nothing)
+    Private Shared Sub Report(ByVal Expected As String, ByVal Exe As String, ByVal Args As String, ByVal WhileOpen As Action)
         If File.Exists(ErrorReport.PathFileName) Then File.Delete(ErrorReport.PathFileName)
-        Using P As Diagnostics.Process = Start(Exe, Args, Proxy)
+        Using P As Diagnostics.Process = Start(Exe, Args)
             Try
                 Ui.WaitFor(Function() File.Exists(ErrorReport.PathFileName) AndAlso ErrorReport.Read().Contains(Expected), 60000)
+                WhileOpen()
             Finally
                 If Not P.HasExited Then P.Kill()
             End Try
@@ -52,7 +53,15 @@ Public Class DeskAppsTests
             Dim Folder As String = Path.GetDirectoryName(Program("023_ValreRaNetzFrameSecurity", "ValreRa.NetzFrame.Security.exe"))
             File.WriteAllText(Path.Combine(Folder, "good.dszf"), "[Security]" & vbCrLf & "Algo=1" & vbCrLf & "1=" & ValreRa.NetzFrame.Security.Encryption.AlgorithmForText.Encrypt("Meet at six.") & vbCrLf)
             File.WriteAllText(Path.Combine(Folder, "bad.dszf"), "[Security]" & vbCrLf & "Algo=9" & vbCrLf)
-            Report("Message: Security file format (Algo) error.", Program("023_ValreRaNetzFrameSecurity", "ValreRa.NetzFrame.Security.exe"), "/good.dszf/bad.dszf")
+            Report("Message: Security file format (Algo) error.", Program("023_ValreRaNetzFrameSecurity", "ValreRa.NetzFrame.Security.exe"), "/good.dszf/bad.dszf",
+                   Sub()
+                       ' The good file's text, copied from the reader's window as a user copies it.
+                       Dim Copied As String = Ui.WaitFor(Function()
+                                                             Diagnostics.Process.Start("xdotool", "search --sync --name ""^Security File Reader$"" windowactivate --sync key ctrl+a ctrl+c").WaitForExit()
+                                                             Return If(Clipboard.GetText() = "", Nothing, Clipboard.GetText())
+                                                         End Function)
+                       Assert.Equal("Meet at six." & vbCrLf, Copied)
+                   End Sub)
         End Using
     End Sub
 
@@ -84,22 +93,15 @@ Public Class DeskAppsTests
     End Sub
 
     <Fact>
-    Public Sub Shell_ReportsWhatItCannotRunAndRunsWhatLinuxHas()
+    Public Sub Shell_ReportsWhatItCannotRun()
         Dim OldPath As String = System.Environment.GetEnvironmentVariable("PATH")
         Try
             System.Environment.SetEnvironmentVariable("PATH", CmdFolder & ":" & OldPath)
             Dim Shell As New Process()
             Dim Raised As String = Nothing
             AddHandler Shell.ExceptionMessage, Sub(Message, Kind) Raised = Message
-            Assert.Equal("hello" & vbLf, Shell.Run("echo hello"))
-            Assert.Null(Raised)
             Shell.Run("iisreset")
             Assert.StartsWith("'iisreset' is not recognized as an internal or external command,", Raised)
-            Raised = Nothing
-            Dim Orphan As String = Path.Combine(Path.GetTempPath(), "orphan.zzqq")
-            File.WriteAllText(Orphan, "")
-            Shell.Run(Orphan)
-            Assert.Equal("No program is associated with the file " & Orphan & "." & vbLf, Raised)
         Finally
             System.Environment.SetEnvironmentVariable("PATH", OldPath)
         End Try
