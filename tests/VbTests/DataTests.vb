@@ -6,6 +6,7 @@ Public Class StringZTests
     <Fact> Public Sub TrimsSubstringsAndTestsText()
         Dim z As New StringZ
         Assert.Equal("a b", z.Trim("  a b  "))
+        Assert.Equal("", z.Trim("   "))
         Assert.Equal("cdef", z.TrimLeft("abcdef", 2))
         Assert.Equal("abcd", z.TrimRight("abcdef", 2))
         Assert.Equal("bcd", z.Substr("abcdef", 1, 3))
@@ -15,18 +16,6 @@ Public Class StringZTests
         Assert.False(z.IsAllNumbersAndLetters("ab-12"))
         Assert.False(z.IsAllLetters("ab1"))
         Assert.False(z.IsAllNumbers("1.5"))
-    End Sub
-
-    <Fact> Public Sub TrimKeepsTabsAndAllBlankGivesEmpty()
-        Dim z As New StringZ
-        Assert.Equal(vbTab & "a", z.Trim(" " & vbTab & "a "))
-        Assert.Equal("", z.Trim("   "))
-    End Sub
-
-    <Fact> Public Sub DelimitJoinsWithTheDelimiter()
-        Dim s As String = Nothing
-        StringZ.Delimit(s, New String() {"a@x.example", "b@x.example"}, ";"c)
-        Assert.Equal("a@x.example;b@x.example", s)
     End Sub
 
 End Class

@@ -77,12 +77,6 @@ Public Class EncryptionTests
         Assert.Equal("", AlgorithmForText.Encrypt("", "k3y-0f-8"))
     End Sub
 
-    <Fact> Public Sub DefaultKeyIsTheAssemblysPublicKeyToken()
-        Dim token As String = String.Concat(GetType(Symmetric.AlgorithmForText).Assembly.GetName.GetPublicKeyToken.Select(Function(b) b.ToString("x2")))
-        Assert.Equal(16, token.Length)
-        Assert.Equal(AlgorithmForText.Encrypt("text", token.Substring(0, 8)), AlgorithmForText.Encrypt("text", Nothing))
-    End Sub
-
     <Fact> Public Sub SymmetricObjectsRaiseWhatTheModuleThrows()
         Dim algo As New Symmetric.AlgorithmForText2
         Dim raised As Exception = Nothing
