@@ -55,9 +55,7 @@ namespace AxSHDocVw
 
         public AxHost.State OcxState { get; set; }
         public object Document => mobjDocument;
-        public string LocationURL => mobjDocument?.url ?? "";
         public string LocationName => mobjDocument == null ? "" : (mobjDocument.title != "" ? mobjDocument.title : mobjDocument.url);
-        public string ShownText => mobjView.Text;
 
         public void BeginInit() { }
         public void EndInit() { }

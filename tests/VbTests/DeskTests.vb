@@ -303,7 +303,7 @@ Friend Module Ui
 
     ''' <summary>The text that the browser in the form shows.</summary>
     Public Function Shown(ByVal Form As Form) As String
-        Return Find(Of AxSHDocVw.AxWebBrowser)(Form).ShownText
+        Return Find(Of RichTextBox)(Find(Of AxSHDocVw.AxWebBrowser)(Form)).Text
     End Function
 
 End Module
