@@ -1555,7 +1555,8 @@ Namespace ValreRa.NetzFrame.Data.base
             End Try
         End Function
         ''' <summary>
-        ''' Like the other MySQL paths, this goes through ODBC. No transaction is opened.
+        ''' Like the other MySQL paths, this goes through ODBC, as OLE DB does not exist on Mono. No
+        ''' transaction is opened.
         ''' </summary>
         Private Function Query_MySQL_ExecuteForIdentity(ByVal Query As String) As Integer
             Try

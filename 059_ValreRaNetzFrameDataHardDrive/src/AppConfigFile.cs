@@ -54,6 +54,8 @@ namespace ValreRa.NetzFrame.Data.HardDrive {
 
             // Only modified sections are saved to the file.
             config.Save(ConfigurationSaveMode.Modified);
+            // Without the refresh, ReadConfig would keep returning cached values from before the
+            // save.
             ConfigurationManager.RefreshSection("appSettings");
         }
 

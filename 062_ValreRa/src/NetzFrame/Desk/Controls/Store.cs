@@ -654,7 +654,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 				// "{folder}Appbob.ini".
 				string file = Local.NetzFolderLocation + Store.mName + Syztem.Environment.get_UserName(true) + ".ini";
 				mIZfile = new InitZFile(file, true);
-				mIZfile.Open(FileOpenMode.Open);
+				mIZfile.Open(FileOpenMode.OpenExisting);
 			}
 
 			public static T Get<T>(string section, string element, bool isCrypted = false)
