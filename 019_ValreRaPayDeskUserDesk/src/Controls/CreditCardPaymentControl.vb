@@ -13,7 +13,6 @@ Namespace Controls
     ''' CreditCard_Transaction; Buy Now checks them all and hands the payment on through BuyNow.
     ''' </summary>
     Public Class CreditCardPaymentControl
-        Inherits ValidatingControlsManager
 
         Public Enum GUISet
             [Null]
@@ -34,80 +33,20 @@ Namespace Controls
         Private mintListPrice As Integer
         Private mintDiscount As Integer
 
-        Friend WithEvents Label1 As New Label
-        Friend WithEvents Label2 As New Label
-        Friend WithEvents ProductTypeComboBox1 As New ProductTypeComboBox
-        Friend WithEvents QuantityBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents PromoCodeBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents PriceLabel1 As New PriceLabel
-        Friend WithEvents EmailBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents FirstNameBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents LastNameBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents CompanyBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents CheckBox1 As New CheckBox
-        Friend WithEvents AddressBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents CityBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents StatesComboBox1 As New StatesComboBox
-        Friend WithEvents CountriesComboBox1 As New CountriesComboBox
-        Friend WithEvents ZipBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents ZipPlus4Box As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents CreditCardTypeCombobox1 As New CreditCardTypeCombobox
-        Friend WithEvents CardNumberBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents VerifyCodeBox As New ValidatingColorCaptionBoxedTextbox
-        Friend WithEvents CreditCardExpirationDateComboBox1 As New CreditCardExpirationDateComboBox
-        Friend WithEvents Button1 As New Button
-        Friend WithEvents LinkLabel1 As New LinkLabel
-        Friend WithEvents LinkLabel2 As New LinkLabel
-
 #Region " Constructor "
         Public Sub New()
             MyBase.New()
+
+            'This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            'Add any initialization after the InitializeComponent() call
             Try
                 mobjTransaction = New CreditCard_Transaction
                 mobjDiscount = New MessageWrapper
-                Label1.SetBounds(0, 0, 416, 20)
-                Label2.SetBounds(0, 20, 416, 20)
-                Place(ProductTypeComboBox1, Nothing, True, 0, 42, 136)
-                Place(QuantityBox, "Quantity", True, 138, 42, 136)
-                Place(PromoCodeBox, "Promo Code", False, 276, 42, 136)
-                PriceLabel1.SetBounds(0, 96, 136, 40)
-                Place(EmailBox, "Email Address", True, 138, 92, 274)
-                Place(FirstNameBox, "First Name", True, 0, 142, 136)
-                Place(LastNameBox, "Last Name", True, 138, 142, 136)
-                Place(CompanyBox, "Company", False, 276, 142, 136)
-                CheckBox1.SetBounds(0, 200, 136, 24) : CheckBox1.Text = "Bill to company"
-                Place(AddressBox, "Billing Address", True, 138, 192, 274)
-                Place(CityBox, "City", True, 0, 242, 136)
-                Place(StatesComboBox1, Nothing, True, 138, 242, 136)
-                Place(CountriesComboBox1, Nothing, True, 276, 242, 136)
-                Place(ZipBox, "Zip Code", True, 0, 292, 136)
-                Place(ZipPlus4Box, "Zip + 4", False, 138, 292, 136)
-                Place(CreditCardTypeCombobox1, Nothing, True, 276, 292, 136)
-                Place(CardNumberBox, "Card Number", True, 0, 342, 274)
-                Place(VerifyCodeBox, "Verify Code", True, 276, 342, 136)
-                Place(CreditCardExpirationDateComboBox1, Nothing, True, 0, 392, 152)
-                Button1.SetBounds(276, 410, 136, 30) : Button1.Text = "Buy &Now" : Button1.Enabled = False
-                LinkLabel1.SetBounds(0, 470, 200, 20) : LinkLabel1.Text = "Privacy Policy"
-                LinkLabel2.SetBounds(212, 470, 200, 20) : LinkLabel2.Text = "Support"
-                Controls.AddRange(New Control() {Label1, Label2, PriceLabel1, CheckBox1, Button1, LinkLabel1, LinkLabel2})
-                Size = New System.Drawing.Size(416, 696)
             Catch ex As Exception
                 RaiseException(ex)
             End Try
-        End Sub
-
-        ''' <summary>
-        ''' Adds a box that checks itself, tagged for the ValidatingControlsManager, and passes its
-        ''' messages on as this control's own.
-        ''' </summary>
-        Private Sub Place(ByVal Box As ValidatingUserControlZ, ByVal Caption As String, ByVal Required As Boolean, ByVal X As Integer, ByVal Y As Integer, ByVal Width As Integer)
-            If Not Caption Is Nothing Then CType(Box, BoxedTextBox).Caption = Caption
-            Box.IsRequired = Required
-            Box.IsOptional = Not Required
-            Box.Tag = "Validating"
-            Box.SetBounds(X, Y, Width, 48)
-            AddHandler Box.Message, AddressOf RaiseMessage
-            Controls.Add(Box)
         End Sub
 #End Region
 
@@ -296,6 +235,13 @@ Namespace Controls
 
         Private Sub CreditCardExpirationDateComboBox1_ValidatedObject(ByVal Value As Object) Handles CreditCardExpirationDateComboBox1.ValidatedObject
             mobjTransaction.CreditCardExpirationDate(CType(Value, MonthYear))
+        End Sub
+
+        ''' <summary>
+        ''' The messages of the boxes are passed on as this control's own.
+        ''' </summary>
+        Private Sub Boxes_Message(ByVal What As String) Handles ProductTypeComboBox1.Message, QuantityBox.Message, PromoCodeBox.Message, EmailBox.Message, FirstNameBox.Message, LastNameBox.Message, CompanyBox.Message, AddressBox.Message, CityBox.Message, StatesComboBox1.Message, CountriesComboBox1.Message, ZipBox.Message, ZipPlus4Box.Message, CreditCardTypeCombobox1.Message, CardNumberBox.Message, VerifyCodeBox.Message, CreditCardExpirationDateComboBox1.Message
+            RaiseMessage(What)
         End Sub
 
         Private Sub mobjTransaction_Exception(ByVal Ex As System.Exception) Handles mobjTransaction.Exception
