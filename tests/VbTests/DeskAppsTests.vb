@@ -115,7 +115,8 @@ Public Class DeskAppsTests
         Dim OldPath As String = System.Environment.GetEnvironmentVariable("PATH")
         Try
             System.Environment.SetEnvironmentVariable("PATH", CmdFolder & ":" & OldPath)
-            Dim Shell As New Process()
+            ' In the caller's folder, as the AlbeMex service's HostManager runs its command.
+            Dim Shell As New Process(ValreRa.NetzFrame.Assembly.Local.Location)
             Dim Raised As String = Nothing
             AddHandler Shell.ExceptionMessage, Sub(Message, Kind) Raised = Message
             Shell.Run("iisreset")
