@@ -171,7 +171,7 @@ Public Class DBLogonWithDBType
             ' With no config assigned yet, choosing a type only changes the combo text. Nothing is
             ' stored and Changed is not raised.
             If Not mobjDBConnectConfig Is Nothing Then
-                mobjDBConnectConfig.DatabaseProduct_Description = ComboBox1.Text
+                mobjDBConnectConfig.DatabaseProduct_Description = CStr(ComboBox1.SelectedItem)
 
                 ' The edited config is pushed back into DbLogon1 before SetGUI, so the visible
                 ' fields come from the same object that is stored here.

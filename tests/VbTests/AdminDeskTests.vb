@@ -41,6 +41,17 @@ Imports ValreRa.AlbeMex.Admin.Interface
         IO.File.Delete(ErrorReport.PathFileName)
     End Function
 
+    ''' <summary>Picks an item from the combo box's list with the mouse, as its user does.</summary>
+    Private Shared Sub Choose(ByVal Box As ComboBox, ByVal Item As String)
+        Box.DroppedDown = True : Pump()
+        Dim Point As Drawing.Point = Box.PointToScreen(New Drawing.Point(10, Box.Height + Box.ItemHeight * Box.Items.IndexOf(Item) + Box.ItemHeight \ 2))
+        Diagnostics.Process.Start("xdotool", "mousemove " & Point.X & " " & Point.Y & " click 1").WaitForExit() : Pump()
+    End Sub
+
+    Private Shared Sub MouseUp(ByVal List As Control)
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(List, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
     Private Shared Sub Press(ByVal Parent As Control, ByVal Text As String)
         Ui.Find(Of Button)(Parent, Function(b) b.Text.Replace("&", "") = Text.Replace("&", "")).PerformClick() : Pump()
     End Sub
@@ -80,7 +91,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Dim objAdmin As WWD_Administration = Service.Admin()
             objAdmin.ReceivedWrongKey("NoSuchKey")
             Dim strTitle As String = Nothing, strKeys As String = Nothing, booOpen, booClosed, booReopened As Boolean, strTest As String = Nothing, strReport As String = Nothing
-            Dim strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing, strNoKey As String = Nothing
+            Dim strNewKeyType As String = Nothing, strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing, strNoKey As String = Nothing
             Ui.Run(Sub()
                        Dim Desk As Form = OpenAndConnect()
                        strTitle = Desk.Text
@@ -101,7 +112,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        strNoKey = Ui.Find(Of Button)(Logon).Text & ": " & Errors(Desk).TrimEnd()
                        Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.ErrorForm).ToList().ForEach(Sub(f) f.Close()) : Pump()
                        Keys.SelectedIndex = 0
-                       GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Keys, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                       MouseUp(Keys)
                        Named(Of TextBox)(Logon, "TextBox4").Text = "valrera"
                        Press(Connections, "&Test Connection")
                        strTest = Ui.Find(Of Button)(Connections, Function(b) b.Text = "Succeeded" OrElse b.Text = "Failed")?.Text
@@ -111,6 +122,11 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        booClosed = Not AlbeMexService.Listening(AlbeMexService.HTTPPort)
                        Press(Channel, "O&pen")
                        booReopened = objAdmin.HTTPChannelIsOpen
+                       Press(Connections, "&New")
+                       MouseUp(Keys)
+                       Dim ServerType As ComboBox = Ui.Find(Of ComboBox)(Ui.Find(Of ValreRa.NetzFrame.Desk.Controls1.DBLogonWithDBType)(Connections))
+                       Choose(ServerType, "MySQL Server")
+                       strNewKeyType = ServerType.Text
                        strReport = Reported()
 
                        Dim WrongKeys As Form = Click(Desk, "List")
@@ -140,6 +156,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Assert.Equal("valrera", objAdmin.WWDConnection(AlbeMexService.Key).DBConnectConfig.Password)
             Assert.True(booClosed)
             Assert.True(booReopened)
+            Assert.Equal("MySQL Server", strNewKeyType)
             Assert.True(strReport = "", strReport)
             Assert.Contains("Wrong Key Sent : NoSuchKey", strWrongKeys)
             Assert.Contains("No wrong AlbeMex Keys have been received.", strCleared)
