@@ -107,14 +107,23 @@ Public Class PayDeskTests
         Dim objHost As PayHostRunner = StartPayHost(objDomain)
         Dim colErrors As New List(Of String)
         Dim strPriceList As String = Nothing, strPrice As String = Nothing, booBuyable As Boolean, booCharged As Boolean = True, strButton As String = Nothing
+        Dim intOverhang As Integer = -1, booMovedOn As Boolean, colMessages As New List(Of String)
         Try
             Ui.Run(Sub()
                        Dim Closer As Timer = ErrorDialogCloser(colErrors)
                        Dim Form As New ValreRa.PayDesk.User.Desk.SDIForm()
                        Ui.ShowAndActivate(Form)
                        Dim Pay As CreditCardPaymentControl = Ui.Find(Of CreditCardPaymentControl)(Form)
+                       AddHandler Pay.Message, Sub(m) colMessages.Add(m)
                        strPriceList = Ui.Find(Of Label)(Pay, Function(l) l.Text.Contains("$")).Text
                        FillPurchase(Pay, "WELCOME10")
+                       Dim Quantity As Control = Box(Pay, "Quantity"), QuantityText As TextBox = Ui.Find(Of TextBox)(Quantity)
+                       intOverhang = Ui.Find(Of GroupBox)(Quantity).Right - Quantity.Width
+                       QuantityText.Focus() : QuantityText.Text = "" : Application.DoEvents()
+                       Form.SelectNextControl(QuantityText, True, True, True, True) : Application.DoEvents()
+                       QuantityText.Text = "2"
+                       Form.SelectNextControl(QuantityText, True, True, True, True) : Application.DoEvents()
+                       booMovedOn = Box(Pay, "Promo Code").ContainsFocus
                        strPrice = Ui.Find(Of PriceLabel)(Pay).Amount
                        Dim BuyNow As Button = Ui.Find(Of Button)(Pay)
                        booBuyable = BuyNow.Enabled
@@ -127,6 +136,9 @@ Public Class PayDeskTests
                    End Sub)
             Dim astrReceived As String() = objHost.Received()
             Assert.Equal("AlbeMex $375   WebzDesk $395   Support $75", strPriceList)
+            Assert.Equal(0, intOverhang)
+            Assert.Contains("Quantity is required.", String.Join("|", colMessages))
+            Assert.True(booMovedOn)
             Assert.Equal("675.00", strPrice)
             Assert.True(booBuyable)
             Assert.Contains(astrReceived, Function(r) r.StartsWith("PromoCodeDiscount @pProductType=2 @pPromoCode=WELCOME10 "))

@@ -19,6 +19,7 @@ Namespace NetzFrame.Desk.Controls4
 
         Public Sub New()
             MyBase.New()
+            Me.Size = New System.Drawing.Size(312, 48)
             Me.GroupBox1.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
             Me.GroupBox1.Size = New System.Drawing.Size(312, 48)
             Me.GroupBox1.Text = "Caption"
@@ -27,7 +28,6 @@ Namespace NetzFrame.Desk.Controls4
             Me.TextBox1.Size = New System.Drawing.Size(296, 22)
             Me.GroupBox1.Controls.Add(Me.TextBox1)
             Me.Controls.Add(Me.GroupBox1)
-            Me.Size = New System.Drawing.Size(312, 48)
         End Sub
 
         Public Property Caption() As String
