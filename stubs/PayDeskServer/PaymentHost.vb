@@ -69,9 +69,10 @@ Public Class PaymentHost
         Try
             Using objSsl As New SslStream(Client.GetStream()), objInner As New TcpClient("127.0.0.1", InnerPort)
                 objSsl.AuthenticateAsServer(Cert, False, System.Security.Authentication.SslProtocols.Tls12, False)
-                Dim objBack As Threading.Tasks.Task = objInner.GetStream().CopyToAsync(objSsl)
-                objSsl.CopyTo(objInner.GetStream())
-                objBack.Wait()
+                ' The relay ends with the host's side, so the client sees the host close an idle
+                ' keep-alive connection.
+                objSsl.CopyToAsync(objInner.GetStream())
+                objInner.GetStream().CopyTo(objSsl)
             End Using
         Catch
             ' The client went away or the host is stopping.

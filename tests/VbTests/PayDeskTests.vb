@@ -127,6 +127,9 @@ Public Class PayDeskTests
                        strPrice = Ui.Find(Of PriceLabel)(Pay).Amount
                        Dim BuyNow As Button = Ui.Find(Of Button)(Pay)
                        booBuyable = BuyNow.Enabled
+                       ' Idle past the 15 s after which the host closes a keep-alive connection.
+                       Dim Idle As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+                       Ui.WaitFor(Function() Idle.ElapsedMilliseconds > 16000, 17000)
                        BuyNow.PerformClick()
                        Ui.WaitFor(Function() colErrors.Count > 0)
                        booCharged = Pay.CreditCardWasCharged
