@@ -217,6 +217,19 @@ Public Class UserControlZ
 #End Region
 
 #Region "    Methods..."
+    ''' <summary>
+    ''' Under Mono a Validating that another box cancelled can leave this box's ActiveControl
+    ''' naming that box's control, as in a box that follows a refusing box in tab order; on
+    ''' focus this box then selects its own first control instead.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        If m.Msg = &H7 AndAlso ActiveControl IsNot Nothing AndAlso Not Contains(ActiveControl) Then
+            SelectNextControl(Nothing, True, True, True, False)
+            Return
+        End If
+        MyBase.WndProc(m)
+    End Sub
+
     Protected Sub RaiseWarning(ByVal Message As String)
         RaiseEvent Warning(Message)
     End Sub

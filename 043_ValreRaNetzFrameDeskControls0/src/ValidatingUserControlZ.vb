@@ -75,18 +75,6 @@ Public Class ValidatingUserControlZ
 #End Region
 
 #Region "           Others..."
-    ''' <summary>
-    ''' Under Mono a Validating that another box cancelled can leave this box's ActiveControl
-    ''' naming that box's control; on focus this box then selects its own first control instead.
-    ''' </summary>
-    Protected Overrides Sub WndProc(ByRef m As Message)
-        If m.Msg = &H7 AndAlso ActiveControl IsNot Nothing AndAlso Not Contains(ActiveControl) Then
-            SelectNextControl(Nothing, True, True, True, False)
-            Return
-        End If
-        MyBase.WndProc(m)
-    End Sub
-
     Protected Sub RaiseValidated(ByVal Value As String)
         RaiseEvent ValidatedString(Value)
     End Sub

@@ -243,6 +243,7 @@ Public Class DeskAppsTests
     Public Sub WebzDeskFileEditor_SavesTheDeskFile()
         Dim Desk As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.editor.wdzk")
         File.WriteAllText(Desk, "[Assembly]" & vbCrLf & "Type=Old.Type" & vbCrLf)
+        Dim Refused, MovedOn As Boolean, Unhandled As String = ""
         Ui.Run(Sub()
                    Dim Editor As New ValreRa.NetzFrame.FilezWriter.Desk.WebzDeskFileForm(ValreRa.NetzFrame.Assembly.Local.Location, Desk)
                    Ui.ShowAndActivate(Editor)
@@ -251,9 +252,21 @@ Public Class DeskAppsTests
                    Boxes(0).Text = "ValreRa.AlbeMex.Developer.Samples.Desk.Form"
                    Boxes(1).Text = "www.devsamples.example"
                    Boxes(2).Text = "ValreRa.AlbeMex.Developer.Samples.Desk.dll"
-                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedComboBox)(Editor).Text = "SDIForm"
+                   ' Tab on Interface before a value is refused; after one it moves on to Test, then to OK.
+                   AddHandler Application.ThreadException, Sub(s, e) Unhandled &= e.Exception.Message
+                   Dim Edit As ComboBox = Ui.Find(Of ComboBox)(Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedComboBox)(Editor))
+                   Edit.Focus() : Application.DoEvents()
+                   Editor.SelectNextControl(Edit, True, True, True, True) : Application.DoEvents()
+                   Refused = Edit.Focused
+                   Edit.Text = "SDIForm"
+                   Editor.SelectNextControl(Edit, True, True, True, True) : Application.DoEvents()
+                   Editor.SelectNextControl(Editor.ActiveControl, True, True, True, True) : Application.DoEvents()
+                   MovedOn = Ui.Find(Of ValreRa.NetzFrame.Desk.Controls1.OCAButtons)(Editor).ContainsFocus
                    Ui.Find(Of Button)(Editor, Function(b) b.Text = "&OK").PerformClick()
                End Sub)
+        Assert.True(Refused)
+        Assert.Equal("", Unhandled)
+        Assert.True(MovedOn)
         Dim Config As ValreRa.NetzFrame.Data.HardDrive.WebzDeskConfig = New ValreRa.NetzFrame.Data.HardDrive.WebzDeskInitZFile(Desk)
         Config.Open(ValreRa.NetzFrame.Data.HardDrive.FileOpenMode.Read)
         Assert.Equal("ValreRa.AlbeMex.Developer.Samples.Desk.Form|www.devsamples.example|ValreRa.AlbeMex.Developer.Samples.Desk.dll|3", String.Join("|", Config.Type, Config.DomainHost, Config.Name, Config.Interface))
