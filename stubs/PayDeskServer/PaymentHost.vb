@@ -2,7 +2,6 @@
 ' https://<WWD_URL>:443/AlbeMex/ValreRa.AlbeMex.Server.SSL.Stub.soap), which this machine lacks.
 ' It answers stored procedures only: a promo code from its ini gets its discount, and every
 ' payment or registration is answered unpaid (return value 0, never a success).
-Imports System.Collections.Generic
 Imports System.Data
 Imports System.IO
 Imports System.Net
@@ -19,8 +18,6 @@ Public Class PaymentHost
     Inherits MarshalByRefObject
     Implements ValreRa.AlbeMex.Interface.AlbeMex
 
-    ''' <summary>The name and parameters of each procedure received, in order.</summary>
-    Public Shared Received As New List(Of String)
     Private Shared sstrIniPathFileName As String
 
     ''' <summary>
@@ -93,9 +90,8 @@ Public Class PaymentHost
             Dim objParam As SQLServer_SprocParam = CType(StoredProcedure, SQLServerStoredProcedure).NextParameter
             strLine &= " " & objParam.Name & "=" & Convert.ToString(objParam.Value)
         Loop
-        SyncLock Received
-            Received.Add(strLine)
-        End SyncLock
+        ' The name and parameters of each procedure received, in order.
+        Console.WriteLine(strLine)
         Dim objReturns As StoredProcedureReturns
         objReturns.RtnSprocOutputs = New SprocOutputs
         objReturns.RtnSprocReturned = 0

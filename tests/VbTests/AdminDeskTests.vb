@@ -42,7 +42,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
     End Function
 
     ''' <summary>Picks an item from the combo box's list with the mouse, as its user does.</summary>
-    Private Shared Sub Choose(ByVal Box As ComboBox, ByVal Item As String)
+    Friend Shared Sub Choose(ByVal Box As ComboBox, ByVal Item As String)
         Box.DroppedDown = True : Pump()
         Dim Point As Drawing.Point = Box.PointToScreen(New Drawing.Point(10, Box.Height + Box.ItemHeight * Box.Items.IndexOf(Item) + Box.ItemHeight \ 2))
         Diagnostics.Process.Start("xdotool", "mousemove " & Point.X & " " & Point.Y & " click 1").WaitForExit() : Pump()
@@ -175,8 +175,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
     Public Sub AdminDesk_RegisterAndBuyAreRefusedByTheVendorAndTheTrialStays()
         Using Service As New AlbeMexService, Channels As New ChannelsOfTheTest
             ServerMachine(Service.Admin())
-            Dim objDomain As AppDomain = Nothing
-            Dim objHost As PayHostRunner = PayDeskTests.StartPayHost(objDomain)
+            Dim objHost As PayHostRunner = PayDeskTests.StartPayHost()
             Dim strRegistration As String = Nothing, strPayDesk As String = Nothing, strTitle As String = Nothing, strPrivacy As String = Nothing
             Try
                 Ui.Run(Sub()
@@ -212,7 +211,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
                 Assert.Contains("@pComputerMachineDomainName=server.example", astrReceived.Single(Function(r) r.StartsWith("CreditCardPayment ")))
                 Assert.Matches("^AlbeMex : Administrator \[ 120 Day Trial Server - 1[12][0-9] Days Left \]$", strTitle)
             Finally
-                PayDeskTests.StopPayHost(objHost, objDomain)
+                PayDeskTests.StopPayHost(objHost)
             End Try
         End Using
     End Sub

@@ -3,24 +3,42 @@ Imports ValreRa.NetzFrame.Desk.Controls4
 Imports ValreRa.PayDesk.User.Desk.Controls
 
 ''' <summary>
-''' The payment host stand-in (stubs/PayDeskServer) in an application domain of its own, as in a
-''' process of its own; it keeps what it received.
+''' The payment host stand-in (stubs/PayDeskServer) started as the README starts it, from its own
+''' output folder; it keeps the procedures that the stand-in printed as it received them.
 ''' </summary>
 Public Class PayHostRunner
-    Inherits MarshalByRefObject
+    Implements IDisposable
 
-    Private mobjListener As Net.Sockets.TcpListener
+    Private ReadOnly mobjProcess As Diagnostics.Process
+    Private ReadOnly mcolReceived As New List(Of String)
 
-    Public Sub Start()
-        mobjListener = PayDeskServer.PaymentHost.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PayDeskServer.ini"), 443)
+    Public Sub New()
+        Dim strExe As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/PayDeskServer/bin/Debug/net48/PayDeskServer.exe"))
+        mobjProcess = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & strExe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        AddHandler mobjProcess.OutputDataReceived, Sub(s, e)
+                                                       SyncLock mcolReceived
+                                                           If e.Data IsNot Nothing Then mcolReceived.Add(e.Data)
+                                                       End SyncLock
+                                                   End Sub
+        mobjProcess.BeginOutputReadLine()
+        Ui.WaitFor(Function() Lines().Any(Function(r) r.Contains("listening")))
     End Sub
 
-    Public Function Received() As String()
-        Return PayDeskServer.PaymentHost.Received.ToArray()
+    Private Function Lines() As String()
+        SyncLock mcolReceived
+            Return mcolReceived.ToArray()
+        End SyncLock
     End Function
 
-    Public Sub [Stop]()
-        mobjListener.Stop()
+    ''' <summary>Stops the stand-in and gives all that it printed: its output has been read to the end then.</summary>
+    Public Function Received() As String()
+        Dispose()
+        Return Lines()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not mobjProcess.HasExited Then mobjProcess.Kill()
+        mobjProcess.WaitForExit()
     End Sub
 
 End Class
@@ -31,26 +49,23 @@ End Class
 ''' </summary>
 Public Class PayDeskTests
 
-    Friend Shared Function StartPayHost(ByRef Domain As AppDomain) As PayHostRunner
+    Friend Shared Function StartPayHost() As PayHostRunner
         ' A channel that another test left registered in this process would carry the calls in
         ' place of the one that PayDesk's proxy registers.
         For Each objChannel In Runtime.Remoting.Channels.ChannelServices.RegisteredChannels
             Runtime.Remoting.Channels.ChannelServices.UnregisterChannel(objChannel)
         Next
-        Domain = AppDomain.CreateDomain("PayDeskServer", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Dim objHost As PayHostRunner = CType(Domain.CreateInstanceAndUnwrap(GetType(PayHostRunner).Assembly.FullName, GetType(PayHostRunner).FullName), PayHostRunner)
-        objHost.Start()
+        Dim objHost As New PayHostRunner
         SaveSetting("AlbeMex", "TestURL", "WWD_URL", "localhost")
         Dim strThumbprint As String = New Security.Cryptography.X509Certificates.X509Certificate2(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "localhost.pfx"), "").Thumbprint
         Net.ServicePointManager.ServerCertificateValidationCallback = Function(s, Cert, Chain, Errors) Cert.GetCertHashString() = strThumbprint
         Return objHost
     End Function
 
-    Friend Shared Sub StopPayHost(ByVal Host As PayHostRunner, ByVal Domain As AppDomain)
+    Friend Shared Sub StopPayHost(ByVal Host As PayHostRunner)
         Net.ServicePointManager.ServerCertificateValidationCallback = Nothing
         DeleteSetting("AlbeMex", "TestURL")
-        Host.Stop()
-        AppDomain.Unload(Domain)
+        Host.Dispose()
     End Sub
 
     ''' <summary>Closes each error dialog that opens, keeping its text.</summary>
@@ -103,11 +118,10 @@ Public Class PayDeskTests
 
     <Fact>
     Public Sub PayDesk_PricesWithThePromoDiscountAndSendsTheCheckedPaymentWhichTheHostRefuses()
-        Dim objDomain As AppDomain = Nothing
-        Dim objHost As PayHostRunner = StartPayHost(objDomain)
+        Dim objHost As PayHostRunner = StartPayHost()
         Dim colErrors As New List(Of String)
         Dim strPriceList As String = Nothing, strPrice As String = Nothing, booBuyable As Boolean, booCharged As Boolean = True, strButton As String = Nothing
-        Dim intOverhang As Integer = -1, booMovedOn As Boolean, colMessages As New List(Of String)
+        Dim intOverhang As Integer = -1, booMovedOn As Boolean, colMessages As New List(Of String), strChosen As String = Nothing
         Try
             Ui.Run(Sub()
                        Dim Closer As Timer = ErrorDialogCloser(colErrors)
@@ -116,6 +130,9 @@ Public Class PayDeskTests
                        Dim Pay As CreditCardPaymentControl = Ui.Find(Of CreditCardPaymentControl)(Form)
                        AddHandler Pay.Message, Sub(m) colMessages.Add(m)
                        strPriceList = Ui.Find(Of Label)(Pay, Function(l) l.Text.Contains("$")).Text
+                       Dim TypeBox As ComboBox = Ui.Find(Of ComboBox)(Ui.Find(Of ProductTypeComboBox)(Pay))
+                       AdminDeskTests.Choose(TypeBox, "Support")
+                       strChosen = TypeBox.Text
                        FillPurchase(Pay, "WELCOME10")
                        Dim Quantity As Control = Box(Pay, "Quantity"), QuantityText As TextBox = Ui.Find(Of TextBox)(Quantity)
                        intOverhang = Ui.Find(Of GroupBox)(Quantity).Right - Quantity.Width
@@ -139,6 +156,7 @@ Public Class PayDeskTests
                    End Sub)
             Dim astrReceived As String() = objHost.Received()
             Assert.Equal("AlbeMex $375   WebzDesk $395   Support $75", strPriceList)
+            Assert.Equal("Support", strChosen)
             Assert.Equal(0, intOverhang)
             Assert.Contains("Quantity is required.", String.Join("|", colMessages))
             Assert.True(booMovedOn)
@@ -153,14 +171,13 @@ Public Class PayDeskTests
             Assert.False(booCharged)
             Assert.Equal("Buy &Now", strButton)
         Finally
-            StopPayHost(objHost, objDomain)
+            StopPayHost(objHost)
         End Try
     End Sub
 
     <Fact>
     Public Sub PayDesk_KeepsBuyNowClosedForACardThatFailsItsCheckAndGivesNoDiscountForAnUnknownCode()
-        Dim objDomain As AppDomain = Nothing
-        Dim objHost As PayHostRunner = StartPayHost(objDomain)
+        Dim objHost As PayHostRunner = StartPayHost()
         Dim colErrors As New List(Of String), colMessages As New List(Of String)
         Dim strPrice As String = Nothing, booBuyable As Boolean = True
         Try
@@ -182,7 +199,7 @@ Public Class PayDeskTests
             Assert.False(booBuyable)
             Assert.DoesNotContain(objHost.Received(), Function(r) r.StartsWith("CreditCardPayment "))
         Finally
-            StopPayHost(objHost, objDomain)
+            StopPayHost(objHost)
         End Try
     End Sub
 

@@ -82,6 +82,7 @@ Namespace Controls
                     strList &= objItem.ToString & " $" & mintListPrice.ToString & "   "
                 Next
                 Label2.Text = strList.Trim
+                ProductTypeComboBox1.CB.SelectedIndex = -1
                 ProductTypeComboBox1.Text = "Select an item"
                 mintListPrice = 0
                 SetPrice()
