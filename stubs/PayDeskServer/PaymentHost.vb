@@ -31,7 +31,7 @@ Public Class PaymentHost
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Public Shared Function Start(ByVal IniPathFileName As String, ByVal HTTPSPort As Integer) As TcpListener
+    Private Shared Sub Start(ByVal IniPathFileName As String, ByVal HTTPSPort As Integer)
         sstrIniPathFileName = IniPathFileName
         Dim objProps As New Collections.Hashtable
         objProps("name") = "PayDeskServer"
@@ -59,8 +59,7 @@ Public Class PaymentHost
             End Sub)
         objAccept.IsBackground = True
         objAccept.Start()
-        Return objListener
-    End Function
+    End Sub
 
     Private Shared Sub Relay(ByVal Client As TcpClient, ByVal Cert As X509Certificate2, ByVal InnerPort As Integer)
         Try
