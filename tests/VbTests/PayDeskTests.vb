@@ -121,7 +121,7 @@ Public Class PayDeskTests
         Dim objHost As PayHostRunner = StartPayHost()
         Dim colErrors As New List(Of String)
         Dim strPriceList As String = Nothing, strPrice As String = Nothing, booBuyable As Boolean, booCharged As Boolean = True, strButton As String = Nothing
-        Dim intOverhang As Integer = -1, booMovedOn As Boolean, colMessages As New List(Of String), strChosen As String = Nothing
+        Dim intOverhang As Integer = -1, booMovedOn As Boolean, colMessages As New List(Of String), strChosen As String = Nothing, strChosenPrice As String = Nothing
         Try
             Ui.Run(Sub()
                        Dim Closer As Timer = ErrorDialogCloser(colErrors)
@@ -133,6 +133,7 @@ Public Class PayDeskTests
                        Dim TypeBox As ComboBox = Ui.Find(Of ComboBox)(Ui.Find(Of ProductTypeComboBox)(Pay))
                        AdminDeskTests.Choose(TypeBox, "Support")
                        strChosen = TypeBox.Text
+                       strChosenPrice = Ui.Find(Of PriceLabel)(Pay).Amount
                        FillPurchase(Pay, "WELCOME10")
                        Dim Quantity As Control = Box(Pay, "Quantity"), QuantityText As TextBox = Ui.Find(Of TextBox)(Quantity)
                        intOverhang = Ui.Find(Of GroupBox)(Quantity).Right - Quantity.Width
@@ -157,6 +158,7 @@ Public Class PayDeskTests
             Dim astrReceived As String() = objHost.Received()
             Assert.Equal("AlbeMex $375   WebzDesk $395   Support $75", strPriceList)
             Assert.Equal("Support", strChosen)
+            Assert.Equal("75.00", strChosenPrice)
             Assert.Equal(0, intOverhang)
             Assert.Contains("Quantity is required.", String.Join("|", colMessages))
             Assert.True(booMovedOn)

@@ -49,7 +49,7 @@ Namespace NetzFrame.Desk.Controls4
         ''' </summary>
         ''' <param name="Texxt"></param>
         ''' <remarks></remarks>
-        Private Sub PriceProduct(ByVal Texxt As String) Handles MyBase.TextChanged 'Can be used with ToolTip.SetToolTip Event
+        Private Sub PriceProduct(ByVal Texxt As String) Handles MyBase.TextChanged, MyBase.SelectedIndexChanged 'Can be used with ToolTip.SetToolTip Event
             Try
                 ' The price is chosen from the trimmed Text of the combo. Text that matches no
                 ' case raises no ListPrice event at all.
