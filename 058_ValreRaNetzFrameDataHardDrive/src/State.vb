@@ -83,8 +83,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
         End Property
 
         ''' <summary>
-        ''' Only the typed value setters of this class set this flag. Add, Delete and StrFile write
-        ''' through without touching it.
+        ''' Only the typed value setters of this class set this flag, and only when the write alters
+        ''' the stored text: a form that stores its boxes again when it closes changes nothing. Add,
+        ''' Delete and StrFile write through without touching it.
         ''' </summary>
         Public Property Changed() As Boolean
             Get
@@ -110,10 +111,11 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Int(Section, Element)
             End Get
             Set(ByVal Value As Integer)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Int(Section, Element) = Value
                 ' The flag is set only after the ini write returns. The setters have no Try, so a
                 ' failing write reaches the caller and leaves the flag as it was.
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -126,8 +128,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element)
             End Get
             Set(ByVal Value As String)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Str(Section, Element) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -140,10 +143,11 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element, IsEncrypted)
             End Get
             Set(ByVal Value As String)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Str(Section, Element, IsEncrypted) = Value
                 ' Encryption and decryption are left to the ini object. This class only passes
                 ' IsEncrypted through.
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -158,8 +162,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             Set(ByVal Value As String)
                 ' The default is passed to the setter as well, so the same overload must be used
                 ' for reading and writing.
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Str(Section, Element, Dfault, IsEncrypted) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -172,8 +177,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Bool(Section, Element)
             End Get
             Set(ByVal Value As Boolean)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Bool(Section, Element) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -182,8 +188,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Int(Section, Element, Dfault)
             End Get
             Set(ByVal Value As Integer)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Int(Section, Element, Dfault) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -193,8 +200,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element, Dfault)
             End Get
             Set(ByVal Value As String)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Str(Section, Element, Dfault) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
 
         End Property
@@ -205,8 +213,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Bool(Section, Element, Dfault)
             End Get
             Set(ByVal Value As Boolean)
+                Dim strStored As String = mobjIni.Value(Section, Element)
                 mobjIni.Bool(Section, Element, Dfault) = Value
-                mbooChanged = True
+                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
 
         End Property

@@ -91,10 +91,13 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Dim objAdmin As WWD_Administration = Service.Admin()
             objAdmin.ReceivedWrongKey("NoSuchKey")
             Dim strTitle As String = Nothing, strKeys As String = Nothing, booOpen, booClosed, booReopened As Boolean, strTest As String = Nothing, strReport As String = Nothing
-            Dim strNewKeyType As String = Nothing, strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing, strNoKey As String = Nothing
+            Dim strNewKeyType As String = Nothing, strWrongKeys As String = Nothing, strCleared As String = Nothing, strMessages As String = Nothing, strNoKey As String = Nothing, strClosed As String = Nothing
             Ui.Run(Sub()
                        Dim Desk As Form = OpenAndConnect()
                        strTitle = Desk.Text
+                       Dim HTTPSPort As TextBox = Named(Of TextBox)(Desk.ActiveMdiChild, "TextBox6")
+                       HTTPSPort.Focus() : HTTPSPort.Text = "443" : Named(Of TextBox)(Desk.ActiveMdiChild, "TextBox1").Focus() : Pump()
+                       Press(Desk.ActiveMdiChild, "&Apply")
                        Reported()
 
                        Dim Connections As Form = Click(Desk, "Connections")
@@ -145,6 +148,21 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        Computer.Focus() : Computer.Text = "alerts-pc" : Named(Of TextBox)(Options, "TextBox4").Focus() : Pump()
                        Press(Options, "&OK")
                        strErrors = Errors(Desk)
+                       strClosed = "OK:" & Options.IsDisposed
+                       Options = Click(Desk, "Settings")
+                       Dim Host As TextBox = Named(Of TextBox)(Options, "TextBox1")
+                       Host.Focus() : Host.Text = "h.example" : Named(Of TextBox)(Options, "TextBox2").Focus() : Pump()
+                       Press(Options, "&Cancel")
+                       strClosed &= " Cancel:" & Options.IsDisposed
+                       Options = Click(Desk, "Settings")
+                       Host = Named(Of TextBox)(Options, "TextBox1")
+                       Host.Focus() : Host.Text = "localhost" : Pump()
+                       Options.Close() : Pump()
+                       Press(Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), "&Yes")
+                       strClosed &= " X,Yes:" & Options.IsDisposed
+                       Click(Desk, "Settings")
+                       Desk.Close() : Pump()
+                       strClosed &= " Desk:" & Desk.IsDisposed
                        Desk.Dispose()
                    End Sub)
             Assert.Matches("^AlbeMex : Administrator \[ 120 Day Trial Server - 1[12][0-9] Days Left \]$", strTitle)
@@ -163,6 +181,8 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Assert.Contains("OK", strMessages)
             Assert.Equal("alerts-pc", objAdmin.StateFromServer.Str("AdminOptionsForm", "TextBox3_Text", ""))
             Assert.Equal("", strErrors)
+            Assert.Equal("OK:True Cancel:True X,Yes:True Desk:True", strClosed)
+            Assert.Equal("localhost", New ValreRa.NetzFrame.Data.HardDrive.State(ValreRa.NetzFrame.Assembly.Local.Location).Str("TwoProxy", "Proxy1_DomainHost"))
         End Using
     End Sub
 

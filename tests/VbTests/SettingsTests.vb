@@ -83,6 +83,8 @@ Public Class SettingsFileTests
         m.SetAllChanged(False)
         Assert.False(m.Changed("Client"))
         Assert.False(m.Changed("Editor"))
+        s.Str("Window", "Top") = "20"
+        Assert.False(m.Changed("Editor"))
     End Sub
 
 End Class
