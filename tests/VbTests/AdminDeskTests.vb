@@ -95,9 +95,6 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Ui.Run(Sub()
                        Dim Desk As Form = OpenAndConnect()
                        strTitle = Desk.Text
-                       Dim HTTPSPort As TextBox = Named(Of TextBox)(Desk.ActiveMdiChild, "TextBox6")
-                       HTTPSPort.Focus() : HTTPSPort.Text = "443" : Named(Of TextBox)(Desk.ActiveMdiChild, "TextBox1").Focus() : Pump()
-                       Press(Desk.ActiveMdiChild, "&Apply")
                        Reported()
 
                        Dim Connections As Form = Click(Desk, "Connections")
@@ -160,6 +157,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        Options.Close() : Pump()
                        Press(Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), "&Yes")
                        strClosed &= " X,Yes:" & Options.IsDisposed
+                       ' The Options window that the desk opened at its start, with an empty HTTPS Port, is still open.
                        Click(Desk, "Settings")
                        Desk.Close() : Pump()
                        strClosed &= " Desk:" & Desk.IsDisposed

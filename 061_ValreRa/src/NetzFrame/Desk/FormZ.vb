@@ -574,5 +574,29 @@ Namespace ValreRa.NetzFrame.Desk
                 RaiseException(Ex)
             End Try
         End Sub
+        Private mbooClosing As Boolean
+        ''' <summary>
+        ''' A form that closes validates the focused control and the controls that hold it, as the
+        ''' .NET Framework does. Mono validates every control there, so a box that the user never
+        ''' entered, such as an empty port on another page, kept the form, and a desk with it,
+        ''' open.
+        ''' </summary>
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            mbooClosing = (m.Msg = &H10) 'WM_CLOSE
+            Try : MyBase.WndProc(m) : Finally : mbooClosing = False : End Try
+        End Sub
+        Public Overrides Function ValidateChildren() As Boolean
+            If Not mbooClosing Then Return MyBase.ValidateChildren()
+            Dim colLeftOut As New Collections.Generic.List(Of Control)
+            LeaveOutOfValidation(Me, colLeftOut)
+            Try : Return MyBase.ValidateChildren()
+            Finally : colLeftOut.ForEach(Sub(c) c.CausesValidation = True) : End Try
+        End Function
+        Private Shared Sub LeaveOutOfValidation(ByVal Parent As Control, ByVal LeftOut As Collections.Generic.List(Of Control))
+            For Each Child As Control In Parent.Controls
+                If Child.CausesValidation AndAlso Not Child.ContainsFocus Then Child.CausesValidation = False : LeftOut.Add(Child)
+                LeaveOutOfValidation(Child, LeftOut)
+            Next
+        End Sub
     End Class
 End Namespace
