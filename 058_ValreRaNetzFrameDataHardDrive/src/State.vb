@@ -111,11 +111,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Int(Section, Element)
             End Get
             Set(ByVal Value As Integer)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Int(Section, Element) = Value
-                ' The flag is set only after the ini write returns. The setters have no Try, so a
-                ' failing write reaches the caller and leaves the flag as it was.
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Int(Section, Element) = Value)
             End Set
         End Property
 
@@ -128,9 +124,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element)
             End Get
             Set(ByVal Value As String)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Str(Section, Element) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Str(Section, Element) = Value)
             End Set
         End Property
 
@@ -143,11 +137,9 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element, IsEncrypted)
             End Get
             Set(ByVal Value As String)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Str(Section, Element, IsEncrypted) = Value
+                Write(Section, Element, Sub() mobjIni.Str(Section, Element, IsEncrypted) = Value)
                 ' Encryption and decryption are left to the ini object. This class only passes
                 ' IsEncrypted through.
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
             End Set
         End Property
 
@@ -162,9 +154,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
             Set(ByVal Value As String)
                 ' The default is passed to the setter as well, so the same overload must be used
                 ' for reading and writing.
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Str(Section, Element, Dfault, IsEncrypted) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Str(Section, Element, Dfault, IsEncrypted) = Value)
             End Set
         End Property
 
@@ -177,9 +167,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Bool(Section, Element)
             End Get
             Set(ByVal Value As Boolean)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Bool(Section, Element) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Bool(Section, Element) = Value)
             End Set
         End Property
 
@@ -188,9 +176,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Int(Section, Element, Dfault)
             End Get
             Set(ByVal Value As Integer)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Int(Section, Element, Dfault) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Int(Section, Element, Dfault) = Value)
             End Set
         End Property
 
@@ -200,9 +186,7 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Str(Section, Element, Dfault)
             End Get
             Set(ByVal Value As String)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Str(Section, Element, Dfault) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Str(Section, Element, Dfault) = Value)
             End Set
 
         End Property
@@ -213,12 +197,21 @@ Namespace ValreRa.NetzFrame.Data.HardDrive
                 Return mobjIni.Bool(Section, Element, Dfault)
             End Get
             Set(ByVal Value As Boolean)
-                Dim strStored As String = mobjIni.Value(Section, Element)
-                mobjIni.Bool(Section, Element, Dfault) = Value
-                If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+                Write(Section, Element, Sub() mobjIni.Bool(Section, Element, Dfault) = Value)
             End Set
 
         End Property
+
+        ''' <summary>
+        ''' Runs a typed setter's write and sets Changed when it altered the element's stored text.
+        ''' </summary>
+        Private Sub Write(ByVal Section As String, ByVal Element As String, ByVal Writer As Action)
+            Dim strStored As String = mobjIni.Value(Section, Element)
+            Writer()
+            ' The flag is set only after the ini write returns. The setters have no Try, so a
+            ' failing write reaches the caller and leaves the flag as it was.
+            If Not String.Equals(strStored, mobjIni.Value(Section, Element)) Then mbooChanged = True
+        End Sub
 
 #End Region
 
