@@ -156,9 +156,16 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        Host.Focus() : Host.Text = "localhost" : Pump()
                        Options.Close() : Pump()
                        Press(Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), "&Yes")
-                       strClosed &= " X,Yes:" & Options.IsDisposed
-                       ' The Options window that the desk opened at its start, with an empty HTTPS Port, is still open.
-                       Click(Desk, "Settings")
+                       strClosed &= " X,Yes:" & Options.IsDisposed & "," & New ValreRa.NetzFrame.Data.HardDrive.State(ValreRa.NetzFrame.Assembly.Local.Location).Str("TwoProxy", "Proxy1_DomainHost")
+                       ' An edit left in the focused box of a fresh Options window is asked for when the desk closes. The
+                       ' window that the desk opened at its start asks, and Yes writes the edit and closes it; the desk stays.
+                       ' The fresh window, with an empty HTTPS Port, then closes with the desk.
+                       Options = Click(Desk, "Settings")
+                       Host = Named(Of TextBox)(Options, "TextBox1")
+                       Host.Focus() : Host.Text = "10.1.2.3" : Pump()
+                       Desk.Close() : Pump()
+                       Press(Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), "&Yes")
+                       strClosed &= " Desk,Yes:" & Desk.IsDisposed
                        Desk.Close() : Pump()
                        strClosed &= " Desk:" & Desk.IsDisposed
                        Desk.Dispose()
@@ -179,8 +186,8 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Assert.Contains("OK", strMessages)
             Assert.Equal("alerts-pc", objAdmin.StateFromServer.Str("AdminOptionsForm", "TextBox3_Text", ""))
             Assert.Equal("", strErrors)
-            Assert.Equal("OK:True Cancel:True X,Yes:True Desk:True", strClosed)
-            Assert.Equal("localhost", New ValreRa.NetzFrame.Data.HardDrive.State(ValreRa.NetzFrame.Assembly.Local.Location).Str("TwoProxy", "Proxy1_DomainHost"))
+            Assert.Equal("OK:True Cancel:True X,Yes:True,localhost Desk,Yes:False Desk:True", strClosed)
+            Assert.Equal("10.1.2.3", New ValreRa.NetzFrame.Data.HardDrive.State(ValreRa.NetzFrame.Assembly.Local.Location).Str("TwoProxy", "Proxy1_DomainHost"))
         End Using
     End Sub
 

@@ -577,13 +577,17 @@ Namespace ValreRa.NetzFrame.Desk
         Private mbooClosing As Boolean
         ''' <summary>
         ''' A form that closes validates the focused control and the controls that hold it, as the
-        ''' .NET Framework does. Mono validates every control there, so a box that the user never
-        ''' entered, such as an empty port on another page, kept the form, and a desk with it,
-        ''' open.
+        ''' .NET Framework does, and a desk does so before its children's Closing. Mono validates
+        ''' every control there, so a box that the user never entered, such as an empty port on
+        ''' another page, kept the form, and a desk with it, open; and it validates after the
+        ''' children's Closing, so a desk that closed lost an edit still in a child's box.
         ''' </summary>
         Protected Overrides Sub WndProc(ByRef m As Message)
             mbooClosing = (m.Msg = &H10) 'WM_CLOSE
-            Try : MyBase.WndProc(m) : Finally : mbooClosing = False : End Try
+            Try
+                If mbooClosing AndAlso IsMdiContainer AndAlso Not ValidateChildren() Then Return
+                MyBase.WndProc(m)
+            Finally : mbooClosing = False : End Try
         End Sub
         Public Overrides Function ValidateChildren() As Boolean
             If Not mbooClosing Then Return MyBase.ValidateChildren()
