@@ -294,7 +294,7 @@ Public Class DeskAppsTests
         File.Delete(Secret)
         ' A key of its own each run: the state that an earlier run saved holds another.
         Dim Key As String = Guid.NewGuid().ToString("N")
-        Dim Reopened As String = Nothing
+        Dim Reopened As String = Nothing, Asked As Boolean = True
         Ui.Run(Sub()
                    Dim Host As New EditorHost
                    Ui.ShowAndActivate(Host)
@@ -305,10 +305,15 @@ Public Class DeskAppsTests
                    Host.Dispose()
                    Host = New EditorHost
                    Ui.ShowAndActivate(Host)
-                   Reopened = Ui.Find(Of RichTextBox)(Host.Open(Secret)).Text
+                   Dim Untouched As Form = Host.Open(Secret)
+                   Reopened = Ui.Find(Of RichTextBox)(Untouched).Text
+                   ' Closed unchanged, it asks nothing: loading the file with its key is no change.
+                   Untouched.Close() : Application.DoEvents()
+                   Asked = Not Untouched.IsDisposed OrElse Host.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).Any()
                    Host.Dispose()
                End Sub)
         Assert.Equal("Meet at six.", Reopened)
+        Assert.False(Asked)
         Assert.Contains("PrivateKey=True", File.ReadAllText(Secret))
     End Sub
 

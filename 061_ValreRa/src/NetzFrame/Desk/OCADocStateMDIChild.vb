@@ -51,6 +51,8 @@ Namespace ValreRa.NetzFrame.Desk
 
     Protected Friend Overrides Sub ImLoaded()
         Try
+            ' SetState comes first, so that SetDoc finds the controls that the state fills.
+            MyBase.ImLoaded()
             If Me.mobjDoc Is Nothing = False Then
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 ' Filling the controls and raising SetDoc may mark the document as changed, so
@@ -60,7 +62,6 @@ Namespace ValreRa.NetzFrame.Desk
                 Me.mobjDoc.Changed = False
                 System.Windows.Forms.Cursor.Current = Cursors.Default
             End If
-            MyBase.ImLoaded()
         Catch Ex As Exception
             RaiseException(Ex)
         End Try
