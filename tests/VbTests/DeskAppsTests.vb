@@ -291,10 +291,11 @@ Public Class DeskAppsTests
     <Fact>
     Public Sub SecurityFileEditor_ReopensAFileSavedWithAPrivateKey()
         Dim Secret As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.secret.dszf")
-        File.Delete(Secret)
+        Dim Other As String = Path.Combine(Path.GetTempPath(), "ValreRa.Tests.other.dszf")
+        File.Delete(Secret) : File.Delete(Other)
         ' A key of its own each run: the state that an earlier run saved holds another.
         Dim Key As String = Guid.NewGuid().ToString("N")
-        Dim Reopened As String = Nothing, Asked As Boolean = True
+        Dim Reopened As String = Nothing, Saved As String = Nothing, Asked As Boolean = True
         Ui.Run(Sub()
                    Dim Host As New EditorHost
                    Ui.ShowAndActivate(Host)
@@ -310,10 +311,21 @@ Public Class DeskAppsTests
                    ' Closed unchanged, it asks nothing: loading the file with its key is no change.
                    Untouched.Close() : Application.DoEvents()
                    Asked = Not Untouched.IsDisposed OrElse Host.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).Any()
+                   ' Another file's key box leaves a wrong key in the state; the right key typed in, Yes keeps the message.
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)(Host.Open(Other)).Text = "wrong"
+                   Dim Wrong As Form = Host.Open(Secret)
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)(Wrong).Text = Key
+                   Wrong.Close()
+                   Ui.Find(Of Button)(Ui.WaitFor(Function() Host.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), Function(b) b.Text = "&Yes").PerformClick()
+                   Host.Dispose()
+                   Host = New EditorHost
+                   Ui.ShowAndActivate(Host)
+                   Saved = Ui.Find(Of RichTextBox)(Host.Open(Secret)).Text
                    Host.Dispose()
                End Sub)
         Assert.Equal("Meet at six.", Reopened)
         Assert.False(Asked)
+        Assert.Equal("Meet at six.", Saved)
         Assert.Contains("PrivateKey=True", File.ReadAllText(Secret))
     End Sub
 

@@ -65,7 +65,9 @@ Namespace LanraTra.FilezWriter.Desk
         Private Sub SecurityFileForm_SetDoc() Handles MyBase.SetDoc
             Try
                 If Me.Doc.Str("Security", "1", "-1") <> "-1" Then
-                    Me.EditRichTextBox1.Text = Me.DecryptText(Me.Doc.Str("Security", "1", "-1"))
+                    ' A text that the key cannot decrypt stays in the document until the message is edited.
+                    Dim Message As String = Me.DecryptText(Me.Doc.Str("Security", "1", "-1"))
+                    If Message IsNot Nothing Then Me.EditRichTextBox1.Text = Message
                 End If
 
             Catch Ex As Exception
