@@ -30,6 +30,7 @@ namespace ValreRa.NetzFrame.Comm
 
           public static void Open(String host, String pipeName)
             {
+              mRun = true;
               mpc = new NamedPipeClientStream(host, pipeName, PipeDirection.In);
               msr = new StreamReader(mpc);
 
@@ -139,7 +140,7 @@ namespace ValreRa.NetzFrame.Comm
             {
               try
                 {
-                  msw.WriteLine(C.Typ<String>(o));
+                  lock (msw) msw.WriteLine(C.Typ<String>(o));
                 }
               catch (Exception e)
                 {
@@ -151,6 +152,7 @@ namespace ValreRa.NetzFrame.Comm
             {
               if (mps.IsConnected) mps.Disconnect();
               mRun = false;
+              mps.Dispose();
             }
         }
     }

@@ -77,9 +77,11 @@ namespace ValreRa.Tests
         {
             string pipe = "ValreRa.Tests." + Guid.NewGuid().ToString("N");
             string got = null;
-            var received = new ManualResetEvent(false);
+            var received = new AutoResetEvent(false);
             VoidStringParamEventHandlerRef handler = (ref string s) => { got = s; received.Set(); };
             NamedPipe.Client.Received += handler;
+            // Both ends are closed and opened again under the same name.
+            for (int round = 1; round <= 2; round++)
             try
             {
                 NamedPipe.Server.Open(pipe);
@@ -94,9 +96,11 @@ namespace ValreRa.Tests
             }
             finally
             {
-                NamedPipe.Client.Received -= handler;
+                if (round == 2) NamedPipe.Client.Received -= handler;
                 NamedPipe.Server.Close();
                 NamedPipe.Client.Close();
+                // The client's thread ends once the server has closed its end.
+                ((Thread)typeof(NamedPipe.Client).GetField("mt", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).GetValue(null)).Join(5000);
             }
         }
     }
