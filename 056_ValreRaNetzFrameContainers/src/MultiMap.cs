@@ -18,7 +18,10 @@ namespace ValreRa.NetzFrame.Containers
             // An existing key gets the value appended to its stored list.
             if (mDict.TryGetValue(key, out list))
             {
-                list.Add(value);
+                lock (list)
+                {
+                    list.Add(value);
+                }
             }
             else
             {
