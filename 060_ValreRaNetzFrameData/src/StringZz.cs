@@ -25,13 +25,12 @@ namespace ValreRa.NetzFrame.Data {
         public static long Split (char delimeter, long index, ref string inOut, out string output) {
             var split = inOut.Split (delimeter);
             output = split[index - 1];
-            // Index is 1-based here; index 2 on "a;b;c" outputs "b". The rest is rejoined with ';'
-            // whatever the delimiter, so with another delimiter the returned count no longer
-            // matches the pieces.
-            inOut = split.Where ((t, i) => i != index - 1).Aggregate ("", (current, t) => current + t + ';');
+            // Index is 1-based here; index 2 on "a;b;c" outputs "b". The rest is rejoined with the
+            // same delimiter, so the returned count matches the pieces.
+            inOut = split.Where ((t, i) => i != index - 1).Aggregate ("", (current, t) => current + t + delimeter);
             // Drops the separator added after the last kept piece, and also any empty trailing
             // pieces.
-            inOut = inOut.TrimEnd (';');
+            inOut = inOut.TrimEnd (delimeter);
             return CharCount (delimeter, inOut);
         }
 
@@ -70,18 +69,18 @@ namespace ValreRa.NetzFrame.Data {
             inOut = "";
             if (mode == SplitMode.First && lsa.Length > 0) {
                 output = lsa[0];
-                // Joined with ';' regardless of delimiter; "a,b,c" with ',' leaves "b;c" and
-                // returns 0.
-                inOut = lsa.Where ((t, i) => i != 0).Aggregate (inOut, (current, t) => current + t + ';');
+                // Joined with the delimiter; "a,b,c" with ',' leaves "b,c" and
+                // returns 1.
+                inOut = lsa.Where ((t, i) => i != 0).Aggregate (inOut, (current, t) => current + t + delimeter);
             }
             else if (mode == SplitMode.Last && lsa.Length > 0) {
                 output = lsa[lsa.Length - 1];
-                inOut = lsa.Where ((t, i) => i != lsa.Length - 1).Aggregate (inOut, (current, t) => current + t + ';');
+                inOut = lsa.Where ((t, i) => i != lsa.Length - 1).Aggregate (inOut, (current, t) => current + t + delimeter);
             }
             else throw new AppException ("Split logic error #1");
 
             // Trailing empty pieces vanish too, so "a;b;" first-split leaves "b".
-            inOut = inOut.TrimEnd (';');
+            inOut = inOut.TrimEnd (delimeter);
             return CharCount (delimeter, inOut);
         }
 

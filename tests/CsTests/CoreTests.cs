@@ -27,9 +27,9 @@ namespace ValreRa.Tests
             StringZz.Split(StringZz.SplitMode.Right, '.', ref path, out suffix);
             Assert.Equal("gz", suffix);
             string file = @"C:\dir\file.txt", first;
-            Assert.Equal(0, StringZz.Split(StringZz.SplitMode.Left, '\\', ref file, out first));
+            Assert.Equal(1, StringZz.Split(StringZz.SplitMode.Left, '\\', ref file, out first));
             Assert.Equal("C:", first);
-            Assert.Equal("dir;file.txt", file);
+            Assert.Equal(@"dir\file.txt", file);
             Assert.Throws<AppException>(() => StringZz.Split((StringZz.SplitMode)9, '.', ref path, out suffix));
         }
 
