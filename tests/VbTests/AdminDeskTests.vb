@@ -166,6 +166,13 @@ Imports ValreRa.AlbeMex.Admin.Interface
                        Desk.Close() : Pump()
                        Press(Ui.WaitFor(Function() Desk.MdiChildren.OfType(Of ValreRa.NetzFrame.Desk.SaveChangesForm).FirstOrDefault(Function(f) f.Visible)), "&Yes")
                        strClosed &= " Desk,Yes:" & Desk.IsDisposed
+                       ' Close All asks each window once: the fresh window, whose focused TCP Port is not a number, stays.
+                       Dim Port As TextBox = Named(Of TextBox)(Options, "TextBox2")
+                       Dim strPort As String = Port.Text
+                       Port.Focus() : Port.Text = "x" : Pump()
+                       Click(Desk, "Close All")
+                       strClosed &= " Close All:" & String.Join(",", Desk.MdiChildren.Select(Function(f) f.Text))
+                       Port.Text = strPort
                        Desk.Close() : Pump()
                        strClosed &= " Desk:" & Desk.IsDisposed
                        Desk.Dispose()
@@ -186,7 +193,7 @@ Imports ValreRa.AlbeMex.Admin.Interface
             Assert.Contains("OK", strMessages)
             Assert.Equal("alerts-pc", objAdmin.StateFromServer.Str("AdminOptionsForm", "TextBox3_Text", ""))
             Assert.Equal("", strErrors)
-            Assert.Equal("OK:True Cancel:True X,Yes:True,localhost Desk,Yes:False Desk:True", strClosed)
+            Assert.Equal("OK:True Cancel:True X,Yes:True,localhost Desk,Yes:False Close All:Options - Settings Desk:True", strClosed)
             Assert.Equal("10.1.2.3", New ValreRa.NetzFrame.Data.HardDrive.State(ValreRa.NetzFrame.Assembly.Local.Location).Str("TwoProxy", "Proxy1_DomainHost"))
         End Using
     End Sub

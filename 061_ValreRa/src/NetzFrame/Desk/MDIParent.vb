@@ -413,10 +413,10 @@ Public Class MDIParent
     '=====================================================================
     Protected Sub CloseAll()
         Try
-            ' Each Close must remove a child from MdiChildren, or this loop does not end.
-            While Me.MdiChildren.Length >= 1
-                Me.ActiveMdiChild.Close()
-            End While
+            ' Asks each child once to close. A child that cancels its closing stays open.
+            For Each objChild As Form In Me.MdiChildren
+                objChild.Close()
+            Next
         Catch ex As Exception
             RaiseException(ex)
         End Try

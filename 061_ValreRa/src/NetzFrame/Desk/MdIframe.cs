@@ -87,10 +87,9 @@ namespace ValreRa.NetzFrame.Desk
         /// <param name="message"></param>
         void IFrame.ShowAdminLogonForm(out Form sender, string caption, string message)
         {
-            // The form is handed out even when an open logon of the same name is shown instead.
-            // The caller then holds a window that is never displayed.
+            // When an open logon of the same name is shown instead, that open window is handed out.
             AdminLogon form = new AdminLogon();
-            sender = form;
+            sender = (Form)Contains(form.Name) ?? form;
             form.Text = caption;
             form.Message = message;
             ShowChildForm(form, true);
@@ -207,11 +206,9 @@ namespace ValreRa.NetzFrame.Desk
         }
         protected void CloseAll()
         {
-            // Closes one child per pass. If children remain but none is active, or a child cancels
-            // its closing, the loop never ends.
-            while (MdiChildren.Length > 0)
-                if (ActiveMdiChild != null)
-                    ActiveMdiChild.Close();
+            // Asks each child once to close. A child that cancels its closing stays open.
+            foreach (Form child in MdiChildren)
+                child.Close();
         }
 
         /// <param name="form"></param>
