@@ -342,15 +342,15 @@ namespace ValreRa.LanraTra.Desk.Controls
 			Items.Clear();
 			foreach (DataRow dataRow in dst.Rows)
 			{
-				// Column 1 must be a string and column 0 a long; a repeated display string throws
-				// from Dictionary.Add partway through the fill.
-				mdataTable.Add(dataRow.Field<string>(1), dataRow.Field<long>(0));
 				// Joins the chosen columns with the separator, for example columns 1 and 2 holding
 				// "Ann" and "Lee" give "Ann:Lee".
 				var item = mDisplayField
 					.Aggregate(string.Empty, (current, i) => current + dataRow[i].ToString() + mDisplayFieldSeparator);
 				// remove the last separator ...
 				item = item.TrimEnd(mDisplayFieldSeparator);
+				// Column 0 must be a long; a repeated display string throws from Dictionary.Add
+				// partway through the fill.
+				mdataTable.Add(item, dataRow.Field<long>(0));
 				Items.Add(item);
 			}
 		}
