@@ -54,7 +54,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         {
             // Skips resizing when any index is out of range for the current columns, for example
             // before binding has made them. Negative indices are not checked.
-            if (mAutoRowSpaceIndices == null || mAutoRowSpaceIndices.Max() >= Columns.Count) return;
+            if (mAutoRowSpaceIndices == null || mAutoRowSpaceIndices.Length == 0 || mAutoRowSpaceIndices.Max() >= Columns.Count) return;
 
             foreach (int i in mAutoRowSpaceIndices)
                 AutoResizeColumn(i, DataGridViewAutoSizeColumnMode.AllCells, true);
