@@ -149,7 +149,7 @@ namespace ValreRa.NetzFrame.Desk.Controls {
 
         // mData must be set before this is read, because a null mData throws. The id is taken from
         // the first cell of the current row, or 0 when no rows are selected.
-        return mData.Count > 0 ? Convert.ToInt64(mData[mDataRowIndex].Cells[0].Value) : 0;
+        return mData.Count > 0 ? Convert.ToInt64(mData[Math.Min(Math.Max(mDataRowIndex, 0), mData.Count - 1)].Cells[0].Value) : 0;
       }
     }
 
@@ -460,9 +460,9 @@ namespace ValreRa.NetzFrame.Desk.Controls {
         if (headerInfo == null || headerInfo.Columns.Count <= 0) { return; }
 
         // Each control's Id is its 1-based column number, so Id 3 takes its caption from column
-        // index 2. An Id beyond the column count throws. This loop uses the cached list, which is
-        // still empty unless EditControlsList has already been read.
-        foreach (IEditControl cntrl in mIEditControls) {
+        // index 2. An Id beyond the column count throws. This loop reads EditControlsList, which
+        // gathers the controls if they have not been gathered yet.
+        foreach (IEditControl cntrl in EditControlsList) {
           cntrl.Caption = headerInfo.Columns[(int) cntrl.Id - 1].HeaderText;
         }
 
