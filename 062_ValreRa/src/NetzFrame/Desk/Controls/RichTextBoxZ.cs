@@ -83,9 +83,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
         {
             mIq.Clear();
             if (what != "")
-                for (int pos = Text.ToLower().IndexOf(what.ToLower(), 0, StringComparison.Ordinal);
+                for (int pos = base.Text.ToLower().IndexOf(what.ToLower(), 0, StringComparison.Ordinal);
                     pos > -1;
-                    pos = Text.ToLower().IndexOf(what.ToLower(), pos + 1, StringComparison.Ordinal))
+                    pos = base.Text.ToLower().IndexOf(what.ToLower(), pos + 1, StringComparison.Ordinal))
                 {
                     mIq.Enqueue(pos);
                 }
@@ -116,6 +116,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         {
             if (!(mIq.Count > 0)) return;
             Select(QvalPre(), mWhatLength);
+            for (int i = 1; i < mIq.Count; i++) mIq.Enqueue(mIq.Dequeue());
             if (mCurrCount > 1) mCurrCount--;
             else mCurrCount = mIq.Count;
 
