@@ -68,6 +68,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 if (mSprocsTable == null || mSprocsTable.Sprocs(mode) == null || mSprocsTable.Sprocs(mode).Count == 0 ||
                     mSprocsTable.Sprocs(mode).Count != mSprocsTable.Sprocs(mode).Count*vals.Count)
                 {
+                    if (mSprocsTable != null) mSprocsTable.Remove(mode);
                     var sprocToAdd = Sproc(tag, mode);
                     foreach (var val in vals)
                     {
@@ -181,9 +182,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
         public SqlServerStoredProcedures Sprocs(string tag, DbMode mode, bool reset = false)
         {
-            // Builds the table only when none exists; an existing table lacking this mode's set
-            // returns null.
+            // Builds the table when none exists, and adds this mode's set when the table lacks it.
             if (mSprocsTable == null) mSprocsTable = new SqlServerStoredProceduresTable(mode, Sproc(tag, mode));
+            else if (mSprocsTable.Sprocs(mode) == null || mSprocsTable.Sprocs(mode).Count == 0)
+                mSprocsTable.Add(mode, Sproc(tag, mode));
             if (!reset) return mSprocsTable.Sprocs(mode);
             mSprocsTable.Remove(mode);
             return null;
