@@ -493,15 +493,15 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                     if (mFaceDelegate == null) mFaceDelegate = (ref IMessage face, string message) => { face.Message = message; };
 
-                    // The success text always goes through ActiveMdiChild.Invoke. As an MDI
-                    // container, the child itself is the target; otherwise the frame is.
+                    // As an MDI container, the success text goes to the active child through its
+                    // Invoke; otherwise to the frame through its own.
                     if (Store.Frame.IsMdiContainer)
 					{
 						Store.Frame.ActiveMdiChild.Invoke(mFaceDelegate, Store.Frame.ActiveMdiChild, mError);
                     }
 					else
 					{
-						Store.Frame.ActiveMdiChild.Invoke(mFaceDelegate, Store.Frame, mError);
+						((Control)Store.Frame).Invoke(mFaceDelegate, Store.Frame, mError);
                     }
 				}
 			}
@@ -530,7 +530,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                  }
                  else
                  {
-                     Store.Frame.ActiveMdiChild.Invoke(mLaceDelegate, Store.Frame, mError);
+                     ((Control)Store.Frame).Invoke(mLaceDelegate, Store.Frame, mError);
                  }
             }
 
@@ -597,7 +597,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 				if (sender is IText) SprocParam(C.Typ<Control>(sender)).Value = C.Typ<IText>(sender).Text;
 				// ReSharper disable once UseNullPropagationWhenPossible
 				else if (sender is IChecked) SprocParam(C.Typ<Control>(sender)).Value = C.Typ<IChecked>(sender).Checked;
-                else if (sender is CheckBox) SprocParam(C.Typ<Control>(sender)).Value = C.Typ<IChecked>(sender).Checked;
+                else if (sender is CheckBox) SprocParam(C.Typ<Control>(sender)).Value = ((CheckBox)sender).Checked;
                 else if (sender is TextBox) SprocParam(C.Typ<Control>(sender)).Value = C.Typ<Control>(sender).Text;
 				else
 				{
