@@ -394,6 +394,15 @@ namespace ValreRa.NetzFrame.Notification
                     Debug.WriteLine("Error: " + exception.Message);
                     throw new AppException("Email send error: " + exception.Message);
                 }
+                finally
+                {
+                    if (lobjMailMessage != null)
+                    {
+                        // Mono's MailMessage.Dispose leaves the attachments' files open.
+                        lobjMailMessage.Attachments.Dispose();
+                        lobjMailMessage.Dispose();
+                    }
+                }
             }
 
             // Disposing the client closes its connection. This is reached only when every send in

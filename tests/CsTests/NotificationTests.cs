@@ -106,6 +106,8 @@ namespace ValreRa.Tests
                 Assert.Contains(smtp.Commands, c => c.StartsWith("RCPT TO:") && c.Contains("<office@mail.example>"));
                 Assert.Contains("Subject: Prices", smtp.Message);
                 Assert.Contains("application/pdf; name=prices.pdf", smtp.Message);
+                // The sent attachment's file is free again: it can be written over.
+                File.WriteAllText(folder + "prices.pdf", "%PDF-1.4 new prices");
             }
         }
 
