@@ -82,6 +82,10 @@ namespace ValreRa.NetzFrame.Service
 
                 // Add the service
                 mServiceBases.Add(serviceBase);
+
+                // Stop at the top of the byte range
+                if (count == byte.MaxValue)
+                    break;
             }
         }
         #endregion
