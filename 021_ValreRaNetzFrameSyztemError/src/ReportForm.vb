@@ -238,7 +238,7 @@ Public Class ReportForm
             If mstrErrorText = "" Then Exit Sub
 
             Dim objProcess As New System.Diagnostics.Process
-            objProcess.StartInfo.FileName = mstrMailToString & mstrErrorText
+            objProcess.StartInfo.FileName = mstrMailToString & Uri.EscapeDataString(mstrErrorText)
             objProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
             objProcess.Start()
         Catch ex As Exception

@@ -370,7 +370,7 @@ namespace ValreRa.NetzFrame.Syztem {
 			if (text != "")
 			{
 				Process process = new Process();
-				process.StartInfo.FileName = get_EmailString("ErrorReport@errors.example") + text;
+				process.StartInfo.FileName = get_EmailString("ErrorReport@errors.example") + Uri.EscapeDataString(text);
 				process.StartInfo.WindowStyle = ProcessWindowStyle.Normal;
 				process.Start();
 				return "OK";
