@@ -47,14 +47,13 @@ namespace ValreRa.NetzFrame.Syztem
         }
 
         /// <summary>
-        /// Leaves value null when the subkey or value is missing. The key is opened writable, so a
-        /// read-only location can throw.
+        /// Leaves value null when the subkey or value is missing. The key is opened read-only.
         /// </summary>
         public static void Read(RegistryKey regiztryKey, string subKey, string valueName, out object value)
         {
             value = null;
 
-            RegistryKey sk1 = regiztryKey.OpenSubKey(subKey, true);
+            RegistryKey sk1 = regiztryKey.OpenSubKey(subKey, false);
             if (sk1 != null)
                 value = sk1.GetValue(valueName, null);
         }
