@@ -67,7 +67,7 @@ namespace ValreRa.Tests
         }
 
         /// <summary>
-        /// Job 26: HMan opens the host's frame with the store; the frame shows the store's message
+        /// HMan opens the host's frame with the store; the frame shows the store's message
         /// and log windows; the store cannot reach SQL Server here, so it asks for a logon in the
         /// frame, whose boxes keep the logon in the user's store file; a master/detail window
         /// searches its rows in memory and steps through the chosen ones; closing the frame closes

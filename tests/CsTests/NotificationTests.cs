@@ -74,7 +74,7 @@ namespace ValreRa.Tests
     public class NotificationTests
     {
         /// <summary>
-        /// Job 22: Email2 sends each message of a logon through that logon's SMTP server, with its
+        /// Email2 sends each message of a logon through that logon's SMTP server, with its
         /// copies and attachments (typed by 045's MIME lookup), and reports each one sent.
         /// </summary>
         [Fact]

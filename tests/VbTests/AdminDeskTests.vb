@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports ValreRa.AlbeMex.Admin.Interface
 
 ''' <summary>
-''' The AlbeMex Administrator desk (job 6), opened as WebzDesk opens an MDIParent, against the
+''' The AlbeMex Administrator desk, opened as WebzDesk opens an MDIParent, against the
 ''' AlbeMex service under mono-service (see AlbeMexService), in windows under the X display.
 ''' </summary>
 <Trait("Run", "NetworkNamespace")> Public Class AdminDeskTests

@@ -12,7 +12,7 @@ Imports ValreRa.AlbeMex.User.Client
 
 ''' <summary>
 ''' The AlbeMex service installed in a folder of its own (the test's build output with a settings
-''' file binding it to loopback, a WWD key for the MariaDB of job 18 and the channel key file),
+''' file binding it to loopback, a WWD key for the MariaDB of the database tests and the channel key file),
 ''' the registration and connection files in the GAC root as 024 puts them there, run by
 ''' mono-service and stopped with SIGTERM. The service connects to its own machine name, which Mono
 ''' resolves to the machine's network address: these tests run only in a network namespace of

@@ -6,7 +6,7 @@ Imports ValreRa.NetzFrame.Data.base.Objects
 Imports ValreRa.NetzFrame.Data.HardDrive
 
 ''' <summary>
-''' Job 18 on the MariaDB that .ci/run starts on loopback (database and user "valrera"), reached
+''' Database work on the MariaDB that .ci/run starts on loopback (database and user "valrera"), reached
 ''' through ODBC (odbc-mariadb) with the templates of ValreRa.NetzFrame.Data.base.ini.
 ''' </summary>
 Public Class DatabaseTests

@@ -45,7 +45,7 @@ Public Class DeskAppsTests
         End Using
     End Sub
 
-#Region " Job 3: the Security File Reader decrypts the .dszf files named on its command line "
+#Region " The Security File Reader decrypts the .dszf files named on its command line "
 
     <Fact>
     Public Sub FileReader_ReadsEachDszfFileAndReportsABadOne()
@@ -67,7 +67,7 @@ Public Class DeskAppsTests
 
 #End Region
 
-#Region " Job 15 and 16: Xception.Handler writes the report, cmd.exe opens it with the viewer "
+#Region " Xception.Handler writes the report, cmd.exe opens it with the viewer "
 
     ''' <summary>
     ''' Two reports in a row (the SSL server manager's start raises two) open the viewer twice for
@@ -128,7 +128,7 @@ Public Class DeskAppsTests
 
 #End Region
 
-#Region " Job 4: the Fusion installer loads the folder into the GAC and copies its files; Unload takes them out "
+#Region " The Fusion installer loads the folder into the GAC and copies its files; Unload takes them out "
 
     <Fact>
     Public Sub FusionInstaller_LoadsAndUnloads()
@@ -169,7 +169,7 @@ Public Class DeskAppsTests
 
 #End Region
 
-#Region " Jobs 5 and 8: WebzDesk loads the desk that a .wdzk names; the licence check stays in force "
+#Region " WebzDesk loads the desk that a .wdzk names; the licence check stays in force "
 
     ''' <summary>A desk whose licence key is not its assembly's.</summary>
     Public Class KeyedDesk : Inherits ValreRa.NetzFrame.Desk.SDIForm
@@ -237,7 +237,7 @@ Public Class DeskAppsTests
 
 #End Region
 
-#Region " Job 10: the WebzDesk resource-file editor writes the file that WebzDesk reads "
+#Region " The WebzDesk resource-file editor writes the file that WebzDesk reads "
 
     <Fact>
     Public Sub WebzDeskFileEditor_SavesTheDeskFile()

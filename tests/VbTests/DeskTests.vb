@@ -7,7 +7,7 @@ Imports ValreRa.NetzFrame.Desk
 
 Public Class DeskTests
 
-#Region " Jobs 1 and 2: the programs' own start code "
+#Region " The programs' own start code "
 
     <Fact>
     Public Sub Welcome_LinkOpensTheHomeBrowserFormShowingThePage()

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports ValreRa.MediaDesk.Desk
 
-' Job 9, Media Desk (032): its Frame plays and publishes the series of a resource locator (.dzrl);
+' Media Desk (032): its Frame plays and publishes the series of a resource locator (.dzrl);
 ' the media comes from the host that the locator names, here reached through the loopback proxy.
 
 Public Class MediaDeskTests

@@ -82,7 +82,7 @@ End Class
 Public Class NotificationTests
 
     ''' <summary>
-    ''' Job 22: Email sends an HTML template that lies beside its caller (as 031 and 042 use it) to
+    ''' Email sends an HTML template that lies beside its caller (as 031 and 042 use it) to
     ''' the SMTP server named, on the SMTP port.
     ''' </summary>
     <Fact> Public Sub SendsAnHtmlTemplateOverSmtp()

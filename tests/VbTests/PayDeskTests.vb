@@ -44,7 +44,7 @@ Public Class PayHostRunner
 End Class
 
 ''' <summary>
-''' PayDesk (job 7) against the payment host stand-in, reached at https://localhost:443 through the
+''' PayDesk against the payment host stand-in, reached at https://localhost:443 through the
 ''' registry setting that 039's Proxy reads (AlbeMex/TestURL/WWD_URL).
 ''' </summary>
 Public Class PayDeskTests

@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Windows.Forms
 Imports ValreRa.AlbeMex.User.Desk
 
-' Job 11, the AlbeMex User Desk (044 Main runs its Frame): the channel to the AlbeMex server is
+' The AlbeMex User Desk (044 Main runs its Frame): the channel to the AlbeMex server is
 ' chosen and tested (036 WWDChannelsControl), then a query or stored procedure runs with a chosen
 ' return type (036 DataReturnTypeComboBox) through 005's proxy.
 
