@@ -72,11 +72,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     var sprocToAdd = Sproc(tag, mode);
                     foreach (var val in vals)
                     {
-                        var value = val;
                         // Each value gets its own copy, so setting the key parameter leaves the
                         // cached definition untouched.
                         var sproc = sprocToAdd.Lone();
-                        sproc.Parameters[key].Value = C.Typ<T>(value);
+                        sproc.Parameters[key].Value = C.Typ<T>(val);
                         if (mSprocsTable == null) mSprocsTable = new SqlServerStoredProceduresTable(mode, sproc);
                         else mSprocsTable.Add(mode, sproc);
                     }
@@ -89,11 +88,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         var sprocs = mSprocsTable.Sprocs(mode);
                         foreach (var val in vals)
                         {
-                            var value = val;
-                            foreach (var sp in sprocs)
+                            foreach (var sproc in sprocs)
                             {
-                                var sproc = sp;
-                                sproc.Parameters[key].Value = C.Typ<T>(value);
+                                sproc.Parameters[key].Value = C.Typ<T>(val);
                             }
                         }
                     }
@@ -103,12 +100,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
                         // copies, so the list grows on each call.
                         foreach (var val in vals)
                         {
-                            var value = val;
                             var sprocs = new SqlServerStoredProcedures(mSprocsTable.Sprocs(mode));
-                            foreach (var sp in sprocs)
+                            foreach (var sproc in sprocs)
                             {
-                                var sproc = sp;
-                                sproc.Parameters[key].Value = C.Typ<T>(value);
+                                sproc.Parameters[key].Value = C.Typ<T>(val);
                             }
                             mSprocsTable.Sprocs(mode).Add(sprocs);
                         }
@@ -121,10 +116,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
             if (mSprocsTable != null)
             {
-                var sprocs = mSprocsTable.Sprocs(mode);
-                foreach (var sp in sprocs)
+                foreach (var sproc in mSprocsTable.Sprocs(mode))
                 {
-                    var sproc = sp;
                     sproc.Debug(writeToFile: false);
                 }
             }
@@ -142,8 +135,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 if (mSprocsTable == null || mSprocsTable.Sprocs(mode) == null ||
                     mSprocsTable.Sprocs(mode).Count == 0)
                 {
-                    var sprocToAdd = Sproc(tag, mode);
-                    var sproc = sprocToAdd.Lone();
+                    var sproc = Sproc(tag, mode).Lone();
                     sproc.Parameters[key].Value = C.Typ<T>(value);
                     if (mSprocsTable == null) mSprocsTable = new SqlServerStoredProceduresTable(mode, sproc);
                     else mSprocsTable.Add(mode, sproc);
@@ -151,19 +143,16 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 else
                 {
                     var sprocs = mSprocsTable.Sprocs(mode);
-                    foreach (var sp in sprocs)
+                    foreach (var sproc in sprocs)
                     {
-                        var sproc = sp;
                         sproc.Parameters[key].Value = C.Typ<T>(value);
                     }
                 }
             }
             else throw new ArgumentException(@"Sprocs<T>(DBMode mode, string Key, Ts<T> vals) - Key != null && vals != null error.");
 
-            var sprocss = mSprocsTable.Sprocs(mode);
-            foreach (var sp in sprocss)
+            foreach (var sproc in mSprocsTable.Sprocs(mode))
             {
-                var sproc = sp;
                 sproc.Debug(writeToFile: false);
             }
             return mSprocsTable.Sprocs(mode);
