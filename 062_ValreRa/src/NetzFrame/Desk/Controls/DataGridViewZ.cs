@@ -11,7 +11,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         private bool mMapped;
         private string mGuid = string.Empty;
         private uint muId;
-        private int[] mAutoRowSpaceIndices = null;
+        private int[] mAutoColumnSpaceIndices = null;
         private System.ComponentModel.IContainer components = null;
 
         #region CRUD
@@ -47,16 +47,16 @@ namespace ValreRa.NetzFrame.Desk.Controls
         /// </summary>
         public int[] AutoColumnSpaceIndices
         {
-            set { mAutoRowSpaceIndices = value; }
+            set { mAutoColumnSpaceIndices = value; }
         }
 
         public void SetAutoColumnSpaceIndices()
         {
             // Skips resizing when any index is out of range for the current columns, for example
             // before binding has made them. Negative indices are not checked.
-            if (mAutoRowSpaceIndices == null || mAutoRowSpaceIndices.Length == 0 || mAutoRowSpaceIndices.Max() >= Columns.Count) return;
+            if (mAutoColumnSpaceIndices == null || mAutoColumnSpaceIndices.Length == 0 || mAutoColumnSpaceIndices.Max() >= Columns.Count) return;
 
-            foreach (int i in mAutoRowSpaceIndices)
+            foreach (int i in mAutoColumnSpaceIndices)
                 AutoResizeColumn(i, DataGridViewAutoSizeColumnMode.AllCells, true);
         }
 
