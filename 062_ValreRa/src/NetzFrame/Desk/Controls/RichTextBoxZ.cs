@@ -18,7 +18,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
         private Int32 mIx;
         private int mCurrCount = 1;
         private Int32 mWhatLength;
-        private bool aq;
+        private bool mMapped;
         /// <summary>
         /// Match start positions in text order, rotated as the user steps through them.
         /// </summary>
@@ -75,8 +75,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
             set => mGuid = value;
         }
 
-        public bool Mapped { get => aq;
-            set => aq = value; }
+        public bool Mapped { get => mMapped;
+            set => mMapped = value; }
 
 
         public void Search(string what, out int count)
