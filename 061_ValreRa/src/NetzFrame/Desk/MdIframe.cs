@@ -89,7 +89,7 @@ namespace ValreRa.NetzFrame.Desk
         {
             // When an open logon of the same name is shown instead, that open window is handed out.
             AdminLogon form = new AdminLogon();
-            sender = (Form)Contains(form.Name) ?? form;
+            sender = Contains(form.Name) ?? form;
             form.Text = caption;
             form.Message = message;
             ShowChildForm(form, true);
