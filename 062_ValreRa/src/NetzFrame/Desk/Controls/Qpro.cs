@@ -46,11 +46,11 @@ namespace ValreRa.NetzFrame.Desk.Controls
         private delegate void IdbPopControlDelegate(ref IDbPopControl face, ref DataTableSprocOutputs data);
         private delegate void SprockDelegate(ref Sprock face, ref DataTableSprocOutputs data);
 
-        private static DbPickDelegate bt;
-        private static DbPopDelegate bu;
-        private static DbSelectDelegate bv;
-        private static IdbPopControlDelegate bw;
-        private static SprockDelegate bx;
+        private static DbPickDelegate mDbPickDelegate;
+        private static DbPopDelegate mDbPopDelegate;
+        private static DbSelectDelegate mDbSelectDelegate;
+        private static IdbPopControlDelegate mIdbPopControlDelegate;
+        private static SprockDelegate mSprockDelegate;
         #endregion
 
         #region Constructors
@@ -236,11 +236,11 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
-                    if (bt == null)
-                        bt = DbZon;
+                    if (mDbPickDelegate == null)
+                        mDbPickDelegate = DbZon;
                     // Results are applied through the control's Invoke so the control is changed
                     // on the interface thread.
-                    lc.Invoke(bt, lc, lData);
+                    lc.Invoke(mDbPickDelegate, lc, lData);
                 }
             }
             else if (cntrl is DBpop)
@@ -262,9 +262,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                 DbExecuteForDataTable(lsproc1, id, out lData);
 
-                if (bu == null)
-                    bu = DbTub;
-                lc.Invoke(bu, lc, lData);
+                if (mDbPopDelegate == null)
+                    mDbPopDelegate = DbTub;
+                lc.Invoke(mDbPopDelegate, lc, lData);
             }
             else if (cntrl is DBselect)
             {
@@ -279,9 +279,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
-                    if (bv == null)
-                        bv = DbRef;
-                    lc.Invoke(bv, lc, lData);
+                    if (mDbSelectDelegate == null)
+                        mDbSelectDelegate = DbRef;
+                    lc.Invoke(mDbSelectDelegate, lc, lData);
                 }
             }
             else if (cntrl is IDbPopControl)
@@ -299,9 +299,9 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     lsproc1.Debug(true); // Debug - Débogage - Debugging
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
-                    if (bw == null)
-                        bw = Tub;
-                    lc.Invoke(bw, lc, lData);
+                    if (mIdbPopControlDelegate == null)
+                        mIdbPopControlDelegate = Tub;
+                    lc.Invoke(mIdbPopControlDelegate, lc, lData);
                 }
             }
             else if (cntrl is IDbControl)
@@ -391,10 +391,10 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
                 DbExecuteForDataTable(lsproc, id, out lData);
 
-                if (bx == null)
-                    bx = DbSprock;
+                if (mSprockDelegate == null)
+                    mSprockDelegate = DbSprock;
 
-                lc.Invoke(bx, lc, lData);
+                lc.Invoke(mSprockDelegate, lc, lData);
             }
             else
                 throw new AppException("Route(ref Control cntrl) control type error.");

@@ -23,12 +23,12 @@ namespace ValreRa.NetzFrame.Desk.Controls
 	public static class Store
 	{
 		private static string mName;
-		private static IFrame aw;
+		private static IFrame mFrame;
 
 		private static IFrame Frame
 		{
-			get => aw;
-			set => aw = value;
+			get => mFrame;
+			set => mFrame = value;
 		}
 
 		public static bool Opened => !string.IsNullOrEmpty(mName);
