@@ -237,7 +237,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
                     if (mDbPickDelegate == null)
-                        mDbPickDelegate = DbZon;
+                        mDbPickDelegate = DbPick;
                     // Results are applied through the control's Invoke so the control is changed
                     // on the interface thread.
                     lc.Invoke(mDbPickDelegate, lc, lData);
@@ -263,7 +263,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                 DbExecuteForDataTable(lsproc1, id, out lData);
 
                 if (mDbPopDelegate == null)
-                    mDbPopDelegate = DbTub;
+                    mDbPopDelegate = DbPop;
                 lc.Invoke(mDbPopDelegate, lc, lData);
             }
             else if (cntrl is DBselect)
@@ -280,7 +280,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
                     if (mDbSelectDelegate == null)
-                        mDbSelectDelegate = DbRef;
+                        mDbSelectDelegate = DbSelect;
                     lc.Invoke(mDbSelectDelegate, lc, lData);
                 }
             }
@@ -300,7 +300,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     DbExecuteForDataTable(lsproc1, id, out lData);
 
                     if (mIdbPopControlDelegate == null)
-                        mIdbPopControlDelegate = Tub;
+                        mIdbPopControlDelegate = DbPopControl;
                     lc.Invoke(mIdbPopControlDelegate, lc, lData);
                 }
             }
@@ -525,22 +525,22 @@ namespace ValreRa.NetzFrame.Desk.Controls
         #endregion
 
         #region Délégués & Callbacks
-        private static void DbZon(ref DBpick face, ref DataTableSprocOutputs data)
+        private static void DbPick(ref DBpick face, ref DataTableSprocOutputs data)
         {
             face.PickData = data;
         }
 
-        private static void DbTub(ref DBpop face, ref DataTableSprocOutputs data)
+        private static void DbPop(ref DBpop face, ref DataTableSprocOutputs data)
         {
             face.SelectData = data;
         }
 
-        private static void DbRef(ref DBselect face, ref DataTableSprocOutputs data)
+        private static void DbSelect(ref DBselect face, ref DataTableSprocOutputs data)
         {
             face.SelectData = data;
         }
 
-        private static void Tub(ref IDbPopControl face, ref DataTableSprocOutputs data)
+        private static void DbPopControl(ref IDbPopControl face, ref DataTableSprocOutputs data)
         {
             face.Data = data;
         }

@@ -86,8 +86,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
 			private static MessageDelegate mMessageDelegate;
 			private static FrameDelegate1 mLogonDelegate;
 			private static MessageDelegate mFaceDelegate;
-			private static MessageDelegate mLaceDelegate;
-			private static EditControlDelegate1 mCityDelegate;
+			private static MessageDelegate mOutputsFaceDelegate;
+			private static EditControlDelegate1 mIdTextDelegate;
 
 			public delegate void SprocsPopEventHandler(DbControl cntrl, ref bool enqueue);
 
@@ -522,15 +522,15 @@ namespace ValreRa.NetzFrame.Desk.Controls
 					mError = "Data operation completed.";
                 }
 
-                 if (mLaceDelegate == null) mLaceDelegate = (ref IMessage face,string message) => { face.Message = message; };
+                 if (mOutputsFaceDelegate == null) mOutputsFaceDelegate = (ref IMessage face,string message) => { face.Message = message; };
 
                  if (Store.Frame.IsMdiContainer)
                  {
-                     Store.Frame.ActiveMdiChild.Invoke(mLaceDelegate, Store.Frame.ActiveMdiChild, mError);
+                     Store.Frame.ActiveMdiChild.Invoke(mOutputsFaceDelegate, Store.Frame.ActiveMdiChild, mError);
                  }
                  else
                  {
-                     ((Control)Store.Frame).Invoke(mLaceDelegate, Store.Frame, mError);
+                     ((Control)Store.Frame).Invoke(mOutputsFaceDelegate, Store.Frame, mError);
                  }
             }
 
@@ -542,7 +542,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 				// anywhere.
 				if (!Drill.DownControls(cntrl.Controls, ref mEdits)) return;
 
-                if (mCityDelegate == null) mCityDelegate = (ref IEditControl face, string text) => { face.Text = text; };
+                if (mIdTextDelegate == null) mIdTextDelegate = (ref IEditControl face, string text) => { face.Text = text; };
 
                 foreach (IEditControl edit in mEdits)
                 {
@@ -553,7 +553,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
                     }
                     else
 					{
-                        ((Control)edit).Invoke(mCityDelegate, edit, spOuts["@ID"].ToString());						
+                        ((Control)edit).Invoke(mIdTextDelegate, edit, spOuts["@ID"].ToString());						
 						break;
 					}
                 }
