@@ -341,7 +341,7 @@ namespace ValreRa.NetzFrame.Notification
         private Server ServerCast()
         {
             // Returns null until SqlServer has been used at least once.
-            return mobjSqlServer != null ? (Server)mobjSqlServer : null;
+            return (Server)mobjSqlServer;
         }
 
         #endregion
