@@ -490,6 +490,9 @@ Public Class StringZ
       ' InStr is one-based, so its position plus the word length, read as a zero-based index,
       ' skips the single separator after the word. For "foo bar baz" after "foo" this is 1 + 3 =
       ' 4, the "b" of "bar".
+      If InStr(InThis, AfterThisWord) = 0 Then
+        Return ""
+      End If
       StartIndex = InStr(InThis, AfterThisWord) + Len(AfterThisWord)
       Length = Len(InThis) - 1
       TmpString = New System.Text.StringBuilder

@@ -11,6 +11,7 @@ Public Class StringZTests
         Assert.Equal("abcd", z.TrimRight("abcdef", 2))
         Assert.Equal("bcd", z.Substr("abcdef", 1, 3))
         Assert.Equal("bar", z.NextWord("foo bar baz", "foo"))
+        Assert.Equal("", z.NextWord("foo bar baz", "quux"))
         Assert.Equal("report.final", z.RemoveLastDotString("report.final.txt"))
         Assert.True(z.IsAllNumbersAndLetters("ab12"))
         Assert.False(z.IsAllNumbersAndLetters("ab-12"))
