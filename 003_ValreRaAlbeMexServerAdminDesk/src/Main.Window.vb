@@ -64,7 +64,7 @@ Public Class MessageCatcher
                     ElseIf InStr(s, "The 'MySqlProv' provider is not registered on the local machine.") > 0 Then
                         RaiseException("MySqlProv_provider_is_ not_registered.htm")
                         arMessages.Add(s)
-                    ElseIf InStr(s, "405") > 0 Then
+                    ElseIf InStr(s, "405") > 0 And InStr(s, "Channel has been configured on port") = 0 Then
                         RaiseException("405 Error.htm")
                         arMessages.Add(s)
                     ElseIf InStr(s, "The 'VFPOLEDB' provider is not registered on the local machine") > 0 Then
