@@ -585,10 +585,8 @@ Partial Public NotInheritable Class OptionsForm
             ' Same pattern for the SSL channel, fed from the server State.
             SetHTTPSproxy()
             If TwoProxy.P2Status >= ProxyStatus.Configured Then
+                SetGUI(GUISet.TryingToConnectToSSL)
                 If TwoProxy.ConnectP2 = True Then
-                    ' Both captions are set only after ConnectP2 has returned True, so the Working
-                    ' caption is replaced in the same call.
-                    SetGUI(GUISet.TryingToConnectToSSL)
                     SetGUI(GUISet.ConnectedToSSL)
                 Else
                     SetGUI(GUISet.NotConnectedToSSL)
