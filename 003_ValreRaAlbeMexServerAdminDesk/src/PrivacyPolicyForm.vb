@@ -75,7 +75,7 @@ Public NotInheritable Class PrivacyPolicyForm
 
     Private Sub WebBrowserWithControls1_Message(ByVal What As String) Handles WebBrowserWithControls1.Message
         'Bounce the message
-        MyBase.RaiseException(What)
+        MyBase.RaiseMessage(What)
     End Sub
 
     ''' <summary>
