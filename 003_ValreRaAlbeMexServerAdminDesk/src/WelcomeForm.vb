@@ -45,8 +45,9 @@ Public NotInheritable Class WelcomeForm
     ''' </summary>
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Try
-            Dim myValreRaHomeBrowserForm As New ValreRa.NetzFrame.Desk.ValreRaHomeBrowserForm
-            myValreRaHomeBrowserForm.ShowDialog()
+            Using myValreRaHomeBrowserForm As New ValreRa.NetzFrame.Desk.ValreRaHomeBrowserForm
+                myValreRaHomeBrowserForm.ShowDialog()
+            End Using
 
         Catch ex As Exception
             'Let the user know what went wrong.
