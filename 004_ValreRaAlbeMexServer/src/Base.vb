@@ -236,7 +236,7 @@ Public MustInherit Class Base
         Try
             mobjKeyedServer.RaiseException(Ex)
         Catch innerEx As Exception
-            RaiseException(innerEx)
+            EventLog.WriteEntry("AlbeMex Server", Ex.Message, EventLogEntryType.Error)
         End Try
     End Sub
 
