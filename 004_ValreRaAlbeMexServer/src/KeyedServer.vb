@@ -17,9 +17,9 @@ Public NotInheritable Class KeyedServer
     Public Event Print(ByVal Message As NetzFrame.Data.base.Objects.PrintMessage)
 
     ''' <summary>
-    ''' Only the stored-procedure overloads set this and mobjReturned. Query overloads, rejected
-    ''' keys and failed calls leave the old values, so Outputs and Returned may belong to an
-    ''' earlier call.
+    ''' Only the stored-procedure overloads set this and mobjReturned. They clear both first, so
+    ''' a rejected key or failed call leaves them Nothing. Query overloads leave the old values,
+    ''' so Outputs and Returned may belong to an earlier call.
     ''' </summary>
     Private mobjSprocOutputs As NetzFrame.Data.base.Objects.SprocOutputs
     Private mobjReturned As Object
@@ -37,8 +37,8 @@ Public NotInheritable Class KeyedServer
             lobjService.Open()
 
             ' The proxy is stored only after Open succeeds. If Configure or Open throws,
-            ' mobjProxy stays Nothing. The RaiseException overloads then send nothing, and
-            ' every later call fails at WWDConnection with nothing reported.
+            ' mobjProxy stays Nothing, and every later call fails at WWDConnection. Those
+            ' exceptions are then written to the event log.
             Me.mobjProxy = lobjService
 
         Catch ex As System.Exception
@@ -116,6 +116,9 @@ Public NotInheritable Class KeyedServer
 
         Try
 
+            Me.mobjSprocOutputs = Nothing
+            Me.mobjReturned = Nothing
+
             mobjDBCFR = Me.mobjProxy.WWDConnection(WWDKey)
 
             If (mobjDBCFR.WWDKeyError = Connections.ErrorType.NoError) Then
@@ -152,6 +155,9 @@ Public NotInheritable Class KeyedServer
 
         Try
 
+            Me.mobjSprocOutputs = Nothing
+            Me.mobjReturned = Nothing
+
             mobjDBCFR = Me.mobjProxy.WWDConnection(WWDKey)
 
             If (mobjDBCFR.WWDKeyError = Connections.ErrorType.NoError) Then
@@ -183,6 +189,9 @@ Public NotInheritable Class KeyedServer
     Public Function ExecuteForDataSet(ByVal StoredProcedure As NetzFrame.Data.base.Objects.StoredProcedure, ByVal WWDKey As String) As System.Data.DataSet
 
         Try
+
+            Me.mobjSprocOutputs = Nothing
+            Me.mobjReturned = Nothing
 
             mobjDBCFR = Me.mobjProxy.WWDConnection(WWDKey)
 
@@ -467,7 +476,7 @@ Public NotInheritable Class KeyedServer
 
         Try
 
-            If Me.mobjProxy Is Nothing = False Then Me.mobjProxy.RaiseException(Ex)
+            If Me.mobjProxy Is Nothing = False Then Me.mobjProxy.RaiseException(Ex) Else Me.WriteError(Ex.Message)
 
         Catch exx As Exception
 
@@ -484,7 +493,7 @@ Public NotInheritable Class KeyedServer
 
         Try
 
-            If Me.mobjProxy Is Nothing = False Then Me.mobjProxy.RaiseException(Message)
+            If Me.mobjProxy Is Nothing = False Then Me.mobjProxy.RaiseException(Message) Else Me.WriteError(Message)
 
         Catch exx As Exception
 

@@ -189,10 +189,15 @@ End Class
             lobjQuery.Execute("CREATE OR REPLACE PROCEDURE PartsNamed(IN pName VARCHAR(20)) SELECT Id, Name FROM Part WHERE Name = pName ORDER BY Id", AlbeMexService.Key)
             Dim lobjProcedure As MySQLStoredProcedure = New StoredProcedure("PartsNamed")
             lobjProcedure.Parameters.Add("pName", "nut", OleDbType.VarChar, 20, ParameterDirection.Input)
+            Dim lintOutputs As Integer
+            AddHandler lobjClient.StoredProcedureOutputs, Sub(Outputs) lintOutputs += 1
             lobjRows = DirectCast(lobjClient, StoredProcedureProxy).ExecuteForDataTable(CType(lobjProcedure, StoredProcedure), AlbeMexService.Key)
             Assert.True(lobjRows IsNot Nothing, String.Join("|", lcolErrors) & lobjService.EventLog)
             Assert.Equal(New Object() {2, 3}, lobjRows.Rows.Cast(Of DataRow).Select(Function(Row) CObj(CInt(Row("Id")))).ToArray)
             Assert.Empty(lcolErrors)
+            ' A call with a wrong key hands back no outputs, not those of the call before.
+            Assert.Null(DirectCast(lobjClient, StoredProcedureProxy).ExecuteForDataTable(CType(lobjProcedure, StoredProcedure), "NoSuchKey"))
+            Assert.Equal(1, lintOutputs)
         End Using
     End Sub
 
