@@ -43,10 +43,11 @@ Public NotInheritable Class AboutForm
 #Region ".             Methods                ."
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Try
-            Dim HomeBrowserForm As New ValreRaHomeBrowserForm
-            ' ShowDialog blocks this form until the browser window closes, and each click
-            ' opens a new window.
-            HomeBrowserForm.ShowDialog()
+            Using HomeBrowserForm As New ValreRaHomeBrowserForm
+                ' ShowDialog blocks this form until the browser window closes, and each click
+                ' opens a new window.
+                HomeBrowserForm.ShowDialog()
+            End Using
         Catch ex As System.Exception
             Me.RaiseException(ex)
         End Try
