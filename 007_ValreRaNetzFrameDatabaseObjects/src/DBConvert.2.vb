@@ -40,8 +40,8 @@ Imports ValreRa.NetzFrame.Syztem
 
             Dim i As Integer
             ' This makes one DataColumn per schema row, in result order. Values are later
-            ' copied by column name, so column names must be distinct for Columns.Add to
-            ' accept them.
+            ' copied by position. A repeated name is cleared so that the table gives that
+            ' column a default name, as it does for an unnamed column.
             For i = 0 To RowsCount - 1
                 ' No DataType is set, so every column keeps DataColumn's default of String.
                 ' Each value is stored as its string form, so numeric and date columns come
@@ -62,6 +62,7 @@ Imports ValreRa.NetzFrame.Syztem
                 ' Add column No. i name to the ArrayList.
                 ColNamesLst.Add(NewCol.ColumnName)
                 ' Add NewCol to the DataTable.
+                If DT.Columns.Contains(NewCol.ColumnName) Then NewCol.ColumnName = ""
                 DT.Columns.Add(NewCol)
             Next i
             Dim ColCount As Integer = ColNamesLst.Count
@@ -79,7 +80,7 @@ Imports ValreRa.NetzFrame.Syztem
                 ' Add the fields (of the current record) values.
                 For k = 0 To ColCount - 1
                     ' Add field value.
-                    NewRow(ColNamesLst(k).ToString()) = Reader(ColNamesLst(k).ToString())
+                    NewRow(k) = Reader(k)
                 Next k
                 ' The values are assigned while the row is still detached, and the table's
                 ' rules are checked when the row is added. A violation ends the whole call,
@@ -124,6 +125,7 @@ Imports ValreRa.NetzFrame.Syztem
                 ' Add column No. i name to the ArrayList.
                 ColNamesLst.Add(NewCol.ColumnName)
                 ' Add NewCol to the DataTable.
+                If DT.Columns.Contains(NewCol.ColumnName) Then NewCol.ColumnName = ""
                 DT.Columns.Add(NewCol)
             Next i
             Dim ColCount As Integer = ColNamesLst.Count
@@ -137,7 +139,7 @@ Imports ValreRa.NetzFrame.Syztem
                 ' Add the fields (of the current record) values.
                 For k = 0 To ColCount - 1
                     ' Add field value.
-                    NewRow(ColNamesLst(k).ToString()) = Reader(ColNamesLst(k).ToString())
+                    NewRow(k) = Reader(k)
                 Next k
                 DT.Rows.Add(NewRow)
             End While

@@ -72,8 +72,9 @@ Imports System.Data
                    .AllowDBNull = Convert.ToBoolean(schemaTable.Rows(i)("AllowDBNull").ToString),
                    .ReadOnly = Convert.ToBoolean(schemaTable.Rows(i)("IsReadOnly").ToString)}
             list.Add(col.ColumnName)
-            ' Two result columns with the same name, as in a join selecting a.Id and b.Id, make
-            ' Columns.Add throw DuplicateNameException.
+            ' A repeated name, as in a join selecting a.Id and b.Id, is cleared so that the table
+            ' gives that column a default name, as it does for an unnamed column.
+            If readerDataTable.Columns.Contains(col.ColumnName) Then col.ColumnName = ""
             readerDataTable.Columns.Add(col)
         Next
 
@@ -85,9 +86,9 @@ Imports System.Data
             Dim dr As DataRow = readerDataTable.NewRow()
 
             For j As Integer = 0 To x
-                ' The list keeps names in schema order, so position j refers to the same column in
-                ' both the reader and the table.
-                dr(list(j).ToString()) = reader(list(j).ToString())
+                ' The columns are in schema order, so position j refers to the same column in both
+                ' the reader and the table.
+                dr(j) = reader(j)
             Next
             readerDataTable.Rows.Add(dr)
         End While
