@@ -25,18 +25,18 @@ Imports System.Data
             Case DbType.DateTime2 : Return SqlDbType.DateTime2
             Case DbType.DateTimeOffset : Return SqlDbType.DateTimeOffset
             Case DbType.Decimal : Return SqlDbType.Decimal
-            Case DbType.Double : Return SqlDbType.BigInt
+            Case DbType.Double : Return SqlDbType.Float
             Case DbType.Guid : Return SqlDbType.UniqueIdentifier
             Case DbType.Int16 : Return SqlDbType.SmallInt
             Case DbType.Int32 : Return SqlDbType.Int
             Case DbType.Int64 : Return SqlDbType.BigInt
             Case DbType.Object : Return SqlDbType.Udt
             Case DbType.SByte : Return SqlDbType.TinyInt
-            Case DbType.Single : Return SqlDbType.Decimal
+            Case DbType.Single : Return SqlDbType.Real
             Case DbType.String : Return SqlDbType.VarChar
             Case DbType.StringFixedLength : Return SqlDbType.Char
             Case DbType.Time : Return SqlDbType.Time
-            Case DbType.UInt16 : Return SqlDbType.SmallInt
+            Case DbType.UInt16 : Return SqlDbType.Int
             Case DbType.UInt32 : Return SqlDbType.Int
             Case DbType.UInt64 : Return SqlDbType.BigInt
             Case DbType.VarNumeric : Return SqlDbType.Variant
