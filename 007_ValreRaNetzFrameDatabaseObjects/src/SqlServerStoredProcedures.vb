@@ -31,9 +31,9 @@ Imports ValreRa.NetzFrame.Syztem
     ''' <remarks> Versions 1.0.1 </remarks>
     Public Sub Values(ByVal key As String, ByVal value() As Integer)
         ' Values are paired by position, so value(i) goes to the i-th procedure. With 3 procedures
-        ' and 2 values, the first two are set and the third throws IndexOutOfRangeException,
-        ' leaving the earlier ones changed.
+        ' and 2 values, an AppException is thrown before any procedure is changed.
         If Me.Count < value.Length Then Throw New Exceptions.AppException("Values(Key As String, Value As Integer()) count less than length error.")
+        If Me.Count > value.Length Then Throw New Exceptions.AppException("Values(Key As String, Value As Integer()) count greater than length error.")
         Dim i As Integer = 0
         For Each sproc As ISqlServerStoredProcedure In Me
             sproc.Parameters(key).Value = value(i)
