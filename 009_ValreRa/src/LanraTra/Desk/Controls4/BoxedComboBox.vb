@@ -102,11 +102,12 @@ Namespace NetzFrame.Desk.Controls4
 		Public ReadOnly Property TextIsInteger() As Boolean
 			Get
 				Try
-					If Me.TextAsInteger = Nothing Then
-						Return False
-					Else
+					Try
+						Dim intValue As Integer = CInt(Me.ComboBox1.Text.Trim)
 						Return True
-					End If
+					Catch
+						Return False
+					End Try
 				Catch ex As Exception
 					RaiseException(ex)
 				End Try
