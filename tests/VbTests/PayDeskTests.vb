@@ -93,7 +93,8 @@ Public Class PayDeskTests
     End Function
 
     ''' <summary>
-    ''' Fills the purchase form of PayDesk as a buyer does (the card passes 022's checks).
+    ''' Fills the purchase form of PayDesk as a buyer does (the card passes 022's checks and expires
+    ''' this month).
     ''' </summary>
     Friend Shared Sub FillPurchase(ByVal Pay As CreditCardPaymentControl, ByVal PromoCode As String, Optional ByVal CardNumber As String = "4111-1111-1111-1111")
         Ui.Find(Of CheckBox)(Pay).Focus() : Application.DoEvents()
@@ -111,8 +112,8 @@ Public Class PayDeskTests
         Enter(Ui.Find(Of CreditCardTypeCombobox)(Pay), "Visa")
         Enter(Box(Pay, "Card Number"), CardNumber)
         Enter(Box(Pay, "Verify Code"), "123")
-        Enter(Ui.Find(Of MonthComboBox)(Pay), "12")
-        Enter(Ui.Find(Of YearNowFutureComboBox)(Pay), (Date.Today.Year + 1).ToString())
+        Enter(Ui.Find(Of MonthComboBox)(Pay), Date.Today.ToString("MM"))
+        Enter(Ui.Find(Of YearNowFutureComboBox)(Pay), Date.Today.Year.ToString())
         Ui.Find(Of CheckBox)(Pay).Focus() : Application.DoEvents()
     End Sub
 
@@ -168,7 +169,7 @@ Public Class PayDeskTests
             Dim strPayment As String = astrReceived.Single(Function(r) r.StartsWith("CreditCardPayment "))
             Assert.Contains("@pProductQuantity=2", strPayment)
             Assert.Contains("@pCreditCardNumber=4111111111111111", strPayment)
-            Assert.Contains("@pCreditCardExpirationDate=12/" & (Date.Today.Year + 1).ToString(), strPayment)
+            Assert.Contains("@pCreditCardExpirationDate=" & Date.Today.ToString("MM") & "/" & Date.Today.Year.ToString(), strPayment)
             Assert.Contains("Credit card charge failure. Please call customer service.", String.Join("|", colErrors))
             Assert.False(booCharged)
             Assert.Equal("Buy &Now", strButton)

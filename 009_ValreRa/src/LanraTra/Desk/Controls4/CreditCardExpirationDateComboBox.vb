@@ -67,6 +67,7 @@ Namespace NetzFrame.Desk.Controls4
                         Select Case intMonth
                             ' Still valid, so only a warning message is shown.
                             Case intTheMonthToday 'this month
+                                ValidatedMY(e)
                                 Me.RaiseMessage("Card expires this month.")
                             ' For example, in June (6), month "05" of the current year is rejected
                             ' and the month text is selected for retyping.
