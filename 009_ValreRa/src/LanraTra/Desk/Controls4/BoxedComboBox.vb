@@ -190,10 +190,10 @@ Namespace NetzFrame.Desk.Controls4
 
 		Private Sub Me_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Enter
 			Try
-				Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Bold)
+				SetFontStyle(Me.GroupBox1, FontStyle.Bold)
 				' The font is set explicitly so the entry text does not pick up the bold caption
 				' font from the box.
-				Me.ComboBox1.Font = New Font(Me.ComboBox1.Font, FontStyle.Regular)
+				SetFontStyle(Me.ComboBox1, FontStyle.Regular)
 				mbooDoOnce = True
 				TextChangedEventOn = True
 			Catch ex As Exception
@@ -203,7 +203,7 @@ Namespace NetzFrame.Desk.Controls4
 
 		Private Sub Me_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Leave
 			Try
-				Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Regular)
+				SetFontStyle(Me.GroupBox1, FontStyle.Regular)
 			Catch ex As Exception
 				RaiseException(ex)
 			End Try

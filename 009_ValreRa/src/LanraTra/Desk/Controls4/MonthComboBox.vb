@@ -214,8 +214,8 @@ Namespace NetzFrame.Desk.Controls4
 
         Private Sub Me_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Enter
             Try
-                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Bold)
-                Me.ComboBox1.Font = New Font(Me.ComboBox1.Font, FontStyle.Regular)
+                SetFontStyle(Me.GroupBox1, FontStyle.Bold)
+                SetFontStyle(Me.ComboBox1, FontStyle.Regular)
                 mbooDoOnce = True
             Catch ex As Exception
                 Me.RaiseException(ex)
@@ -224,7 +224,7 @@ Namespace NetzFrame.Desk.Controls4
 
         Private Sub Me_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Leave
             Try
-                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Regular)
+                SetFontStyle(Me.GroupBox1, FontStyle.Regular)
 
                 ' Drops the highlighted completion tail left by FindItem when focus leaves.
                 Me.ComboBox1.SelectionLength = 0

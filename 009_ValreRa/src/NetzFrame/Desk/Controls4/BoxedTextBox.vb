@@ -140,8 +140,8 @@ Namespace NetzFrame.Desk.Controls4
 
         Private Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Enter
             Try
-                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Bold)
-                Me.TextBox1.Font = New Font(Me.TextBox1.Font, FontStyle.Regular)
+                SetFontStyle(Me.GroupBox1, FontStyle.Bold)
+                SetFontStyle(Me.TextBox1, FontStyle.Regular)
                 mbooDoOnce = True
             Catch ex As Exception
                 RaiseException(ex)
@@ -150,7 +150,7 @@ Namespace NetzFrame.Desk.Controls4
 
         Private Sub TextBox1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Leave
             Try
-                Me.GroupBox1.Font = New Font(Me.GroupBox1.Font, FontStyle.Regular)
+                SetFontStyle(Me.GroupBox1, FontStyle.Regular)
             Catch ex As Exception
                 RaiseException(ex)
             End Try

@@ -62,9 +62,9 @@ Namespace NetzFrame.Desk.Controls4
         ''' </summary>
         Private Sub Me_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
             Try
-                GroupBox1.Font = New System.Drawing.Font(GroupBox1.Font, FontStyle.Bold)
-                Label1.Font = New System.Drawing.Font(Label1.Font, FontStyle.Regular)
-                Label2.Font = New System.Drawing.Font(Label2.Font, FontStyle.Regular)
+                SetFontStyle(GroupBox1, FontStyle.Bold)
+                SetFontStyle(Label1, FontStyle.Regular)
+                SetFontStyle(Label2, FontStyle.Regular)
             Catch Ex As Exception
                 RaiseException(Ex)
             End Try
@@ -75,7 +75,7 @@ Namespace NetzFrame.Desk.Controls4
         ''' </summary>
         Private Sub Me_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
             Try
-                GroupBox1.Font = New System.Drawing.Font(GroupBox1.Font, FontStyle.Regular)
+                SetFontStyle(GroupBox1, FontStyle.Regular)
             Catch Ex As Exception
                 RaiseException(Ex)
             End Try
