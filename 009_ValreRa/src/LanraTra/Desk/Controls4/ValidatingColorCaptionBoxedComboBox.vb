@@ -26,9 +26,9 @@ Namespace NetzFrame.Desk.Controls4
                     If InStr(Caption, "(+)") <= 0 Then Caption = Caption & " (+)"
                 ElseIf IsOptional Then
                     If InStr(Caption, "(#)") <= 0 Then Caption = Caption & " (#)"
+                Else
+                    Throw New Exception("Box_Load condition error.")
                 End If
-            Else
-                Throw New Exception("Box_Load condition error.")
             End If
         Catch Ex As Exception
             RaiseException(Ex)
