@@ -37,6 +37,7 @@ Namespace NetzFrame.Desk.Controls4
 
     Private Sub ValidatingColorCaptionBoxedComboBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Validating
         Try
+            mbooErrorRaised = False
             If Not e.Cancel Then
                 RaiseEvent Validating(ComboBox1.Text, mobjValidationResult)
                 e.Cancel = mbooCancel

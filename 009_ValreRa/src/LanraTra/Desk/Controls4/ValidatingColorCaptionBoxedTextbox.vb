@@ -84,6 +84,7 @@ Namespace NetzFrame.Desk.Controls4
 
     Private Sub ValidatingColorCaptionBoxedTextbox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Validating
         Try
+            mbooErrorRaised = False
             If IsRequired And TextBox1.Text.Trim = "" Then
                 e.Cancel = True
                 ValidationError("is required.")
@@ -107,7 +108,7 @@ Namespace NetzFrame.Desk.Controls4
                 End If
             End If
             If Not e.Cancel Then
-                If Not mstrValidatingExpression Is Nothing Then e.Cancel = Not mobjDynaCode.Evaluate(TextBox1.Text.Trim & " " & mstrValidatingExpression)
+                If mstrValidatingExpression <> "" Then e.Cancel = Not mobjDynaCode.Evaluate(TextBox1.Text.Trim & " " & mstrValidatingExpression)
                 If Not e.Cancel Then
                     RaiseEvent Validating(TextBox1.Text, mobjValidationResult)
                     e.Cancel = mbooCancel
