@@ -70,6 +70,7 @@ Namespace NetzFrame.Desk.Controls4
                         ComboBox1.SelectionStart = Text.Length
                         ComboBox1.SelectionLength = ComboBox1.Text.Trim.Length - Text.Length
                     End If
+                    Exit For
                 End If
             Next
         Catch Ex As Exception
@@ -126,8 +127,8 @@ Namespace NetzFrame.Desk.Controls4
 
     Private Sub Me_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Enter
         Try
-            GroupBox1.Font = New Font(GroupBox1.Font, FontStyle.Bold)
-            ComboBox1.Font = New Font(ComboBox1.Font, FontStyle.Regular)
+            SetFontStyle(GroupBox1, FontStyle.Bold)
+            SetFontStyle(ComboBox1, FontStyle.Regular)
             mbooDoOnce = True
         Catch Ex As Exception
             RaiseException(Ex)
@@ -136,7 +137,7 @@ Namespace NetzFrame.Desk.Controls4
 
     Private Sub Me_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.Leave
         Try
-            GroupBox1.Font = New Font(GroupBox1.Font, FontStyle.Regular)
+            SetFontStyle(GroupBox1, FontStyle.Regular)
             ComboBox1.SelectionLength = 0
         Catch Ex As Exception
             RaiseException(Ex)
