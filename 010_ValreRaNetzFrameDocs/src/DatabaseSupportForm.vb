@@ -37,6 +37,7 @@ Private Sub DatabaseSupportForm_Loaded() Handles Me.Loaded
 End Sub
 
 Private Sub WebBrowserWithControls1_Exception(ByVal Ex As System.Exception) Handles WebBrowserWithControls1.Exception
+    RaiseException(Ex)
 End Sub
 ''' <summary>
 ''' All three message overloads pass the browser's text on to the host, centred.
