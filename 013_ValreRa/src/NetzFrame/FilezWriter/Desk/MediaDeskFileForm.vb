@@ -137,10 +137,10 @@ Public Class MediaDeskFileForm
     Private Function CheckDoc() As Boolean
         Try
             'check to make sure all FilezWriter & FilezReader required keys have values
-            If Doc.Str(GetMediaSeriesName, "Media_File", "-1") = "-1" Then
+            If Doc.Str(GetMediaSeriesName, "Media_File", "-1") = "-1" OrElse Doc.Str(GetMediaSeriesName, "Media_File", "-1") = "" Then
                 RaiseMessage("Media File Name is blank.", HorizontalAlignment.Center)
                 Return False
-            ElseIf Doc.Str("$#Media_Desk#!", "Location", "-1") = "-1" And Doc.Str("$#Media_Desk#!", "RemoteDomainHost", "-1") = "-1" Then
+            ElseIf (Doc.Str("$#Media_Desk#!", "Location", "-1") = "-1" OrElse Doc.Str("$#Media_Desk#!", "Location", "-1") = "") And (Doc.Str("$#Media_Desk#!", "RemoteDomainHost", "-1") = "-1" OrElse Doc.Str("$#Media_Desk#!", "RemoteDomainHost", "-1") = "") Then
                 RaiseMessage("Local File Location and Remote File Domain Host can't both be blank.", HorizontalAlignment.Center)
                 Return False
             Else

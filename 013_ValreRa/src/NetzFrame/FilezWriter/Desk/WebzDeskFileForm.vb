@@ -208,22 +208,22 @@ Namespace NetzFrame.FilezWriter.Desk
 
         ''' <summary>
         ''' Checks the fields in form order and reports only the first one still at the "-1"
-        ''' default. Returns False if an exception is raised.
+        ''' default or empty. Returns False if an exception is raised.
         ''' </summary>
         Private Function CheckDoc() As Boolean
             Try
 
-                If Doc.Str("Assembly", "Type", "-1") = "-1" Then
+                If Doc.Str("Assembly", "Type", "-1") = "-1" OrElse Doc.Str("Assembly", "Type", "-1") = "" Then
                     RaiseMessage("Type is blank.", HorizontalAlignment.Center)
                     Return (False)
                 End If
 
-                If Doc.Str("Assembly", "DomainHost", "-1") = "-1" Then
+                If Doc.Str("Assembly", "DomainHost", "-1") = "-1" OrElse Doc.Str("Assembly", "DomainHost", "-1") = "" Then
                     RaiseMessage("Domain Host is blank.", HorizontalAlignment.Center)
                     Return (False)
                 End If
 
-                If Doc.Str("Assembly", "Name", "-1") = "-1" Then
+                If Doc.Str("Assembly", "Name", "-1") = "-1" OrElse Doc.Str("Assembly", "Name", "-1") = "" Then
                     RaiseMessage("Assembly Name is blank.", HorizontalAlignment.Center)
                     Return (False)
                 End If
