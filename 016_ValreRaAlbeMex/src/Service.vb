@@ -134,6 +134,8 @@ Public NotInheritable Class Service
             mobjHostManager.CloseHost()
             mobjHostManager = Nothing
             micoSystemTrayIcon.Text = "AlbeMex Server has stopped."
+            micoSystemTrayIcon.Visible = False
+            micoSystemTrayIcon.Dispose()
             WriteInfo("AlbeMex Server has stopped.")
         Catch exc As System.Exception
             RaiseException(exc)
