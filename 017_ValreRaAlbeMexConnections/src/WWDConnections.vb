@@ -241,7 +241,7 @@ End Enum
     Public Overloads Sub Add(ByVal WWDKey As String)
         Try
             If WWDKey <> "" Then
-                Add(WWDKey, Me.DBConnectConfig(WWDKey))
+                Dim eDBConnectConfigReturn As DBConnectConfigReturn = Me.DBConnectConfig(WWDKey, True)
             End If
         Catch excError As Exception
             RaiseException(excError)
