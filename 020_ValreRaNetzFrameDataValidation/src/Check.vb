@@ -25,7 +25,7 @@ Public Class Check
                 Exit Function
             End If
 
-            If Not Regex.IsMatch(Input, "^([\w-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([\w-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$") Then
+            If Not Regex.IsMatch(Input, "^([\w-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([\w-]+\.)+))([a-zA-Z]{2,}|[0-9]{1,3})(\]?)$") Then
                 EmailAddress.Succeeded = False
                 EmailAddress.Message = "Email address is not valid."
                 Exit Function
@@ -61,6 +61,7 @@ Public Class Check
                 Try
                     ' Any part that is empty, non-numeric or outside Integer range throws here, so
                     ' "12.50" passes but "12." and ".5" fail.
+                    If Not Regex.IsMatch(s, "^[0-9]+$") Then Throw New FormatException()
                     i = CType(s, Integer)
                 Catch
                     Money.Succeeded = False

@@ -63,11 +63,13 @@ Public Class CheckAndCollectionTests
     <Fact> Public Sub EmailAndMoneyAreChecked()
         Dim c As New Validation.Check
         Assert.True(c.EmailAddress(" some.one@mail.example.com ").Succeeded)
+        Assert.True(c.EmailAddress("office@mail.example").Succeeded)
         Assert.Equal("Email address is not valid.", c.EmailAddress("someone@").Message)
         Assert.Equal("Email address must not be blank.", c.EmailAddress("  ").Message)
         Assert.True(c.Money("12.50").Succeeded)
         Assert.Equal("Money format is not valid.", c.Money("12").Message)
         Assert.Equal("Money must be all digits with a decimal point.", c.Money("1a.50").Message)
+        Assert.False(c.Money("1e2.50").Succeeded)
     End Sub
 
     <Fact> Public Sub FindReturnsTheEntryHoldingThePartOrRaisesNotFound()
