@@ -267,8 +267,9 @@ Public Class Form : Inherits SDIForm
                     ' appear above the summary.
                     If ComReg.FusionInstall.AddAssemblyToCache(Item) <> 0 Then
                         AppendText("Cached load error : " & Item)
+                    Else
+                        SBuilder.Append("Cached loaded : " & Item & vbNewLine)
                     End If
-                    SBuilder.Append("Cached loaded : " & Item & vbNewLine)
                 Catch ex As Exception
                     ' A failure on one item is reported, and the loop moves on to the next.
                     RaiseException(ex)
@@ -303,8 +304,9 @@ Public Class Form : Inherits SDIForm
                     Item = ComReg.FusionInstall.FullAssemblyName(Item)
                     If ComReg.FusionInstall.RemoveAssemblyFromCache(Item) <> 0 Then
                         AppendText("Cached unload error : " & Item)
+                    Else
+                        SBuilder.Append("Cached unloaded : " & Item & vbNewLine)
                     End If
-                    SBuilder.Append("Cached unloaded : " & Item & vbNewLine)
                 Catch ex As Exception
                     ' A failure on one item is reported, and the loop moves on to the next.
                     RaiseException(ex)
