@@ -330,7 +330,7 @@ End Class
     Public Function Open(ByVal InterfaceType As Type) As Object
         Try
             If mobjHttpClientChannelConfig.DomainHost = "-1" Then Throw New System.Exception("HTTPClientChannelConfig.DomainHost required.")
-            If mobjHttpClientChannelConfig.Port = -1 Then Throw New System.Exception("HTTPClientChannelConfig.Port required.")
+            If Me.mintChannelPort = -1 Then Throw New System.Exception("HTTPClientChannelConfig.Port required.")
             If mobjHttpClientChannelConfig.MarshalByRefObjectType = "-1" Then Throw New System.Exception("HTTPClientChannelConfig.MarshalByRefObjectType required.")
 
             Dim mobjMarshaledByRefProxy As Object

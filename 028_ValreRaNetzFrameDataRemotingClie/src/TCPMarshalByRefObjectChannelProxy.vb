@@ -85,7 +85,7 @@ Imports System.Runtime.Remoting
 				Throw New System.Exception("TCPClientChannelConfig.DomainHost required.")
 			End If
 
-			If mobjTCPClientChannelConfig.Port = -1 Then
+			If mintChannelPort = -1 Then
 				Throw New System.Exception("TCPClientChannelConfig.Port required.")
 			End If
 
