@@ -49,6 +49,7 @@ Public Class KeepSSLAlive
     Try
       mobjTimer.Enabled = False
       mobjTimer.Close()
+      mobjTimer = New Timers.Timer(60000)
     Catch Ex As Exception
 
       RaiseException(Ex)
