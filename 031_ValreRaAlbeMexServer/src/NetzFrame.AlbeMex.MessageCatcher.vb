@@ -73,7 +73,8 @@ Public Class MessageCatcher
 
         ' Only the first 50 characters are searched, which is where Exception.ToString puts the
         ' type name.
-        Dim strEx As String = Ex.ToString.Substring(0, 50)
+        Dim strEx As String = Ex.ToString
+        strEx = strEx.Substring(0, Math.Min(50, strEx.Length))
 
         If InStr(strEx, "System.Data.OleDb.OleDbException:") > 0 Then
 
