@@ -23,8 +23,9 @@ Public NotInheritable Class WelcomeForm
     Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Try
             ' Opened modally, so the welcome screen waits until the browser form closes.
-            Dim WelcomeForm As New NetzFrame.Desk.ValreRaHomeBrowserForm(CallerAssemblyLocation)
-            WelcomeForm.ShowDialog()
+            Using WelcomeForm As New NetzFrame.Desk.ValreRaHomeBrowserForm(CallerAssemblyLocation)
+                WelcomeForm.ShowDialog()
+            End Using
         Catch ex As Exception
             RaiseException(ex)
         End Try
