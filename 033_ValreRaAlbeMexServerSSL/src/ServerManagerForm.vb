@@ -157,11 +157,11 @@ Public Class ServerManagerForm : Inherits SDIForm
 
                     ' On each drive iis6.msc is preferred over iis.msc.
                     If Me.mobjFile.Exists(s & "windows\system32\inetsrv6\iis6.msc") Then
-                        Me.mobjProcess.Run(s & "windows\system32\inetsrv6\iis6.msc / s", , ProcessWindowStyle.Normal)
+                        Me.mobjProcess.Run(s & "windows\system32\inetsrv6\iis6.msc /s", , ProcessWindowStyle.Normal)
                         Done = True
 
                     ElseIf Me.mobjFile.Exists(s & "windows\system32\inetsrv\iis.msc") Then
-                        Me.mobjProcess.Run(s & "windows\system32\inetsrv\iis.msc / s", , ProcessWindowStyle.Normal)
+                        Me.mobjProcess.Run(s & "windows\system32\inetsrv\iis.msc /s", , ProcessWindowStyle.Normal)
                         Done = True
 
                     End If
@@ -186,9 +186,9 @@ Public Class ServerManagerForm : Inherits SDIForm
             Dim p As Integer
             Dim NewPath As String
 
-            ' The path must contain "\bin" somewhere, but the trim below assumes it ends with the
-            ' four characters "bin\".
-            If InStr(Path, "\bin") = 0 Then
+            ' The path must end with "\bin\", since the trim below cuts the last four characters
+            ' "bin\".
+            If Not Path.EndsWith("\bin\") Then
                 Throw New System.Exception("AlbeMex Server must be installed in a \bin directory.")
             End If
 

@@ -242,7 +242,7 @@ Public NotInheritable Class ServiceManagerForm
 
             If Result = True Then
                 Me.RaiseMessage("AlbeMex Service has been installed.", HorizontalAlignment.Center)
-                mobjProcess.Run("services.msc / s", False, ProcessWindowStyle.Normal)
+                mobjProcess.Run("services.msc /s", False, ProcessWindowStyle.Normal)
             Else
                 Me.RaiseMessage("AlbeMex Service has been installed.", "Open Services on Control Panel and start AlbeMex.", HorizontalAlignment.Center)
             End If
