@@ -25,16 +25,18 @@ Imports System.DirectoryServices
             ' entry is committed.
             If Not mobjFolder.Exists(FolderPath) Then mobjFolder.Create(FolderPath)
             ' Site 1 in the W3SVC metabase is the default website.
-            Dim objDirEntry As DirectoryEntry = New DirectoryEntry("IIS://LocalHost/W3svc/1/root")
-            Dim objNewVDir As DirectoryEntry = objDirEntry.Children.Add(VirtualDirectoryName, "IIsWebVirtualDir")
-            objNewVDir.Properties("Path")(0) = FolderPath
-            objNewVDir.Properties("AccessFlags")(0) = "513"
-            objNewVDir.Properties("AccessWrite")(0) = "True"
-            ' Nothing reaches the IIS metabase until CommitChanges, so any failure before this
-            ' line leaves no partial virtual directory behind.
-            objNewVDir.CommitChanges()
-            RaiseMessage("Virtual Directory Created.")
-            Return True
+            Using objDirEntry As DirectoryEntry = New DirectoryEntry("IIS://LocalHost/W3svc/1/root")
+                Using objNewVDir As DirectoryEntry = objDirEntry.Children.Add(VirtualDirectoryName, "IIsWebVirtualDir")
+                    objNewVDir.Properties("Path")(0) = FolderPath
+                    objNewVDir.Properties("AccessFlags")(0) = "513"
+                    objNewVDir.Properties("AccessWrite")(0) = "False"
+                    ' Nothing reaches the IIS metabase until CommitChanges, so any failure before this
+                    ' line leaves no partial virtual directory behind.
+                    objNewVDir.CommitChanges()
+                    RaiseMessage("Virtual Directory Created.")
+                    Return True
+                End Using
+            End Using
         Catch Ex As Exception
             ' The caught exception is not passed on, so callers get only this general message
             ' and a False result.
@@ -46,14 +48,16 @@ Imports System.DirectoryServices
         Try
             If Not mobjFolder.Exists(FolderPath) Then mobjFolder.Create(FolderPath)
             ' Site 1 under MSFTPSVC is the default FTP site.
-            Dim objDirEntry As DirectoryEntry = New DirectoryEntry("IIS://localhost/MSFTPSVC/1/Root")
-            Dim objNewVDir As DirectoryEntry = objDirEntry.Children.Add(VirtualDirectoryName, "IIsFtpVirtualDir")
-            objNewVDir.Properties("Path")(0) = FolderPath
-            objNewVDir.Properties("AccessFlags")(0) = "513"
-            objNewVDir.Properties("AccessWrite")(0) = "True"
-            objNewVDir.CommitChanges()
-            RaiseMessage("Virtual Directory Created.")
-            Return True
+            Using objDirEntry As DirectoryEntry = New DirectoryEntry("IIS://localhost/MSFTPSVC/1/Root")
+                Using objNewVDir As DirectoryEntry = objDirEntry.Children.Add(VirtualDirectoryName, "IIsFtpVirtualDir")
+                    objNewVDir.Properties("Path")(0) = FolderPath
+                    objNewVDir.Properties("AccessFlags")(0) = "513"
+                    objNewVDir.Properties("AccessWrite")(0) = "True"
+                    objNewVDir.CommitChanges()
+                    RaiseMessage("Virtual Directory Created.")
+                    Return True
+                End Using
+            End Using
         Catch Ex As Exception
             RaiseException("FTP Virutal Directory Creation Failed.", ValreRa.NetzFrame.Syztem.ExceptionType.General)
             Return False
