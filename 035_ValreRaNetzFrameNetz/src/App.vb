@@ -421,8 +421,10 @@ Public Class App
       If Not Me.OnTrustList(DomainHost, AssemblyName) Then
         Dim strCaspol As String = Me.mstrGAC & "caspol.exe"
         If IO.File.Exists(strCaspol) Then
-          Dim strCmd As String = strCaspol & " -q -machine -addgroup All_Code -url http://" & DomainHost & "/* FullTrust -n " & AssemblyName
+          Dim strCmd As String = strCaspol & " -q -machine -addgroup All_Code -url http://" & DomainHost & "/" & AssemblyName & " FullTrust -n " & AssemblyName
           Me.mobjProcess.Run(strCmd, False, ProcessWindowStyle.Normal)
+          Me.mobjTrustList.Strings.Add(DomainHost & "," & AssemblyName)
+          Me.mobjTrustList.WriteToDisk()
         Else
           Throw New Exception("Caspol not in GACRoot error.")
         End If
@@ -443,8 +445,6 @@ Public Class App
           Return True
         End If
       Next
-      Me.mobjTrustList.Strings.Add(DomainHost & "," & AssemblyName)
-      Me.mobjTrustList.WriteToDisk()
 
       Return False
     Catch ex As Exception
@@ -462,6 +462,14 @@ Public Class App
       If IO.File.Exists(strCaspol) Then
         Dim strCmd As String = strCaspol & " -q -remgroup " & AssemblyName
         Me.mobjProcess.Run(strCmd, False, ProcessWindowStyle.Normal)
+        Me.mobjTrustList.Open(FileOpenMode.OpenOrCreate)
+        Dim intIndex As Integer
+        For intIndex = Me.mobjTrustList.Strings.Count - 1 To 0 Step -1
+          If Me.mobjTrustList.Strings(intIndex).Split(","c)(1) = AssemblyName Then
+            Me.mobjTrustList.Strings.RemoveAt(intIndex)
+          End If
+        Next
+        Me.mobjTrustList.WriteToDisk()
       Else
         Throw New Exception("Caspol not in GACRoot error.")
       End If
