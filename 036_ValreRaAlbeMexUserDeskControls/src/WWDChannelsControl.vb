@@ -237,6 +237,10 @@ Public Class WWDChannelsControl : Inherits ValreRa.NetzFrame.Desk.Controls0.Stat
             ' the numeric message. An empty box throws too, so a blank entry also fails here.
             Try
                 Dim test As Short = CShort(text)
+                If test < 0 Then
+                    e.Cancel = True
+                    RaiseMessage("Port cannot be negative.")
+                End If
             Catch
                 ' Cancelling keeps focus in the box, so Validated and HTTPChannelPortChanged
                 ' are not raised for this text.
@@ -286,6 +290,10 @@ Public Class WWDChannelsControl : Inherits ValreRa.NetzFrame.Desk.Controls0.Stat
 
             Try
                 Dim test As Short = CShort(text)
+                If test < 0 Then
+                    e.Cancel = True
+                    RaiseMessage("Port cannot be negative.")
+                End If
             Catch
                 e.Cancel = True
                 RaiseMessage("Must be numeric value.")
