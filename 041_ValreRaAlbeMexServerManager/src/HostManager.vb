@@ -60,7 +60,7 @@ Public Class HostManager
             Dim lpBindTo As String = mobjState.Str("ServerChannelConfig", "BindToIP", "-1")
             EventLog.WriteEntry("AlbeMex Server", "TCP host bound to : " & lpBindTo, EventLogEntryType.Information)
             If lpBindTo <> "-1" Then configueration.BindTo = lpBindTo
-            configueration.TypeFilterLevel = TypeFilterLevel.Full
+            configueration.TypeFilterLevel = TypeFilterLevel.Low
 
             mobjHostChannelWithAdmin = New Remoting.Server.TCPMarshalByRefObjectChannel
             mobjHostChannelWithAdmin.Configure(configueration)
