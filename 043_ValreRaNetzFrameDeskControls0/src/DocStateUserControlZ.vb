@@ -78,6 +78,7 @@ Partial Public Class DocStateUserControlZ
                         ' otherwise the cast throws and the remaining controls get no
                         ' document.
                         DirectCast(Control, DocStateUserControlZ).Doc = Value
+                        RemoveHandler DirectCast(Control, DocStateUserControlZ).UpdateDoc, AddressOf DocStateUserControlZ_UpdateDoc
                         AddHandler DirectCast(Control, DocStateUserControlZ).UpdateDoc, AddressOf DocStateUserControlZ_UpdateDoc
                         DirectCast(Control, DocStateUserControlZ).RaiseSetDocEvent()
                     End If
@@ -100,6 +101,7 @@ Partial Public Class DocStateUserControlZ
                 ElseIf Not (ctrControl.Tag Is Nothing) Then
                     If ctrControl.Tag.ToString = "DocState" Then
                         DirectCast(ctrControl, DocStateUserControlZ).Doc = Value
+                        RemoveHandler DirectCast(ctrControl, DocStateUserControlZ).UpdateDoc, AddressOf DocStateUserControlZ_UpdateDoc
                         AddHandler DirectCast(ctrControl, DocStateUserControlZ).UpdateDoc, AddressOf DocStateUserControlZ_UpdateDoc
                         DirectCast(ctrControl, DocStateUserControlZ).RaiseSetDocEvent()
                     End If
