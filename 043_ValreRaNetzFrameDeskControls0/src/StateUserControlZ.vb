@@ -108,6 +108,7 @@ Partial Public Class StateUserControlZ
                         ' The child's own setter cascades further down and raises SetState;
                         ' RaiseSetStateEvent then raises it on the child once more.
                         DirectCast(Control, StateUserControlZ).MultiState = Value
+                        RemoveHandler DirectCast(Control, StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         AddHandler DirectCast(Control, StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         DirectCast(Control, StateUserControlZ).RaiseSetStateEvent()
                     End If
@@ -130,6 +131,7 @@ Partial Public Class StateUserControlZ
                 ElseIf Not (ctrControl.Tag Is Nothing) Then
                     If ctrControl.Tag.ToString = "State" Then
                         DirectCast(ctrControl, StateUserControlZ).MultiState = Value
+                        RemoveHandler DirectCast(ctrControl, StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         AddHandler DirectCast(ctrControl, StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         DirectCast(ctrControl, StateUserControlZ).RaiseSetStateEvent()
                     End If
