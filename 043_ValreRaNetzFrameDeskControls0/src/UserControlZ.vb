@@ -163,7 +163,7 @@ Public Class UserControlZ
     Protected ReadOnly Property UserName(Optional ByVal WithDomain As Boolean = False) As String
         Get
             Try
-                Return Syztem.Environment.UserName(False)
+                Return Syztem.Environment.UserName(WithDomain)
             Catch ex As Exception
                 RaiseException(ex)
             End Try
