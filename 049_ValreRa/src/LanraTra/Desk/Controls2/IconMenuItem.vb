@@ -162,6 +162,14 @@ Namespace NetzFrame.Desk.Controls0
             End Try
 
         End Function
+
+        Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso Not mobjFont Is Nothing Then
+                mobjFont.Dispose()
+                mobjFont = Nothing
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
 #End Region
 
 #Region "~~~~~<ErrorHandling>~~~~~"
