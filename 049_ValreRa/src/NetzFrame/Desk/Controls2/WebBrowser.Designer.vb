@@ -10,6 +10,7 @@ Partial Public Class WebBrowser
                 components.Dispose()
             End If
         End If
+        MyBase.Dispose(disposing)
     End Sub
 
 #End Region
