@@ -275,7 +275,7 @@ Namespace NetzFrame.Desk.Controls2
     Public Sub PlaySound(ByVal SoundFileName As String, Optional ByVal SoundFileLoopTimes As Int16 = 1, Optional ByVal InsertBackground As Boolean = True)
         Try
             Dim strScript As String = "<title>NetzFrame Sound</title><p><font size=" & Q & "7" & Q & ">Play Sound...</font></p>"
-            PopFirstRouter(2, strScript, InsertBackground)
+            PopFirstRouter(2, SoundFileName, InsertBackground)
             Me.HTML(strScript, InsertBackground, Transition.Null, 4, Transition.Null, 4, SoundFileName, SoundFileLoopTimes)
         Catch ex As Exception
             Me.RaiseException(ex)
@@ -289,7 +289,6 @@ Namespace NetzFrame.Desk.Controls2
     Public Sub PlayVideo(ByVal VideoFileName As String, Optional ByVal TitleScript As String = "", Optional ByVal VideoFileLoopTimes As Int16 = 1, Optional ByVal InsertBackground As Boolean = False)
         Try
             PopFirstRouter(3, VideoFileName, InsertBackground, TitleScript)
-            mstruFirstRouter.TitleScript = TitleScript
             Me.HTML(TitleScript, VideoFileName, VideoFileLoopTimes, InsertBackground, Transition.Null, 4, Transition.Null, 4)
         Catch ex As Exception
             Me.RaiseException(ex)
