@@ -230,10 +230,13 @@ Public Sub Check(ByVal Key As String)
             lstrKey = CStr(Me.CheckedListBox1.Items.Item(liCounter))
 
             If lstrKey = Key Then
+                ' With no row selected, the ItemCheck handler reports nothing for this mark.
+                Me.CheckedListBox1.SelectedIndex = -1
                 Me.CheckedListBox1.SetItemChecked(liCounter, True)
                 Exit For
             End If
         Next
+        Me.CheckedListBox1.SelectedIndex = liSelectedIndex
 
         Me.CheckedListBox1.EndUpdate()
     Catch x As Exception : RaiseException(x)
@@ -253,10 +256,12 @@ Public Sub UnCheck(ByVal Key As String)
             lstrKey = CStr(Me.CheckedListBox1.Items.Item(liCounter))
 
             If lstrKey = Key Then
+                Me.CheckedListBox1.SelectedIndex = -1
                 Me.CheckedListBox1.SetItemChecked(liCounter, False)
                 Exit For
             End If
         Next
+        Me.CheckedListBox1.SelectedIndex = liSelectedIndex
 
         Me.CheckedListBox1.EndUpdate()
     Catch x As Exception : RaiseException(x)
@@ -369,6 +374,7 @@ End Sub
 Public Sub Reset()
     Try
         Me.CheckedListBox1.Items.Clear()
+        mobjCortex = New Data.Memory.Cortex
     Catch x As Exception
         RaiseException(x)
     End Try
