@@ -15,6 +15,8 @@ Imports System.Xml.Serialization
 
     Private mlstruBackColor As System.Drawing.Color
 
+    Private mblnPlacingControl As Boolean
+
     Public Sub New()
         MyBase.New()
 
@@ -107,7 +109,9 @@ Imports System.Xml.Serialization
             For Each OldControl As Control In Me.Controls
                 If OldControl IsNot Nothing AndAlso OldControl.Name IsNot Nothing Then
                     If OldControl.Name = Name Then
+                        RemoveHandler OldControl.TextChanged, AddressOf Me.Control_TextChanged
                         Me.Controls.Remove(OldControl)
+                        OldControl.Dispose()
                     End If
                 End If
             Next
@@ -137,11 +141,12 @@ Imports System.Xml.Serialization
     End Sub
 
     ''' <summary>
-    ''' This also fires when an editor is placed on a newly entered cell. The cell's own value is
-    ''' then written back, with Nothing becoming "".
+    ''' This also fires when an editor is placed on a newly entered cell. Nothing is written back
+    ''' to the cell in that case.
     ''' </summary>
     Private Sub Control_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
+            If mblnPlacingControl Then Exit Sub
             Me.Item(CurrentCell) = CType(sender, Control).Text
             RaiseEvent AddedControlTextChanged()
 
@@ -173,13 +178,18 @@ Imports System.Xml.Serialization
                         usercontrol.Left = Me.GetCurrentCellBounds.Left
                         usercontrol.Top = Me.GetCurrentCellBounds.Top
                         objValue = Me.Item(Me.CurrentCell)
-                        If Not objValue Is Nothing Then
-                            ' Text is set while the editor is still hidden, before it is shown and
-                            ' focused.
-                            usercontrol.Text = objValue.ToString
-                        Else
-                            usercontrol.Text = ""
-                        End If
+                        mblnPlacingControl = True
+                        Try
+                            If Not objValue Is Nothing Then
+                                ' Text is set while the editor is still hidden, before it is shown and
+                                ' focused.
+                                usercontrol.Text = objValue.ToString
+                            Else
+                                usercontrol.Text = ""
+                            End If
+                        Finally
+                            mblnPlacingControl = False
+                        End Try
                         usercontrol.Visible = True
                         usercontrol.BringToFront()
                         usercontrol.Focus()
@@ -295,7 +305,7 @@ Imports System.Xml.Serialization
         Try
             Dim i As Integer = Me.CurrentRowIndex
             If i > -1 Then
-                Me.DataTable.Rows(i).Delete()
+                Me.DataTable.DefaultView(i).Delete()
             Else
                 RaiseMessage("No row to delete.")
             End If
