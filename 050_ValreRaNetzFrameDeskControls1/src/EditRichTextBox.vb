@@ -33,8 +33,10 @@ Imports System.Drawing
                         Me.Cut()
                     Case Keys.V
                         Me.Paste()
+                        e.Handled = True
                     Case Keys.Z
                         Me.Undo()
+                        e.Handled = True
                 End Select
                 ' Returning here keeps Ctrl combinations away from the Escape check below, so
                 ' Ctrl+Escape leaves the text alone.
@@ -136,10 +138,16 @@ Imports System.Drawing
                         If Not (Lines(xin) Is Nothing) And Not (Lines(xin) = String.Empty) Then
                             ' The period is stored back into the caller's array, so after the
                             ' call the caller sees "Done" changed to "Done.".
-                            If Not Lines(xin).EndsWith(".") Then
-                                Lines(xin) = Lines(xin) & "."
+                            Dim body As String = Lines(xin)
+                            If body.EndsWith(vbCrLf) Then body = body.Substring(0, body.Length - 2)
+                            If Not body.EndsWith(".") Then
+                                Lines(xin) = body & "." & Lines(xin).Substring(body.Length)
                             End If
-                            MyBase.AppendText(Lines(xin) & vbCrLf)
+                            If Lines(xin).EndsWith(vbCrLf) Then
+                                MyBase.AppendText(Lines(xin))
+                            Else
+                                MyBase.AppendText(Lines(xin) & vbCrLf)
+                            End If
                         End If
                     Next xin
                 End If
@@ -190,12 +198,11 @@ Imports System.Drawing
 
     Private Sub Del_Click_(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            ' Setting Text moves the caret, so the selection start is saved first and restored
+            ' The selection start is saved first and restored
             ' afterwards. The selection is removed without touching the clipboard. With
             ' nothing selected, nothing is removed.
             Dim Si As Integer = Me.SelectionStart
-            Dim NewText As String = Me.Text.Remove(Me.SelectionStart, Me.SelectedText.Length)
-            Me.Text = NewText
+            Me.SelectedText = String.Empty
             Me.SelectionStart = Si
         Catch ex As Exception
             RaiseException(ex)
