@@ -34,8 +34,10 @@ Imports System.Windows.Forms
                         Me.Cut()
                     Case Keys.V
                         Me.Paste()
+                        e.SuppressKeyPress = True
                     Case Keys.Z
                         Me.Undo()
+                        e.SuppressKeyPress = True
                 End Select
                 ' Returning here keeps Ctrl combinations away from the Escape check below.
                 Return
