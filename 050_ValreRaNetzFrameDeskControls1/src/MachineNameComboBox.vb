@@ -48,7 +48,15 @@ Public Class MachineNameComboBox
             ' Load waits here until cmd ends.
             Input.Write("exit" & System.Environment.NewLine)
             Dim str As String = Output.ReadToEnd()
-            If Not Proc.HasExited Then Proc.Kill()
+            If Not Proc.HasExited Then
+                Try
+                    Proc.Kill()
+                Catch exitedEx As System.InvalidOperationException
+                    ' cmd ended between the check and the call.
+                Catch exitingEx As System.ComponentModel.Win32Exception
+                    ' cmd was already terminating.
+                End Try
+            End If
             Input.Close()
             Output.Close()
             Err.Close()
