@@ -354,10 +354,10 @@ Implements HttpClientChannelConfig
 
     Private Property TypeFilterLevel() As System.Runtime.Serialization.Formatters.TypeFilterLevel Implements HttpServerChannelConfig.TypeFilterLevel, TcpServerChannelConfig.TypeFilterLevel, HttpClientChannelConfig.TypeFilterLevel, TcpClientChannelConfig.TypeFilterLevel
         Get
-            Return CType(Int(mstrChannelName, "TypeFilterLevel", 3), System.Runtime.Serialization.Formatters.TypeFilterLevel)
+            Return CType(Int(mstrChannelName, "TypeFilterLevel", CInt(System.Runtime.Serialization.Formatters.TypeFilterLevel.Low)), System.Runtime.Serialization.Formatters.TypeFilterLevel)
         End Get
         Set(ByVal value As System.Runtime.Serialization.Formatters.TypeFilterLevel)
-            Int(mstrChannelName, "TypeFilterLevel", 3) = CInt(value)
+            Int(mstrChannelName, "TypeFilterLevel", CInt(System.Runtime.Serialization.Formatters.TypeFilterLevel.Low)) = CInt(value)
         End Set
     End Property
 
