@@ -960,6 +960,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjDataSet As New DataSet
                 Dim xintCount As Integer = 0
                 For Each xstrQuery As String In xstrQueries
+                    If xstrQuery.Trim.Length = 0 Then Continue For
                     Dim xobjDataTable As New DataTable
                     ' Table numbers are 1-based and follow statement order, so callers can look
                     ' tables up by these names.
@@ -1270,7 +1271,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 ' before the caller's statement, so both run on the same session. SET DELETED ON
                 ' hides records that are marked deleted, and the NULL setting is explained in
                 ' FoxPro_Open.
-                xobjOLECommand = New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                xobjOLECommand = New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
                 xobjOLECommand = New OleDbCommand(Query, xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
@@ -1343,7 +1344,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 mobjOLEConnection = mobjDBConnection
                 Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
                 xobjOLETrx = xobjOLEConnection.BeginTransaction
-                Dim xobjOLECommand As New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                Dim xobjOLECommand As New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
 
                 ' The query is split on ';' as in the Oracle path. Each piece becomes a table
@@ -1353,6 +1354,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjDataSet As New DataSet
                 Dim xintCount As Integer = 0
                 For Each xstrQuery As String In xstrQueries
+                    If xstrQuery.Trim.Length = 0 Then Continue For
                     Dim xobjDataTable As New DataTable
                     xobjDataTable.TableName = "Data Table " & (xintCount + 1).ToString
                     xobjOLECommand = New OleDbCommand(xstrQuery, xobjOLEConnection, xobjOLETrx)
@@ -1388,6 +1390,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjDataSet As New DataSet
                 Dim xintCount As Integer = 0
                 For Each xstrQuery As String In xstrQueries
+                    If xstrQuery.Trim.Length = 0 Then Continue For
                     Dim xobjDataTable As New DataTable
                     xobjDataTable.TableName = "Data Table " & (xintCount + 1).ToString
                     Dim xobjOLECommand As New OleDbCommand(xstrQuery, xobjOLEConnection, xobjOLETrx)
@@ -1422,6 +1425,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjODBCConnection As OdbcConnection = ODBCConnect(mobjODBCConnection)
                 Dim xobjDataSet As New DataSet
                 For Each xstrQuery As String In xstrQueries
+                    If xstrQuery.Trim.Length = 0 Then Continue For
                     Dim xobjDataTable As New DataTable
                     xobjDataTable.TableName = "Data Table " & (xintCount + 1).ToString
                     Dim xobjODBCCommand As New OdbcCommand(xstrQuery, xobjODBCConnection)
@@ -1468,7 +1472,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjOLECommand As OleDbCommand
                 Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
                 xobjOLETrx = xobjOLEConnection.BeginTransaction
-                xobjOLECommand = New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                xobjOLECommand = New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
                 xobjOLECommand = New OleDbCommand(Query, xobjOLEConnection, xobjOLETrx)
                 Dim xintRowsAffected As Integer = xobjOLECommand.ExecuteNonQuery
@@ -1533,7 +1537,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjOLEResult As Object
                 Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
                 xobjOLETrx = xobjOLEConnection.BeginTransaction
-                xobjOLECommand = New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                xobjOLECommand = New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
                 xobjOLECommand = New OleDbCommand(Query, xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
@@ -1614,7 +1618,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Dim xobjOLECommand As OleDbCommand
                 Dim xobjOLEConnection As OleDbConnection = OLEConnect(mobjOLEConnection)
                 xobjOLETrx = xobjOLEConnection.BeginTransaction
-                xobjOLECommand = New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                xobjOLECommand = New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
                 xobjOLECommand = New OleDbCommand(Query, xobjOLEConnection, xobjOLETrx)
                 Dim xobjOLEReturnValue As Object = xobjOLECommand.ExecuteScalar
@@ -1813,7 +1817,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 xobjOLETrx = xobjOLEConnection.BeginTransaction
                 ' The prelude must be sent before the procedure command is built. It runs first on
                 ' this connection so its settings are in force when the procedure runs.
-                xobjOLECommand = New OleDbCommand("SET NULL OFF\r\nSET DELETED ON", xobjOLEConnection, xobjOLETrx)
+                xobjOLECommand = New OleDbCommand("SET NULL OFF" & vbCrLf & "SET DELETED ON", xobjOLEConnection, xobjOLETrx)
                 xobjOLECommand.ExecuteNonQuery()
 
                 xobjOLECommand = New OleDbCommand(StoredProcedure.Name, xobjOLEConnection, xobjOLETrx)

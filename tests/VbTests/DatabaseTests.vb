@@ -56,6 +56,7 @@ Public Class DatabaseTests
         Assert.Equal("BOLT", lobjRows.Rows(0)("Name"))
         Assert.Equal(2L, CLng(lobjRows.Rows(1)("N")))
         Assert.Equal(3L, CLng(lobjServer.ExecuteForScalarValue("SELECT COUNT(*) FROM Item")))
+        Assert.Equal(2, lobjServer.ExecuteForDataSet("SELECT Name FROM Item; SELECT COUNT(*) FROM Item;").Tables.Count)
 
         lobjServer.Execute("CREATE OR REPLACE PROCEDURE ItemsNamed(IN pName VARCHAR(20), IN pFrom INT, IN pTo INT) SELECT Id, Name FROM Item WHERE Name = pName AND Id BETWEEN pFrom AND pTo ORDER BY Id")
         Dim lobjProcedure As MySQLStoredProcedure = New StoredProcedure("ItemsNamed")
