@@ -134,9 +134,9 @@ Namespace ValreRa.NetzFrame.Desk
 
                 For Each RefField In RF
                     FieldName = "Field Name: " + RefField.Name
-                    ' FieldInfo.ToString gives the declared type and name, such as "System.String
-                    ' _name", not the field's value.
-                    FieldValue = " " + RefField.ToString()
+                    ' The field's current value on the object; a Nothing value gives an empty
+                    ' string.
+                    FieldValue = " " + Convert.ToString(RefField.GetValue(BustedObjectToReflect))
                     sb.Append(FieldName + FieldValue + ChrW(13) + ChrW(10))
                 Next
 
