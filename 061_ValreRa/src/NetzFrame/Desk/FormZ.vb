@@ -344,7 +344,7 @@ Namespace ValreRa.NetzFrame.Desk
         Protected ReadOnly Property UserName(Optional ByVal WithDomain As Boolean = False) As String
             Get
                 Try
-                    Return Environment.UserName(False)
+                    Return Environment.UserName(WithDomain)
                 Catch Ex As Exception
                     RaiseException(Ex)
                 End Try
@@ -382,7 +382,7 @@ Namespace ValreRa.NetzFrame.Desk
             Try
                 RaiseEvent Exception(Ex)
             Catch Ex2 As Exception
-                RaiseException(Ex2)
+                mstrLastErrorMessage = Ex2.Message
             End Try
         End Sub
         Protected Overridable Sub RaiseException(ByVal Ex As Exception, ByVal LaunchErrorReport As Boolean)
@@ -525,16 +525,24 @@ Namespace ValreRa.NetzFrame.Desk
         End Sub
         Private Sub mobjHelpMedia_Exception(ByVal Ex As Exception) Handles mobjHelpMedia.Exception
             Try
-                ' Help media exceptions are handed to the message catcher rather than raised
-                ' directly. They come back out through the catcher's Exception and
-                ' ExceptionMessage handlers below.
-                mobjMessageCatcher.Listen(Ex)
+                ' When a message catcher exists, help media exceptions are handed to it rather
+                ' than raised directly; otherwise they are raised directly. Handed ones come back
+                ' out through the catcher's Exception and ExceptionMessage handlers below.
+                If mobjMessageCatcher Is Nothing Then
+                    RaiseException(Ex)
+                Else
+                    mobjMessageCatcher.Listen(Ex)
+                End If
             Catch Ex2 As Exception
                 RaiseException(Ex2)
             End Try
         End Sub
         Private Sub mobjHelpMedia_ExceptionMessage(ByVal ErrorMessage As String, ByVal ExceptionType As ExceptionType) Handles mobjHelpMedia.ExceptionMessage
-            mobjMessageCatcher.Listen(ErrorMessage, ExceptionType)
+            If mobjMessageCatcher Is Nothing Then
+                RaiseException(ErrorMessage, ExceptionType)
+            Else
+                mobjMessageCatcher.Listen(ErrorMessage, ExceptionType)
+            End If
         End Sub
         Private Sub mobjHelpMedia_Message(ByVal What As String) Handles mobjHelpMedia.Message
             RaiseMessage(What)
