@@ -125,9 +125,8 @@ Namespace ValreRa.NetzFrame.Desk
 
     Public Sub SaveAsDoc(ByVal SaveAsPathFileName As String)
         Try
-            ' Any existing file at the target path is removed before the document is pointed there
-            ' and written.
-            If IO.File.Exists(SaveAsPathFileName) Then IO.File.Delete(SaveAsPathFileName)
+            ' WriteToDisk writes over any file at the target path, so the old file is not deleted
+            ' first and stays if the file cannot be opened for writing.
             Me.Doc.FileOrPathFileName = SaveAsPathFileName
             Me.Doc.WriteToDisk()
         Catch Ex As Exception
@@ -153,7 +152,7 @@ Namespace ValreRa.NetzFrame.Desk
 
     Private Sub OCADocStateMDIChild_Cancel() Handles Me.Cancel
         ' Clears Changed so the Close that follows Cancel passes the Closing check without asking.
-        Me.Doc.Changed = False
+        If Me.Doc Is Nothing = False Then Me.Doc.Changed = False
     End Sub
 
     Private Sub OCADocStateMDIChild_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
