@@ -112,6 +112,7 @@ Namespace ValreRa.NetzFrame.Desk
                     ' not a StateUserControlZ fails the cast, and the walk at this level stops.
                     If aControl.Tag.ToString = "State" Then
                         CType(aControl, Desk.Controls0.StateUserControlZ).MultiState = Value
+                        RemoveHandler CType(aControl, Desk.Controls0.StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         AddHandler CType(aControl, Desk.Controls0.StateUserControlZ).UpdateState, AddressOf StateUserControlZ_UpdateState
                         CType(aControl, Desk.Controls0.StateUserControlZ).RaiseSetStateEvent()
                     End If
@@ -147,7 +148,7 @@ Namespace ValreRa.NetzFrame.Desk
     End Sub
     Private Sub OCAStateMDIChild_Cancel() Handles MyBase.Cancel
         ' Only the Client state is reset. Other states keep their flags.
-        Me.State.Changed = False
+        If Me.State IsNot Nothing Then Me.State.Changed = False
     End Sub
     Private Sub OCAStateMDIChild_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         '   first, we retrieve the state, 
