@@ -99,6 +99,7 @@ Module Main
             lfrmError.Text = "WebzDesk Error"
             lfrmError.Display(Message, ExceptionType)
             lfrmError.ShowDialog()
+            lfrmError.Dispose()
         Catch Ex As Exception
             ' This calls the single-argument overload, so a failing dialog does not re-enter this
             ' method.

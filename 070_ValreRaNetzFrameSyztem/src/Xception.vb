@@ -99,6 +99,7 @@ Namespace ValreRa.NetzFrame.Syztem
             Try
                 Dim objForm As New ErrorReportForm(ErrorMessage(Ex))
                 objForm.ShowDialog()
+                objForm.Dispose()
             Catch Ex2 As System.Exception
                 EventLog.WriteEntry("ValreRa.NetzFrame.Syztem.Xception", Ex2.Message, EventLogEntryType.Error)
             End Try

@@ -135,7 +135,7 @@ Public Class MDIParent
     Protected Overloads Sub RaiseException(ByVal ErrorPageURL As String) Handles MyBase.ExceptionURL
         Try
             If ErrorPageURL <> mstrLastErrorMessage Then
-                Dim blnDisplayDialog As Boolean = IIf(InStr(ErrorPageURL, "http://") > 0, False, True)
+                Dim blnDisplayDialog As Boolean = IIf(InStr(1, ErrorPageURL, "http://", CompareMethod.Text) > 0 OrElse InStr(1, ErrorPageURL, "https://", CompareMethod.Text) > 0, False, True)
                 Dim l_f_ErrorForm As New ErrorForm(CallerAssemblyLocation)
                 l_f_ErrorForm.Display(ErrorPageURL, blnDisplayDialog)
                 l_f_ErrorForm.TopMost = True
@@ -171,13 +171,22 @@ Public Class MDIParent
     'Method: RaiseException (Overrides)
     'Note: Forms use this to relay to the Console 
     '=====================================================================
+    Private mblnHandlerFailing As Boolean
+
     Protected Overloads Overrides Sub RaiseException(ByVal Ex As Exception) Handles MyBase.Exception
         Try
             Xception.Handler(Ex, DeveloperInfo)
         Catch ex1 As Exception
             ' If the handler itself fails, the failure is shown through the reflection overload,
             ' with this form as the object.
-            RaiseException(ex1, Me)
+            If Not mblnHandlerFailing Then
+                mblnHandlerFailing = True
+                Try
+                    RaiseException(ex1, Me)
+                Finally
+                    mblnHandlerFailing = False
+                End Try
+            End If
         End Try
     End Sub
 

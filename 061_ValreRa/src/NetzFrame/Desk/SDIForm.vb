@@ -154,6 +154,7 @@ Namespace ValreRa.NetzFrame.Desk
                     ' until it is closed.
                     objErrorForm.TopMost = True
                     objErrorForm.ShowDialog()
+                    objErrorForm.Dispose()
                     mstrLastErrorMessage = ErrorMessage
                 End If
 
@@ -173,6 +174,7 @@ Namespace ValreRa.NetzFrame.Desk
                         objErrorForm.DeviceName = DeviceName
                         objErrorForm.TopMost = True
                         objErrorForm.ShowDialog()
+                        objErrorForm.Dispose()
                         mstrLastErrorMessage = ErrorMessages(0).Trim
                     End If
                 End If
@@ -184,13 +186,14 @@ Namespace ValreRa.NetzFrame.Desk
             Try
                 If ErrorPageURL <> mstrLastErrorMessage Then
                     'lazy Development (gonna make my life easier on calls to server)
-                    Dim blnPageLocation As Boolean = CType(IIf(InStr(ErrorPageURL, "http://") > 0, False, True), Boolean)
+                    Dim blnPageLocation As Boolean = CType(IIf(InStr(1, ErrorPageURL, "http://", CompareMethod.Text) > 0 OrElse InStr(1, ErrorPageURL, "https://", CompareMethod.Text) > 0, False, True), Boolean)
 
                     Dim objErrorForm As New ErrorForm(CallerAssemblyLocation)
                     objErrorForm.Display(ErrorPageURL, blnPageLocation)
                     objErrorForm.DeviceName = DeviceName
                     objErrorForm.TopMost = True
                     objErrorForm.ShowDialog()
+                    objErrorForm.Dispose()
                     mstrLastErrorMessage = ErrorPageURL
                 End If
             Catch ex As Exception
@@ -207,6 +210,7 @@ Namespace ValreRa.NetzFrame.Desk
                     objErrorForm.DeviceName = DeviceName
                     objErrorForm.TopMost = True
                     objErrorForm.ShowDialog()
+                    objErrorForm.Dispose()
                     mstrLastErrorMessage = Ex.Message
                 End If
 
@@ -216,13 +220,22 @@ Namespace ValreRa.NetzFrame.Desk
         End Sub
 
 
+        Private mblnHandlerFailing As Boolean
+
         Protected Overrides Sub RaiseException(ByVal Ex As System.Exception) Handles MyBase.Exception
             Try
                 Syztem.Xception.Handler(Ex, DeveloperInfo)
             Catch ex1 As Exception
                 ' If the handler itself fails, the reflection dialog still shows the failure, with
                 ' this form as the object.
-                RaiseException(ex1, Me)
+                If Not mblnHandlerFailing Then
+                    mblnHandlerFailing = True
+                    Try
+                        RaiseException(ex1, Me)
+                    Finally
+                        mblnHandlerFailing = False
+                    End Try
+                End If
             End Try
         End Sub
 
