@@ -41,9 +41,9 @@ Partial Public NotInheritable Class EmailMessage
   ''' </summary>
   Private ReadOnly mSprocTable As New SprocTable()
   ''' <summary>
-  ''' Shared by all messages; GetSproc fills it once from the server.
+  ''' Shared by all messages; GetSproc fills one parameter set per procedure name from the server.
   ''' </summary>
-  Private Shared mSprocParams As ISqlServerParams
+  Private Shared ReadOnly mSprocParams As New ConcurrentDictionary(Of String, ISqlServerParams)()
   Private mstrReceived As String = String.Empty
   Private mstrSize As String = String.Empty
   Private mintUid As Long = 0
@@ -93,12 +93,6 @@ Partial Public NotInheritable Class EmailMessage
 
   Public Sub New(logonn As Logon)
     mobjLogon = logonn
-  End Sub
-
-  Shared Sub New()
-    ' Starting empty makes the first GetSproc call in the process load parameters from the
-    ' server.
-    mSprocParams = New SprocParams
   End Sub
 
   Public Sub New(addressFrom As String, subject As String, received As String, size As String, ByVal uid As Long)
@@ -153,7 +147,7 @@ Partial Public NotInheritable Class EmailMessage
   ''' Nothing. Clear does not dispose the removed attachments.
   ''' </summary>
   Public Sub ClearAttachments()
-    mobjAttachments.Clear()
+    If mobjAttachments IsNot Nothing Then mobjAttachments.Clear()
   End Sub
 
   <Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Usage", "CA2227:CollectionPropertiesShouldBeReadOnly")>
@@ -177,7 +171,7 @@ Partial Public NotInheritable Class EmailMessage
   ''' field is Nothing.
   ''' </summary>
   Public Sub ClearDeliveryNotificationOptions()
-    menuDeliveryNotificationOptions.Clear()
+    If menuDeliveryNotificationOptions IsNot Nothing Then menuDeliveryNotificationOptions.Clear()
   End Sub
 
   ''' <summary>
@@ -185,7 +179,7 @@ Partial Public NotInheritable Class EmailMessage
   ''' Nothing. Reading Security creates an empty one if none exists.
   ''' </summary>
   Private Function HasNeededValues() As Boolean Implements INeededValues.HasNeededValues
-    If mstrAddressTo = String.Empty OrElse mstrAddressFrom = String.Empty OrElse Not DirectCast(mobjLogon, INeededValues).HasNeededValues() OrElse Not DirectCast(mobjLogon.Security, INeededValues).HasNeededValues() Then
+    If mstrAddressTo = String.Empty OrElse mstrAddressFrom = String.Empty OrElse mobjLogon Is Nothing OrElse Not DirectCast(mobjLogon, INeededValues).HasNeededValues() OrElse Not DirectCast(mobjLogon.Security, INeededValues).HasNeededValues() Then
       Return False
     End If
     Return True
@@ -475,14 +469,14 @@ Partial Public NotInheritable Class EmailMessage
       ' In Visual Basic a string equals Nothing when it is empty, so this returns False for an
       ' empty or null body when the flag is not set.
       If Not mbooIsBodyHtml AndAlso mstrBody = Nothing AndAlso mstrBody = "" Then Return False
-      ' The result rests on the body holding the exact lowercase "<html>", because the check is
-      ' case-sensitive. A flag set to True through the setter is returned only when that tag is
-      ' present, and finding the tag also sets the flag.
-      If mstrBody.Contains("<html>") Then
+      ' Without the flag, the result rests on the body holding the exact lowercase "<html>",
+      ' because the check is case-sensitive. A flag set to True through the setter is returned
+      ' as is, and finding the tag also sets the flag.
+      If mstrBody IsNot Nothing AndAlso mstrBody.Contains("<html>") Then
         mbooIsBodyHtml = True
         Return True
       End If
-      Return False
+      Return mbooIsBodyHtml
     End Get
     Set(value As Boolean)
       mbooIsBodyHtml = value
@@ -543,15 +537,15 @@ Partial Public NotInheritable Class EmailMessage
     Dim lamexistz As Boolean = Not mSprocTable.TryGetValue(sprocName, lamobjSproc)
     If lamexistz Then
       lamobjSproc = New StoredProcedure(sprocName)
-      ' The shared parameter set is empty only until the first procedure is built anywhere in
-      ' the process. That procedure asks the server for its parameters, and they become the
-      ' shared set. Every later new procedure, whatever its name, takes its parameters from that
-      ' shared set through C.Lone without asking the server.
-      If mSprocParams.Count < 1 Then
+      ' The first procedure built with a given name anywhere in the process asks the server for
+      ' its parameters, and they are kept per name. Every later new procedure with that name
+      ' takes its parameters from that set through C.Lone without asking the server.
+      Dim lamobjParams As ISqlServerParams = Nothing
+      If Not mSprocParams.TryGetValue(sprocName, lamobjParams) Then
         sqLserver.AddStoredProcedureParams(lamobjSproc)
-        mSprocParams = lamobjSproc.Parameters
+        mSprocParams.TryAdd(sprocName, lamobjSproc.Parameters)
       Else
-        lamobjSproc.Parameters = C.Lone(Of ISqlServerParams)(mSprocParams)
+        lamobjSproc.Parameters = C.Lone(Of ISqlServerParams)(lamobjParams)
       End If
       mSprocTable.TryAdd(lamobjSproc.Name, lamobjSproc)
     End If
@@ -641,9 +635,11 @@ Partial Public NotInheritable Class EmailMessage
     Public Function ReadFromFile() As Boolean
       ' The stream stays open until Dispose. This constructor shares the file for reading only,
       ' so writing to the same path fails until then. A missing file throws, and an empty file
-      ' returns False but its stream is still kept. Any previous stream is replaced without
-      ' being disposed.
+      ' returns False but its stream is still kept. Any previous stream is disposed once the
+      ' new one is open.
+      Dim lamobjPrevious As IO.Stream = mobjContents
       mobjContents = New IO.FileStream(mstrPathFileName, IO.FileMode.Open, IO.FileAccess.Read)
+      If lamobjPrevious IsNot Nothing Then lamobjPrevious.Dispose()
       If mobjContents.Length > 0 Then Return True
       Return False
     End Function
@@ -902,7 +898,7 @@ Partial Public NotInheritable Class EmailMessage
 
     Private Function HasNeededValues() As Boolean Implements INeededValues.HasNeededValues
       ' An Integer equals Nothing when it is 0, so port 0 counts as missing.
-      If mstrServer = String.Empty OrElse mintServerPort = Nothing OrElse Not mobjSecurity.HasNeededValues Then Return False
+      If mstrServer = String.Empty OrElse mintServerPort = Nothing OrElse mobjSecurity Is Nothing OrElse Not mobjSecurity.HasNeededValues Then Return False
       Return True
     End Function
 
