@@ -12,7 +12,6 @@ Public Module AlgorithmForText
 
 
 #Region " Class Member Declarations "
-    Private mKey() As Byte = {}
     Private ReadOnly mIv() As Byte = {&H12, &H34, &H56, _
     &H78, &H90, &HAB, _
     &HCD, &HEF}
@@ -48,7 +47,7 @@ Public Module AlgorithmForText
             End If
 
 
-            mKey = System.Text.UTF8Encoding.UTF8.GetBytes(Strings.Left(privateKey, 8))
+            Dim key() As Byte = System.Text.UTF8Encoding.UTF8.GetBytes(Strings.Left(privateKey, 8))
 
             'Create new instance of DES algorithm
             des = New DESCryptoServiceProvider
@@ -57,7 +56,7 @@ Public Module AlgorithmForText
             'Create memory stream instance to store decrypted data
             ms = New MemoryStream
             'Create crypto stream for writing to the memory stream
-            cs = New CryptoStream(ms, des.CreateDecryptor(mKey, mIv), CryptoStreamMode.Write)
+            cs = New CryptoStream(ms, des.CreateDecryptor(key, mIv), CryptoStreamMode.Write)
 
             'Write data to memory stream
             cs.Write(inputBytes, 0, inputBytes.Length)
@@ -112,7 +111,7 @@ Public Module AlgorithmForText
             End If
 
 
-            mKey = System.Text.UTF8Encoding.UTF8.GetBytes(Strings.Left(privateKey, 8))
+            Dim key() As Byte = System.Text.UTF8Encoding.UTF8.GetBytes(Strings.Left(privateKey, 8))
 
             'Create new instance of DES algorithm
             des = New DESCryptoServiceProvider
@@ -121,7 +120,7 @@ Public Module AlgorithmForText
             'Create memory stream instance to store encrypted data
             ms = New MemoryStream()
             'Create crypto stream for writing to the memory stream
-            cs = New CryptoStream(ms, des.CreateEncryptor(mKey, mIv), CryptoStreamMode.Write)
+            cs = New CryptoStream(ms, des.CreateEncryptor(key, mIv), CryptoStreamMode.Write)
 
             'Write data to memory stream
             cs.Write(inputBytes, 0, inputBytes.Length)
