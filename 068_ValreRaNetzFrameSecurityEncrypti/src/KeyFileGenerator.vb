@@ -41,7 +41,7 @@ Public Module KeyFileGenerator
                                 sc.Add(ks.MinSize.ToString)
                             Else
                                 sc.Add(ks.MinSize.ToString)
-                                sc.Add(ks.MinSize.ToString)
+                                sc.Add(ks.MaxSize.ToString)
                             End If
                         Else
                             Dim value As Integer
