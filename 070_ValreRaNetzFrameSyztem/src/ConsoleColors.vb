@@ -12,8 +12,8 @@ Namespace ValreRa.NetzFrame.Syztem
     ''' </summary>
     Private Const STD_OUTPUT_HANDLE As Integer = -11
 
-    Private Declare Function SetConsoleTextAttribute Lib "kernel32" (ByVal hConsoleOutput As Integer, ByVal wScreenColors As Integer) As Long
-    Private Declare Function GetStdHandle Lib "kernel32" (ByVal nStdHandle As Long) As Integer
+    Private Declare Function SetConsoleTextAttribute Lib "kernel32" (ByVal hConsoleOutput As IntPtr, ByVal wScreenColors As Integer) As Integer
+    Private Declare Function GetStdHandle Lib "kernel32" (ByVal nStdHandle As Integer) As IntPtr
 
     ''' <summary>
     ''' Win32 attribute bits are 1 blue, 2 green, 4 red and 8 intensity, e.g. Yellow 14 = 8 + 4 + 2.
@@ -39,7 +39,7 @@ Namespace ValreRa.NetzFrame.Syztem
 
     Public Shared Sub Sett(ByVal ForeColor As Color, ByVal BackColor As Color)
       Try
-        Dim hConsoleHandle As Integer = GetStdHandle(STD_OUTPUT_HANDLE)
+        Dim hConsoleHandle As IntPtr = GetStdHandle(STD_OUTPUT_HANDLE)
         ' Shifts the background colour into the high four bits, e.g. Sett(White, Blue) sends 15 Or
         ' 144 = 159. Black is sent as 256 instead of 0.
         BackColor = IIf(BackColor = Color.Black, 256, BackColor * 16)
@@ -51,7 +51,7 @@ Namespace ValreRa.NetzFrame.Syztem
 
     Public Shared Sub Sett(ByVal ForeColor As Color)
       Try
-        Dim hConsoleHandle As Integer = GetStdHandle(STD_OUTPUT_HANDLE)
+        Dim hConsoleHandle As IntPtr = GetStdHandle(STD_OUTPUT_HANDLE)
         ' No background bits are set, so the background becomes black.
         SetConsoleTextAttribute(hConsoleHandle, ForeColor)
       Catch Ex As Exception
