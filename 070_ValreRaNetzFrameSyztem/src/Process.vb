@@ -182,22 +182,24 @@ Namespace ValreRa.NetzFrame.Syztem
         End Property
 
         ''' <summary>
-        ''' Error output is read to its end before standard output. Non-empty error text is reported
-        ''' as ExceptionType.System, yet the output is still returned. If the process is still
-        ''' running, Kill releases the streams and the process object.
+        ''' Error output is read to its end alongside standard output. Non-empty error text is reported
+        ''' as ExceptionType.System, yet the output is still returned. Once the process has ended,
+        ''' Kill releases the streams and the process object.
         ''' </summary>
         Private Function Results() As String
             Try
                 'ERROR...
-                Dim strError As String = mstrmError.ReadToEnd()
+                Dim tskError As System.Threading.Tasks.Task(Of String) = mstrmError.ReadToEndAsync()
+                'RESULTS...
+                Dim strResults As String = mstrmOut.ReadToEnd()
+                Dim strError As String = tskError.Result
                 If strError <> "" Then
                     'PARSE...
                     RaiseException(strError, ExceptionType.System)
                 End If
-                'RESULTS...
-                Dim strResults As String = mstrmOut.ReadToEnd()
-                'IF HASNT_EXITED...
-                If Not mobjProcess.HasExited Then Kill()
+                'RELEASE...
+                mobjProcess.WaitForExit()
+                Kill()
                 Return strResults
             Catch Ex As System.Exception
                 RaiseException(Ex)
@@ -261,11 +263,13 @@ Namespace ValreRa.NetzFrame.Syztem
             Try
                 If Not mobjProcess Is Nothing Then
                     With mobjProcess
+                        If Not .HasExited Then .Kill()
                         mstrmError.Close()
                         mstrmIn.Close()
                         mstrmOut.Close()
                         .Close()
                     End With
+                    mobjProcess = Nothing
                 End If
             Catch Ex As System.Exception
                 RaiseException(Ex)
