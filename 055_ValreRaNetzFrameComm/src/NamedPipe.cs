@@ -150,7 +150,8 @@ namespace ValreRa.NetzFrame.Comm
 
           public static void Close()
             {
-              if (mps.IsConnected) mps.Disconnect();
+              // Waits for a line still being written, whose flush would fail on a disconnected pipe.
+              lock (msw) if (mps.IsConnected) mps.Disconnect();
               mRun = false;
               mps.Dispose();
             }
