@@ -241,6 +241,8 @@ End Enum
     Public Overloads Sub Add(ByVal WWDKey As String)
         Try
             If WWDKey <> "" Then
+                ' Looking the key up past the active list reads its settings file and keeps the
+                ' config in this collection.
                 Dim eDBConnectConfigReturn As DBConnectConfigReturn = Me.DBConnectConfig(WWDKey, True)
             End If
         Catch excError As Exception
