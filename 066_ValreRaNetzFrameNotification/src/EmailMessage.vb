@@ -534,8 +534,8 @@ Partial Public NotInheritable Class EmailMessage
     Dim lamobjSproc As ISqlServerStoredProcedure = Nothing
     ' True when the name is not yet in this message's table, so a new procedure object is built
     ' only on the first call for each name on each instance.
-    Dim lamexistz As Boolean = Not mSprocTable.TryGetValue(sprocName, lamobjSproc)
-    If lamexistz Then
+    Dim lammissing As Boolean = Not mSprocTable.TryGetValue(sprocName, lamobjSproc)
+    If lammissing Then
       lamobjSproc = New StoredProcedure(sprocName)
       ' The first procedure built with a given name anywhere in the process asks the server for
       ' its parameters, and they are kept per name. Every later new procedure with that name
