@@ -142,12 +142,9 @@ Imports System.Drawing
                             If body.EndsWith(vbCrLf) Then body = body.Substring(0, body.Length - 2)
                             If Not body.EndsWith(".") Then
                                 Lines(xin) = body & "." & Lines(xin).Substring(body.Length)
+                                body &= "."
                             End If
-                            If Lines(xin).EndsWith(vbCrLf) Then
-                                MyBase.AppendText(Lines(xin))
-                            Else
-                                MyBase.AppendText(Lines(xin) & vbCrLf)
-                            End If
+                            MyBase.AppendText(body & vbCrLf)
                         End If
                     Next xin
                 End If
