@@ -616,10 +616,11 @@ Public Class Proxy
               Throw New Exception("ReturnType case error.")
           End Select
         Else
-          Throw New Exception("DataDeskSprocOrQueryPathFileName error.")
+          Me.RaiseException("Not connected to AlbeMex.", ExceptionType.Warning)
+          Exit Sub
         End If
       Else
-        Me.RaiseException("Not connected to AlbeMex.", ExceptionType.Warning)
+        Throw New Exception("DataDeskSprocOrQueryPathFileName error.")
       End If
 
       Me.RaiseMessage("OK")

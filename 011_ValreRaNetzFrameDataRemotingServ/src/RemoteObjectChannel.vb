@@ -84,6 +84,9 @@ Imports ValreRa.NetzFrame.Data.Remoting.Channel
 
         Try
 
+            ' A channel that Configure could not make listens nowhere.
+            If mobjHttpChannel Is Nothing Then Throw New Exception("HTTP Channel could not be created.")
+
             ' The type stays registered when the channel closes, and Mono refuses its URI a second
             ' time (the .NET Framework replaces it): a channel opened again serves it as it was.
             If Not Array.Exists(RemotingConfiguration.GetRegisteredWellKnownServiceTypes(), Function(e) e.ObjectUri = MarshalByRefObjectType.ToString & ".soap") Then
@@ -100,6 +103,7 @@ Imports ValreRa.NetzFrame.Data.Remoting.Channel
 
         Catch ex As Exception
 
+            Open.Message = ex.Message
             RaiseException(ex)
 
         End Try
@@ -186,6 +190,8 @@ End Class
 
         Try
 
+            If mobjServerChannel Is Nothing Then Throw New Exception("TCP Channel could not be created.")
+
             Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(MarshalByRefObjectType, MarshalByRefObjectType.ToString & ".soap", Runtime.Remoting.WellKnownObjectMode.Singleton)
 
             Dim lstrMessage As String = "TCP Channel has been created for : " + MarshalByRefObjectType.ToString() + " on port : " + mintTCPChannelPort.ToString()
@@ -198,6 +204,7 @@ End Class
 
         Catch ex As Exception
 
+            Open.Message = ex.Message
             RaiseException(ex)
 
         End Try

@@ -50,8 +50,6 @@ Public NotInheritable Class Host
 
     Private Shared sbooHTTPChannelIsOpen As Boolean
 
-    Private Shared sobjDBCFR As DBConnectConfigReturn
-
     Private mobjExceptions As System.Collections.Specialized.StringCollection
 
     Private mstruCreditCardInfo As CreditCardInfo
@@ -246,19 +244,20 @@ Public NotInheritable Class Host
 
             Try
 
-                sobjDBCFR = sobjWWDConnections.DBConnectConfig(WWDKey, True)
+                ' Each call keeps its own result, so concurrent callers never receive another key's config.
+                Dim objDBCFR As DBConnectConfigReturn = sobjWWDConnections.DBConnectConfig(WWDKey, True)
 
-                If Not sobjDBCFR.DBConnectConfig Is Nothing Then
+                If Not objDBCFR.DBConnectConfig Is Nothing Then
 
                     Debug.Write("Host DBConnectConfig password before DeCryptPasswordInMemory." & vbCrLf)
 
-                    If sobjDBCFR.WWDKeyError = ErrorType.None Then sobjDBCFR.DBConnectConfig.DeCryptPasswordInMemory()
+                    If objDBCFR.WWDKeyError = ErrorType.None Then objDBCFR.DBConnectConfig.DeCryptPasswordInMemory()
 
                     Debug.Write("Host DBConnectConfig password after DeCryptPasswordInMemory." & vbCrLf)
 
                 End If
 
-                Return sobjDBCFR
+                Return objDBCFR
 
             Catch ex As Exception
 
@@ -351,13 +350,14 @@ Public NotInheritable Class Host
 
             Debug.Write("Update_WWDConnections - From Remote : " & FromRemote.ToString & vbCrLf)
 
-            sobjWWDConnections = WWDConnections
-
-            If Not sobjWWDConnections Is Nothing Then
-
-                If FromRemote Then sobjWWDConnections.EnCryptPasswordsInMemory()
+            If Not WWDConnections Is Nothing Then
 
                 If WWDConnections.DataMode = DataMode.Local Then
+
+                    ' Read-only connections are neither taken nor encrypted.
+                    sobjWWDConnections = WWDConnections
+
+                    If FromRemote Then sobjWWDConnections.EnCryptPasswordsInMemory()
 
                     If FromRemote Then sobjWWDConnections.WriteToDisk()
 
@@ -474,7 +474,8 @@ Public NotInheritable Class Host
 
         Try
 
-            If sobjHTTPChannel Is Nothing Then
+            ' A channel made by an attempt that failed to open is made again.
+            If sobjHTTPChannel Is Nothing OrElse Not sbooHTTPChannelIsOpen Then
 
                 Try
 

@@ -165,6 +165,15 @@ End Class
         Using lobjService As New AlbeMexService
             Assert.True(AlbeMexService.Listening(888), lobjService.EventLog)
             Assert.True(lobjService.Admin().CanConnect)
+            ' A channel port that another program holds fails to open, and so does the next try,
+            ' until the port is free.
+            Dim lobjTaken As New Sockets.TcpListener(IPAddress.Any, AlbeMexService.HTTPPort)
+            lobjTaken.Start()
+            Assert.False(lobjService.Admin().OpenHTTPChannel(AlbeMexService.HTTPPort).Succeeded)
+            Assert.False(lobjService.Admin().OpenHTTPChannel(AlbeMexService.HTTPPort).Succeeded)
+            lobjTaken.Stop()
+            Assert.True(lobjService.Admin().OpenHTTPChannel(AlbeMexService.HTTPPort).Succeeded)
+            Assert.True(AlbeMexService.Listening(AlbeMexService.HTTPPort))
             Assert.True(lobjService.Stop())
             Assert.False(AlbeMexService.Listening(888))
             Assert.Contains("AlbeMex Server has stopped.", lobjService.EventLog)
@@ -198,6 +207,17 @@ End Class
             ' A call with a wrong key hands back no outputs, not those of the call before.
             Assert.Null(DirectCast(lobjClient, StoredProcedureProxy).ExecuteForDataTable(CType(lobjProcedure, StoredProcedure), "NoSuchKey"))
             Assert.Equal(1, lintOutputs)
+            ' A file of neither desk type is refused as such, and no OK follows.
+            DirectCast(lobjClient, DataDeskFileProxy).Execute(New String() {"notes.txt"})
+            Assert.Equal("DataDeskSprocOrQueryPathFileName error.", String.Join("|", lcolErrors))
+            ' Connections sent in key (read-only) mode are refused and not taken.
+            Dim lobjReadOnly As New ValreRa.AlbeMex.Connections.WWDConnections(lobjService.Location, New ValreRa.NetzFrame.Data.HardDrive.State(lobjService.Location)) With {.DataMode = ValreRa.AlbeMex.Connections.DataMode.WWDKey}
+            Dim lobjOff As ValreRa.NetzFrame.Data.HardDrive.DBConnectConfig = New ValreRa.NetzFrame.Data.HardDrive.DbConnectInitZFile(lobjService.Location & AlbeMexService.Key & ".wwd.ini")
+            lobjOff.Open(ValreRa.NetzFrame.Data.HardDrive.FileOpenMode.Read)
+            lobjOff.Enabled = False
+            lobjReadOnly.Add(AlbeMexService.Key, lobjOff, True)
+            Assert.False(lobjAdmin.Update_WWDConnections(lobjReadOnly).Succeeded)
+            Assert.Equal(42L, CLng(lobjQuery.ExecuteForScalarValue("SELECT 42", AlbeMexService.Key)))
         End Using
     End Sub
 
