@@ -140,12 +140,13 @@ Public Class Proxy
                 Return mstruDBCFR
             Catch objException As Exception
                 ' Only this exact message text is read as the server being offline, so a localized
-                ' or reworded socket message falls through to RaiseException. In both branches the
-                ' value returned is the field as the last successful call left it, with only its
-                ' key error changed.
+                ' or reworded socket message is also passed to RaiseException. In both branches the
+                ' value returned is the field as the last successful call left it, with its key
+                ' error set, so that config is not taken for this key's.
                 If objException.Message = "No connection could be made because the target machine actively refused it" Then
                     mstruDBCFR.WWDKeyError = Connections.ErrorType.WWDServerOffline
                 Else
+                    mstruDBCFR.WWDKeyError = Connections.ErrorType.WWDHostNotAvailable
                     RaiseException(objException)
                 End If
                 Return mstruDBCFR
@@ -245,12 +246,13 @@ Public Class Proxy
     Optional ByVal FromRemote As Boolean = True) As Com.BoolMessage Implements ADMInterface.WWD_Administration.Update_WWDConnections
         Try
             ' The server receives the passwords decrypted. The caller's copy is encrypted again
-            ' once the call returns.
+            ' once the call returns or fails.
             WWDConnectionsections.DeCryptPasswordsInMemory()
             Dim objResult As Com.BoolMessage = mobjRemoServer.Update_WWDConnections(WWDConnectionsections)
             WWDConnectionsections.EnCryptPasswordsInMemory()
             Return objResult
         Catch objException As Exception
+            If WWDConnectionsections IsNot Nothing Then WWDConnectionsections.EnCryptPasswordsInMemory()
             With Update_WWDConnections
                 .Succeeded = False
                 .Message = objException.Message
@@ -291,6 +293,7 @@ Public Class Proxy
                     "AlbeMex Key required.")
             End If
         Catch objException As Exception
+            If Not DBConnectConfig Is Nothing Then DBConnectConfig.EnCryptPasswordInMemory()
             With TestDBConnection
                 .Succeeded = False
                 .Messages.Add( _
