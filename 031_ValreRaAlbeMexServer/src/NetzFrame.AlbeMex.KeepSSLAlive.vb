@@ -27,6 +27,8 @@ Public Class KeepSSLAlive
   Public Function Open(ByVal HTTPSPort As Short, ByVal DomainHost As String) As BoolMessage
 
     Try
+      ' A second Open first closes the proxy of the one before.
+      Close()
       mobjSSLAdminClientProxy = New SSL.Admin.Client.Proxy
       mobjSSLAdminClientProxy.Configure(DomainHost, HTTPSPort)
       mobjSSLAdminClientProxy.Open()
@@ -35,7 +37,7 @@ Public Class KeepSSLAlive
 
       Dim Result As BoolMessage = mobjSSLAdminClientProxy.Enable(32766)
 
-      ' A failed first Enable stops the timer through Close, so no ticks follow.
+      ' A failed first Enable stops the timer and closes the proxy through Close, so no ticks follow.
       If Result.Succeeded = False Then
         Close()
       End If
@@ -50,6 +52,10 @@ Public Class KeepSSLAlive
       mobjTimer.Enabled = False
       mobjTimer.Close()
       mobjTimer = New Timers.Timer(60000)
+      If mobjSSLAdminClientProxy IsNot Nothing Then
+        mobjSSLAdminClientProxy.Close(ValreRa.NetzFrame.Data.Remoting.Client.ProxyType.HTTPChannel)
+        mobjSSLAdminClientProxy = Nothing
+      End If
     Catch Ex As Exception
 
       RaiseException(Ex)
