@@ -662,7 +662,8 @@ Public Class GuidZ
 
       For Counter = 0 To Length
 
-        If StringZ.IsAllNumbersAndLetters(Parts(Counter)) = False Then
+        ' Letters and digits alone are not enough: each group must read as hex digits.
+        If StringZ.IsAllNumbersAndLetters(Parts(Counter)) = False OrElse Not Long.TryParse(Parts(Counter), Globalization.NumberStyles.AllowHexSpecifier, Nothing, 0L) Then
           Return False
         End If
 

@@ -317,16 +317,15 @@ End Function
 Public Overridable Function Add(ByVal Ob As Object) As Boolean
     Try
 
-        Dim nurn As New Neuron
         ' The generated key is the current entry count as text. With three entries it is "3".
-        ' If that key already exists, Add throws.
+        ' If that key already exists, the next free number is taken.
         Dim kz As String = CStr(Me.KeyList.Length)
+        While Me.mhtStem.ContainsKey(kz)
+            kz = CStr(CInt(kz) + 1)
+        End While
 
-        nurn.Key = kz
-        nurn.Ob = Ob
-        Me.mhtStem.Add(kz, nurn)
-
-        Return True
+        ' Stored through the keyed Add, so a subclass stores its own kind of entry.
+        Return Me.Add(kz, Ob)
 
     Catch ex As Exception
         Me.RaiseException(ex)
@@ -335,17 +334,12 @@ End Function
 
 Public Overridable Function Add(ByVal Key As String, ByVal Ob As Object, ByVal OverWriteObIfKeyExists As Boolean) As Boolean
     Try
-        Dim nurn As New Neuron
-        nurn.Key = Key
-        nurn.Ob = Ob
-
         ' Overwriting removes and re-adds, so NeuronStomp is not raised. Without the flag, a
         ' duplicate key throws.
         If OverWriteObIfKeyExists AndAlso Me.KeyExists(Key) Then Me.Remove(Key)
 
-        Me.mhtStem.Add(Key, nurn)
-
-        Return True
+        ' Stored through the keyed Add, so a subclass stores its own kind of entry.
+        Return Me.Add(Key, Ob)
 
     Catch ex As Exception
         Me.RaiseException(ex)
@@ -427,7 +421,7 @@ Public Sub New(ByVal KeyListSort As Cortex.SortType)
 #Region "Properties"
 ''' <summary>
 ''' Storing NeuronSelect lets the shadowing Item cast succeed. Only this Add overload is
-''' overridden; the others store plain Neuron.
+''' overridden; the others store through it.
 ''' </summary>
 Public Overrides Function Add(ByVal Key As String, ByVal Ob As Object) As Boolean
     Try

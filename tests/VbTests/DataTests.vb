@@ -38,6 +38,7 @@ Public Class ArrayAndGuidTests
         Assert.True(GuidZ.ValidAsString(Guid.NewGuid.ToString))
         Assert.False(GuidZ.ValidAsString("{" & Guid.NewGuid.ToString & "}"))
         Assert.False(GuidZ.ValidAsString("0000000-00000-0000-0000-000000000000"))
+        Assert.False(GuidZ.ValidAsString("g0000000-0000-0000-0000-000000000000"))
         Assert.Equal(8, GuidZ.Short.Length)
     End Sub
 
@@ -117,6 +118,10 @@ Public Class CortexTests
         Assert.Equal("two", c("k"))
         Assert.True(c.Add("three"))
         Assert.Equal("three", c("1"))
+        ' A key-less add after a removal takes a number still free.
+        c.Remove("k")
+        Assert.True(c.Add("four"))
+        Assert.Equal("four", c("2"))
     End Sub
 
     <Fact> Public Sub ItemSetterStompsAndKeyChangesAreRelayed()
@@ -140,13 +145,16 @@ Public Class CortexTests
         Dim c As New CortexSelect(Cortex.SortType.Ascending)
         c.Add("a", 1)
         c.Add("b", 2)
-        c.Add("c", 3)
+        c.Add("c", 3, True)
+        c.Add(4)
         c("a").Selected = True
         c("c").Selected = True
+        c("3").Selected = True
         Dim all As Cortex = c.AllSelected
-        Assert.Equal(New String() {"a", "c"}, all.KeyList.OrderBy(Function(k) k).ToArray)
+        Assert.Equal(New String() {"3", "a", "c"}, all.KeyList.OrderBy(Function(k) k).ToArray)
         c("a").Selected = False
         c("c").Selected = False
+        c("3").Selected = False
         Assert.Equal(0, c.AllSelected.Count)
     End Sub
 
