@@ -295,7 +295,7 @@ Public Class DeskAppsTests
         File.Delete(Secret) : File.Delete(Other)
         ' A key of its own each run: the state that an earlier run saved holds another.
         Dim Key As String = Guid.NewGuid().ToString("N")
-        Dim Reopened As String = Nothing, Saved As String = Nothing, Asked As Boolean = True
+        Dim Reopened As String = Nothing, Saved As String = Nothing, Asked As Boolean = True, Cipher As String = Nothing
         Ui.Run(Sub()
                    Dim Host As New EditorHost
                    Ui.ShowAndActivate(Host)
@@ -320,13 +320,20 @@ Public Class DeskAppsTests
                    Host.Dispose()
                    Host = New EditorHost
                    Ui.ShowAndActivate(Host)
-                   Saved = Ui.Find(Of RichTextBox)(Host.Open(Secret)).Text
+                   Dim Last As Form = Host.Open(Secret)
+                   Saved = Ui.Find(Of RichTextBox)(Last).Text
+                   ' A key too short to encrypt with leaves the saved message as it was.
+                   Cipher = File.ReadAllLines(Secret).Single(Function(l) l.StartsWith("1="))
+                   Ui.Find(Of ValreRa.NetzFrame.Desk.Controls4.BoxedTextBox)(Last).Text = "abc"
+                   Ui.Find(Of RichTextBox)(Last).Text = "Lost."
+                   Ui.Find(Of Button)(Last, Function(b) b.Text = "&Apply").PerformClick()
                    Host.Dispose()
                End Sub)
         Assert.Equal("Meet at six.", Reopened)
         Assert.False(Asked)
         Assert.Equal("Meet at six.", Saved)
         Assert.Contains("PrivateKey=True", File.ReadAllText(Secret))
+        Assert.Contains(Cipher, File.ReadAllLines(Secret))
     End Sub
 
 #End Region

@@ -79,7 +79,9 @@ Namespace LanraTra.FilezWriter.Desk
             Try
                 Me.RaiseMessage("", HorizontalAlignment.Center)
 
-                Me.Doc.Str("Security", "1", "-1") = Me.EncryptText(CType(sender, EditRichTextBox).Text.Trim)
+                ' A text that could not be encrypted leaves the stored text as it was.
+                Dim Cipher As String = Me.EncryptText(CType(sender, EditRichTextBox).Text.Trim)
+                If Cipher IsNot Nothing Then Me.Doc.Str("Security", "1", "-1") = Cipher
             Catch Ex As Exception
                 MyBase.RaiseException(Ex)
             End Try
