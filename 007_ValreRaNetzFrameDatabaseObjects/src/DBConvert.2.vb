@@ -43,13 +43,12 @@ Imports ValreRa.NetzFrame.Syztem
             ' copied by position. A repeated name is cleared so that the table gives that
             ' column a default name, as it does for an unnamed column.
             For i = 0 To RowsCount - 1
-                ' No DataType is set, so every column keeps DataColumn's default of String.
-                ' Each value is stored as its string form, so numeric and date columns come
-                ' back as text.
+                ' Each column takes the reader's type, so numeric and date values keep theirs.
                 Dim NewCol As New DataColumn()
 
                 ' fill NewCol with info about the new column.
                 NewCol.ColumnName = SchemaTable.Rows(i)("ColumnName").ToString()
+                NewCol.DataType = CType(SchemaTable.Rows(i)("DataType"), Type)
                 ' IsUnique, AllowDBNull and IsReadOnly become rules on the table. A repeated
                 ' value in a unique column raises ConstraintException at Rows.Add, and a
                 ' DBNull in a non-nullable column raises NoNullAllowedException there. A
@@ -100,7 +99,7 @@ Imports ValreRa.NetzFrame.Syztem
     ''' <param name="Reader">The OracleDataReader to be convert.</param>
     Public Function ReaderToDataTable(ByRef Reader As OracleDataReader) As DataTable
         ' This takes the same steps as the SqlDataReader overload, and the same column,
-        ' constraint and string-type rules apply.
+        ' constraint and type rules apply.
         Try
             ' Get the schema table to get the rows and columns.
             Dim SchemaTable As DataTable = Reader.GetSchemaTable()
@@ -118,6 +117,7 @@ Imports ValreRa.NetzFrame.Syztem
 
                 ' fill NewCol with info about the new column.
                 NewCol.ColumnName = SchemaTable.Rows(i)("ColumnName").ToString()
+                NewCol.DataType = CType(SchemaTable.Rows(i)("DataType"), Type)
                 NewCol.Unique = Convert.ToBoolean(SchemaTable.Rows(i)("IsUnique").ToString())
                 NewCol.AllowDBNull = Convert.ToBoolean(SchemaTable.Rows(i)("AllowDBNull").ToString())
                 NewCol.ReadOnly = Convert.ToBoolean(SchemaTable.Rows(i)("IsReadOnly").ToString())

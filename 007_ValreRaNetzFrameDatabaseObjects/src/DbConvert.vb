@@ -66,8 +66,9 @@ Imports System.Data
         For i = 0 To k
             ' The flags become real constraints: Rows.Add throws ConstraintException for a
             ' duplicate in a Unique column and NoNullAllowedException for a null where AllowDBNull
-            ' is False. No DataType is set, so each column keeps the default String type.
+            ' is False. Each column takes the reader's type.
             Dim col = New DataColumn With {.ColumnName = schemaTable.Rows(i)("ColumnName").ToString,
+                   .DataType = CType(schemaTable.Rows(i)("DataType"), Type),
                    .Unique = Convert.ToBoolean(schemaTable.Rows(i)("IsUnique").ToString),
                    .AllowDBNull = Convert.ToBoolean(schemaTable.Rows(i)("AllowDBNull").ToString),
                    .ReadOnly = Convert.ToBoolean(schemaTable.Rows(i)("IsReadOnly").ToString)}
