@@ -291,12 +291,8 @@ Namespace ValreRa.NetzFrame.Data.base
 
             Try
 
-                Dim Oex As System.Data.Odbc.OdbcException
-                ' Each entry produces its own exception list and its own RaiseException call, as
-                ' in the DB2 handler.
-                For Each Oex In e.Errors
-                    RaiseException(ODBCErrorCollection(Oex))
-                Next
+                ' The entries are OdbcError objects, so they are raised together as one list.
+                RaiseException(ODBCErrorCollection(e.Errors))
 
             Catch ex As Exception
 
@@ -306,20 +302,20 @@ Namespace ValreRa.NetzFrame.Data.base
 
         End Sub
 
-        Private Function ODBCErrorCollection(ByVal aException As System.Data.Odbc.OdbcException) As StringCollection
+        Private Function ODBCErrorCollection(ByVal aErrors As System.Data.Odbc.OdbcErrorCollection) As StringCollection
 
             Try
 
                 Dim Loopz As Integer
                 Dim ErrorCollection As New StringCollection
 
-                For Loopz = 0 To CInt(aException.Errors.Count - 1)
+                For Loopz = 0 To CInt(aErrors.Count - 1)
 
                     ErrorCollection.Add("Index #" & Loopz.ToString & ControlChars.NewLine & _
-                                        "Message: " & aException.Errors(Loopz).Message & ControlChars.NewLine & _
-                                        "Native: " & aException.Errors(Loopz).NativeError.ToString & ControlChars.NewLine & _
-                                        "Source: " & aException.Errors(Loopz).Source & ControlChars.NewLine & _
-                                        "SQL: " & aException.Errors(Loopz).SQLState & ControlChars.NewLine)
+                                        "Message: " & aErrors(Loopz).Message & ControlChars.NewLine & _
+                                        "Native: " & aErrors(Loopz).NativeError.ToString & ControlChars.NewLine & _
+                                        "Source: " & aErrors(Loopz).Source & ControlChars.NewLine & _
+                                        "SQL: " & aErrors(Loopz).SQLState & ControlChars.NewLine)
 
                 Next
 
@@ -397,6 +393,7 @@ Namespace ValreRa.NetzFrame.Data.base
                     ' and builds a new one.
                     mobjSQLConnection.Close()
                 End If
+                Return True
             Catch ex As Exception
 
                 RaiseException(ex)
@@ -450,6 +447,7 @@ Namespace ValreRa.NetzFrame.Data.base
                     mobjOLEConnection.Close()
 
                 End If
+                Return True
             Catch ex As Exception
 
                 RaiseException(ex)
@@ -506,6 +504,7 @@ Namespace ValreRa.NetzFrame.Data.base
                 Else
                     mobjORACLEConnection.Close()
                 End If
+                Return True
             Catch ex As Exception
                 RaiseException(ex)
             End Try
@@ -558,6 +557,7 @@ Namespace ValreRa.NetzFrame.Data.base
                     mobjDB2Connection.Close()
 
                 End If
+                Return True
 
             Catch ex As Exception
 
@@ -623,6 +623,7 @@ Namespace ValreRa.NetzFrame.Data.base
                     mobjODBCConnection.Close()
 
                 End If
+                Return True
 
             Catch ex As Exception
 

@@ -66,6 +66,12 @@ Public Class DatabaseTests
         lobjRows = lobjServer.ExecuteForDataTable(CType(lobjProcedure, StoredProcedure))
         Assert.Equal(1, lobjRows.Rows.Count)
         Assert.Equal(lintFirst + 2, CInt(lobjRows.Rows(0)("Id")))
+        ' The connection tells that it closed.
+        Dim lobjTemplates As New InitZFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValreRa.NetzFrame.Data.base.ini"), False)
+        lobjTemplates.Open()
+        Dim lobjConnection As ODBCCONN = New Connection(Settings(True, "valrera"), lobjTemplates)
+        Assert.Equal(ConnectionState.Open, lobjConnection.Connect().State)
+        Assert.True(lobjConnection.Disconnect())
         Assert.Empty(mcolErrors)
     End Sub
 
