@@ -165,6 +165,8 @@ Public Class DeskTests
                    Parent.Open(New Child("Orders"), False)
                    Parent.Open(New Child("Customers"), True)
                    Parent.Open(New Child("Orders"), True)
+                   ' Open once finds a child by its whole name: "Orders" is not "Order".
+                   Parent.Open(New Child("Order"), True)
                    Application.DoEvents()
                    astrMenus = Parent.Menu.MenuItems.Cast(Of MenuItem).Select(Function(m) m.Text).ToArray()
                    Dim WindowMenu As MenuItem = Parent.Menu.MenuItems.Cast(Of MenuItem).First(Function(m) m.MdiList)
@@ -174,7 +176,7 @@ Public Class DeskTests
                    Parent.Dispose()
                End Sub)
         Assert.Equal({"&File", "&Window", "&Help"}, astrMenus)
-        Assert.Equal({"Orders.1", "Customers.2"}, astrNames)
+        Assert.Equal({"Orders.1", "Customers.2", "Order.3"}, astrNames)
         Assert.Contains(astrWindows, Function(t) t.EndsWith("Orders"))
         Assert.Contains(astrWindows, Function(t) t.EndsWith("Customers"))
     End Sub

@@ -197,9 +197,9 @@ Public Class MDIParent
         Try
             Dim builtInForm As Form
             For Each builtInForm In MdiChildren
-                ' Substring match, because shown children carry a ".n" suffix. "Order" matches
-                ' "Order.2" but also "OrderDetail.5". The first match in MdiChildren order wins.
-                If InStr(builtInForm.Name, FormName) > 0 Then
+                ' Shown children carry a ".n" suffix, so "Order" matches "Order" and "Order.2" but
+                ' not "OrderDetail.5". The first match in MdiChildren order wins.
+                If InStr(builtInForm.Name & ".", FormName & ".") = 1 Then
                     Return builtInForm
                 End If
             Next
@@ -221,7 +221,7 @@ Public Class MDIParent
             Dim mfrmExists As Form()
             If All Then
                 For Each builtInForm In MdiChildren
-                    If InStr(builtInForm.Name, FormName) > 0 Then
+                    If InStr(builtInForm.Name & ".", FormName & ".") = 1 Then
                         'Increment the array
                         ReDim Preserve mfrmExists(mintCounter)
                         mfrmExists(mintCounter) = builtInForm
