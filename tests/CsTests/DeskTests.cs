@@ -141,6 +141,8 @@ namespace ValreRa.Tests
             WaitFor(() => On(frame, () => frame.MdiChildren.Any(c => c is ValreRa.NetzFrame.Desk.DbLogon)), 60);
             Form logon = On(frame, () => frame.MdiChildren.Single(c => c is ValreRa.NetzFrame.Desk.DbLogon));
             WaitFor(() => On(frame, () => Bar(logon)) == "Login.", 20);
+            // A disk control loaded after the logon's: the logon's boxes still keep to its section.
+            On(frame, () => { var options = new Form { MdiParent = frame }; options.Controls.Add(new ValreRa.NetzFrame.Desk.Controls.DiskControl { Name = "Options1" }); options.Show(); return 0; });
             string database = "desk" + Guid.NewGuid().ToString("N");
             On(frame, () =>
             {

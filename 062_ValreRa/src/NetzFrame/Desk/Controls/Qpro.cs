@@ -486,6 +486,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
             {
                 Debug.WriteLine("VokerQ is empty - Thread name: " + Thread.CurrentThread.Name);
                 Wait();
+                // A control queued while the handles were reset would wait unserved: wake again.
+                if (!VokerQ.IsEmpty) Go();
                 cntrl = null;
             }
         }

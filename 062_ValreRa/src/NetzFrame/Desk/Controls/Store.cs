@@ -674,8 +674,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
             /// </summary>
             internal static void Add(IDiskControl cntrl)
             {
-				  // mSection is shared by every disk control. Values are read and written under
-				  // the name of the most recently added IDiskControl.
+				  // mSection is shared by every disk control; GetSet sets it to the name of the
+				  // IDiskControl that holds the field before each read or write.
 				  mSection = cntrl.Name;
                      cntrl.Validated += CntrlValidated;
                      Add(cntrl.Controls);
@@ -722,6 +722,8 @@ namespace ValreRa.NetzFrame.Desk.Controls
 
 			private static void GetSet(Control sender, bool setv)
 			{
+				for (Control owner = sender.Parent; owner != null; owner = owner.Parent)
+					if (owner is IDiskControl) { mSection = owner.Name; break; }
 				if (sender is BoxedTextBox)
 					if(setv)
 						mIZfile.set_Str(mSection, C.Typ<IKey>(sender).Key, ((BoxedTextBox)sender).PasswordChar != '\0', ((BoxedTextBox)sender).Text.Trim());
@@ -738,7 +740,7 @@ namespace ValreRa.NetzFrame.Desk.Controls
 					if(setv)
 						mIZfile.set_Str(mSection, C.Typ<IKey>(sender).Key, ((TextBox)sender).PasswordChar != '\0', sender.Text.Trim());
                    else
-						sender.Text = mIZfile.get_Str(mSection, sender.Name + sender.Tag, ((TextBox)sender).PasswordChar != '\0');
+						sender.Text = mIZfile.get_Str(mSection, C.Typ<IKey>(sender).Key, ((TextBox)sender).PasswordChar != '\0');
                 else
                        if (sender is CheckBox)
 					if(setv)
