@@ -139,10 +139,10 @@ Public Class Proxy
                     mstruDBCFR.DBConnectConfig.EnCryptPasswordInMemory()
                 Return mstruDBCFR
             Catch objException As Exception
-                ' Only this exact message text is read as the server being offline, so a localized
-                ' or reworded socket message is also passed to RaiseException. In both branches the
-                ' value returned is the field as the last successful call left it, with its key
-                ' error set, so that config is not taken for this key's.
+                ' Only this exact message text is read as the server being offline and not reported;
+                ' any other failure, a localized or reworded socket message too, goes to
+                ' RaiseException. Both set the key error, so the value returned, the field as the
+                ' last successful call left it, is not taken for this key's config.
                 If objException.Message = "No connection could be made because the target machine actively refused it" Then
                     mstruDBCFR.WWDKeyError = Connections.ErrorType.WWDServerOffline
                 Else

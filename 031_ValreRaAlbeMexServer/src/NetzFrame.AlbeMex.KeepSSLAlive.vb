@@ -68,7 +68,10 @@ Public Class KeepSSLAlive
   ''' </summary>
   Private Sub mobjTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles mobjTimer.Elapsed
     Try
-      Dim Result As BoolMessage = mobjSSLAdminClientProxy.Enable(32766)
+      ' A tick already under way when Close dropped the proxy has nothing to enable.
+      Dim Proxy As SSL.Admin.Client.Proxy = mobjSSLAdminClientProxy
+      If Proxy Is Nothing Then Exit Sub
+      Dim Result As BoolMessage = Proxy.Enable(32766)
       Debug.WriteLine("SSL keep alive succeeded : " & _
                       Result.Succeeded.ToString)
       Debug.WriteLine("SSL keep alive message : " & _

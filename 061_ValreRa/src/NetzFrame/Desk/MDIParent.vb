@@ -93,8 +93,8 @@ Public Class MDIParent
                 l_f_ErrorForm.Display(ErrorMessage, ErrorType)
                 l_f_ErrorForm.TopMost = True
                 ' OpenOnce is False so each distinct error gets its own window. The name then gets
-                ' a ".n" suffix, and LookForErrorForms finds the form by the substring
-                ' "ErrorForm".
+                ' a ".n" suffix, and LookForErrorForms finds the form by its name "ErrorForm"
+                ' before that suffix.
                 ShowChildForm(l_f_ErrorForm, False)
                 mstrLastErrorMessage = ErrorMessage
             Else
