@@ -33,9 +33,15 @@ Public Class DatabaseTests
         Return lobjConfig
     End Function
 
-    Private Function NewServer(ByVal Config As DBConnectConfig, Optional ByVal WithoutTemplate As String = Nothing) As Server
+    ''' <summary>The connection-string templates that ship beside the program.</summary>
+    Private Shared Function Templates() As InitZFile
         Dim lobjConnections As New InitZFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValreRa.NetzFrame.Data.base.ini"), False)
         lobjConnections.Open()
+        Return lobjConnections
+    End Function
+
+    Private Function NewServer(ByVal Config As DBConnectConfig, Optional ByVal WithoutTemplate As String = Nothing) As Server
+        Dim lobjConnections As InitZFile = Templates()
         If WithoutTemplate IsNot Nothing Then lobjConnections.Delete("ODBC_Connection_Strings", WithoutTemplate)
         Dim lobjServer As New Server(Config, lobjConnections)
         AddHandler lobjServer.Exception, Sub(ex) mcolErrors.Add(ex.Message)
@@ -67,9 +73,7 @@ Public Class DatabaseTests
         Assert.Equal(1, lobjRows.Rows.Count)
         Assert.Equal(lintFirst + 2, CInt(lobjRows.Rows(0)("Id")))
         ' The connection tells that it closed.
-        Dim lobjTemplates As New InitZFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValreRa.NetzFrame.Data.base.ini"), False)
-        lobjTemplates.Open()
-        Dim lobjConnection As ODBCCONN = New Connection(Settings(True, "valrera"), lobjTemplates)
+        Dim lobjConnection As ODBCCONN = New Connection(Settings(True, "valrera"), Templates())
         Assert.Equal(ConnectionState.Open, lobjConnection.Connect().State)
         Assert.True(lobjConnection.Disconnect())
         Assert.Empty(mcolErrors)
