@@ -31,14 +31,14 @@ Imports System.Data
             Case DbType.Int32 : Return SqlDbType.Int
             Case DbType.Int64 : Return SqlDbType.BigInt
             Case DbType.Object : Return SqlDbType.Udt
-            Case DbType.SByte : Return SqlDbType.TinyInt
+            Case DbType.SByte : Return SqlDbType.SmallInt
             Case DbType.Single : Return SqlDbType.Real
             Case DbType.String : Return SqlDbType.VarChar
             Case DbType.StringFixedLength : Return SqlDbType.Char
             Case DbType.Time : Return SqlDbType.Time
             Case DbType.UInt16 : Return SqlDbType.Int
-            Case DbType.UInt32 : Return SqlDbType.Int
-            Case DbType.UInt64 : Return SqlDbType.BigInt
+            Case DbType.UInt32 : Return SqlDbType.BigInt
+            Case DbType.UInt64 : Return SqlDbType.Decimal
             Case DbType.VarNumeric : Return SqlDbType.Variant
             Case DbType.Xml : Return SqlDbType.Xml
             ' Unlisted DbType values fall back to BigInt instead of throwing, unlike the other
